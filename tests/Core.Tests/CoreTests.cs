@@ -1,0 +1,73 @@
+using System;
+using System.Drawing;
+using System.Globalization;
+using System.IO;
+using System.Resources;
+using Evmenex.DMCMotion.Core;
+using Evmenex.DMCMotion.Util;
+using Xunit;
+
+namespace Core.Tests
+{
+    public class CoreTests
+    {
+        [Fact]
+        public void SettingsSavedAreLoadedBack()
+        {
+            MotionConfig config = new MotionConfig();
+            config.PathAxisX = 3;
+            config.OutputMaxSizeK = 64;
+            config.CurveColors.Add(Color.Cyan);
+            config.AxisNames.Add(new MotionConfig.NameItem { Index = 2, Name = "Z轴" });
+            Assert.True(config.Save());
+            Assert.True(File.Exists(MotionContext.GetSetPath("set.config")));
+
+            MotionConfig loaded = MotionConfig.Load();
+            Assert.Equal(3, loaded.PathAxisX);
+            Assert.Equal(64, loaded.OutputMaxSizeK);
+            Assert.Equal(Color.Cyan.ToArgb(), loaded.GetCurveColor(0).ToArgb());
+            Assert.Equal("Z轴", loaded.AxisNames.GetItemByIndex(2).Name);
+            Assert.Null(loaded.AxisNames.GetItemByIndex(0));
+        }
+
+        [Fact]
+        public void GetStringFallsBackAndUnfoldsLineBreaks()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "coretests-" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(dir);
+            using (ResourceWriter writer = new ResourceWriter(Path.Combine(dir, "strings.resources")))
+            {
+                writer.AddResource("two_lines", "第一行\\r\\n第二行\\n第三行");
+                writer.AddResource("empty", "");
+            }
+            AppGlobalBase global = new AppGlobalBase();
+            global.Resources = ResourceManager.CreateFileBasedResourceManager("strings", dir, null);
+
+            Assert.Equal("第一行\r\n第二行\r\n第三行", global.GetString("two_lines", "x"));
+            Assert.Equal("默认", global.GetString("empty", "默认"));
+            Assert.Equal("默认", global.GetString("missing", "默认"));
+
+            global.Resources = new ResourceManager("No.Such.Resources", typeof(CoreTests).Assembly);
+            Assert.Equal("默认", global.GetString("any", "默认"));
+        }
+
+        [Fact]
+        public void OnlyAmericanEnglishSelectsEnglish()
+        {
+            AppGlobalBase global = new AppGlobalBase();
+            try
+            {
+                DY.Core.Localization.AppGlobalBase.AppCulture = new CultureInfo("en-us");
+                Assert.Equal(AppLanguages.English, global.Language);
+                DY.Core.Localization.AppGlobalBase.AppCulture = new CultureInfo("en-GB");
+                Assert.Equal(AppLanguages.Default, global.Language);
+                DY.Core.Localization.AppGlobalBase.AppCulture = null;
+                Assert.Equal(AppLanguages.Default, global.Language);
+            }
+            finally
+            {
+                DY.Core.Localization.AppGlobalBase.AppCulture = null;
+            }
+        }
+    }
+}
