@@ -730,6 +730,8 @@ namespace Evmenex.DMCMotion.Motions
             for (int axis = 0; axis < axisnum; axis++)
             {
                 MotionControllerAxisTypes axisType = MotionControllerAxisTypes.Unknown;
+                motion.EtherCATGetAxisType(axis, ref axisType);
+                axistypes.Add(axisType);
             }
         }
 
@@ -5200,10 +5202,10 @@ namespace Evmenex.DMCMotion.Motions
                 if (item == null)
                     return null;
 
-                // Only AmericanEnglish selects the English text, and every other language gets the
+                // Only English selects the English text, and every other language gets the
                 // Chinese text. An entry whose English text was missing in the file returns an
                 // empty string, with no fallback to Chinese.
-                if (AppGlobal.Instance.Language == AppLanguages.AmericanEnglish)
+                if (AppGlobal.Instance.Language == AppLanguages.English)
                     return item.Description_En_US;
                 else
                     return item.Description;

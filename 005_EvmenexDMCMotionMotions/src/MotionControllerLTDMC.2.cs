@@ -1,8 +1,5 @@
-using DY.NetClient.Util;
-using Evmenex.DMCMotion.Motions.Base;
 using System;
 using Evmenex.DMCMotion.Motions;
-using DY.NetClient.Lan;
 
 namespace Evmenex.DMCMotion.Motions
 {

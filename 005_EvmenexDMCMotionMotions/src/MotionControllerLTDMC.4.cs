@@ -3,7 +3,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Threading;
-using MELVILIX.Core;
 
 namespace Evmenex.DMCMotion.Motions
 {
@@ -622,10 +621,10 @@ namespace Evmenex.DMCMotion.Motions
                 }
                 else
                 {
-                    // DelayMode None sends 0 and any other setting sends 1. No mark is passed for
+                    // DelayMode Time sends 0 and Dist sends 1. No mark is passed for
                     // the start, stop and output IO actions.
                     result = this.Client.ContiDelayOutbitToStart((ushort)liner,
-                        (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.DelayValue, (ushort)(item.DelayMode == IOSignalSettings.None ? 0 : 1), item.ReverseTime);
+                        (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.DelayValue, (ushort)(item.DelayMode == TimeDist.Time ? 0 : 1), item.ReverseTime);
                 }
             }
             else if (t == typeof(LinerEndDelayOutput))
@@ -651,7 +650,7 @@ namespace Evmenex.DMCMotion.Motions
                 else
                 {
                     result = this.Client.ContiAheadOutbitToStop((ushort)liner,
-                        (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.AheadValue, (ushort)(item.AheadMode == IOSignalSettings.None ? 0 : 1), item.ReverseTime);
+                        (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.AheadValue, (ushort)(item.AheadMode == TimeDist.Time ? 0 : 1), item.ReverseTime);
                 }
             }
             else if (t == typeof(LinerOutput))
@@ -699,7 +698,7 @@ namespace Evmenex.DMCMotion.Motions
                 else
                 {
                     result = this.Client.ContiDelayPwmToStart((ushort)liner,
-                       (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.DelayValue, (ushort)(item.DelayMode == IOSignalSettings.None ? 0 : 1), item.ReverseTime);
+                       (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.DelayValue, (ushort)(item.DelayMode == TimeDist.Time ? 0 : 1), item.ReverseTime);
                 }
             }
             else if (t == typeof(LinerEndAheadPWM))
@@ -712,7 +711,7 @@ namespace Evmenex.DMCMotion.Motions
                 else
                 {
                     result = this.Client.ContiAheadPwmToStop((ushort)liner,
-                       (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.AheadValue, (ushort)(item.AheadMode == IOSignalSettings.None ? 0 : 1), item.ReverseTime);
+                       (ushort)item.IO, (ushort)(item.Status ? 1 : 0), item.AheadValue, (ushort)(item.AheadMode == TimeDist.Time ? 0 : 1), item.ReverseTime);
                 }
             }
             else if (t == typeof(LinerPWM))

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using DY.NativeLibrary;
 using Evmenex.DMCMotion.Motions.Properties;
 using Evmenex.DMCMotion.Util;
 
@@ -575,7 +574,7 @@ namespace Evmenex.DMCMotion.Motions
         /// Axis numbers pass through without an offset. Values outside 0 to 65535 wrap, so -1
         /// becomes 65535.
         /// </summary>
-        protected ushort ToAxisIndex(int index)
+        protected new ushort ToAxisIndex(int index)
         {
             return (ushort) (index);
         }

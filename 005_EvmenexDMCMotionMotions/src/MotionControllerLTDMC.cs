@@ -5,7 +5,7 @@ using Evmenex.DMCMotion.Util;
 
 namespace Evmenex.DMCMotion.Motions
 {
-    public class MotionControllerLTDMC : MotionControllerBase
+    public partial class MotionControllerLTDMC : MotionControllerBase
     {
         /// <summary>
         /// This hides the base property with the typed client. The getter returns null if

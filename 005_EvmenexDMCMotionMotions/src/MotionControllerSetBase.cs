@@ -4,7 +4,6 @@ using System.Text;
 using System.IO;
 using System.Windows.Forms;
 using DY.Core.Configs;
-using DY.Core.Exceptions;
 using System.Reflection;
 using System.ComponentModel;
 
@@ -119,6 +118,12 @@ namespace Evmenex.DMCMotion.Motions
                 string displaynameid, string displayname, double displayorder, string name,
                 string settingname, MotionControllerSetTypes type, MotionControllerSetEditTypes edittype, double min, double max)
                 : this(categorynameid,categoryname,0,displaynameid,displayname,displayorder,name,settingname,type,edittype,min,max)
+            { }
+
+            public SetItem(string categorynameid, string categoryname, double categoryorder,
+                string displaynameid, string displayname, double displayorder, string name,
+                MotionControllerSetTypes type, MotionControllerSetEditTypes edittype, double min, double max)
+                : this(categorynameid, categoryname, categoryorder, displaynameid, displayname, displayorder, name, null, type, edittype, min, max)
             { }
 
             public SetItem(string categorynameid, string categoryname,

@@ -51,7 +51,7 @@ namespace Evmenex.DMCMotion.Motions
             SetVSCurve.Enabled = false;
             SetVSCurveEnabled.Enabled = false;
             SetVDec.Enabled = false;
-            SetVDecStopTime.Enabled = false;
+            SetDecStopTime.Enabled = false;
         }
     }
 }

@@ -1,0 +1,25 @@
+using Evmenex.DMCMotion.Util;
+namespace Evmenex.DMCMotion.Motions
+{
+	/// <summary>
+	/// Process-wide singleton created when the type is first used. String lookup comes from
+	/// AppGlobalBase.
+	/// </summary>
+	internal class AppGlobal : AppGlobalBase
+	{
+		private static AppGlobal _Instance = new AppGlobal();
+
+		public static AppGlobal Instance
+		{
+			get
+			{
+				return _Instance;
+			}
+		}
+
+		public AppGlobal()
+		{
+
+		}
+	}
+}

@@ -1,0 +1,64 @@
+namespace Evmenex.DMCMotion.Motions
+{
+    /// <summary>
+    /// 6-axis model with two latches: axes 0 to 3 on latch 0, axes 4 to 5 on latch 1.
+    /// </summary>
+    public class MotionControllerDMC3600 : MotionControllerDMC3x00
+    {
+        public MotionControllerDMC3600(int id)
+            : base(id)
+        {
+            //基本
+            ControllerFeature.ModelGuid = "";
+            ControllerFeature.ModelName = "DMC3600";
+            ControllerFeature.ModelId = 0x3600;
+            ControllerFeature.Appearance = global::Evmenex.DMCMotion.Motions.Properties.Resources.DMC3800;
+            AxisFeature.Enabled = true;
+            AxisFeature.AxisNum = 6;
+            //IO
+            IOFeature.Enabled = true;
+            IOFeature.InNum = 16;
+            IOFeature.OutNum = 16;
+            //LTC
+            LTCFeature.Enabled = true;
+            LTCFeature.LTCNum = 2;
+            //CompareHardware
+            CompareHFeature.Enabled = true;
+            CompareHFeature.CompareHNum = 4;
+
+            //Set
+            MotionControllerSet = new MotionControllerSetDMC3600(this);
+        }
+
+        #region LTC接口
+
+        override public MotionControllerResult LatchGetLTC(int axis, ref int ltc)
+        {
+            if (axis < 4)
+            {
+                ltc = 0;
+            }
+            else
+            {
+                ltc = 1;
+            }
+            return MotionControllerResult.Success;
+        }
+
+        override public MotionControllerResult LatchGetAxis(int ltc, ref int[] axises)
+        {
+            // Any ltc other than 0 or 1 leaves axises as passed in and still returns Success.
+            if (ltc == 0)
+            {
+                axises = new int[] { 0, 1, 2, 3 };
+            }
+            else if (ltc == 1)
+            {
+                axises = new int[] { 4, 5 };
+            }
+            return MotionControllerResult.Success;
+        }
+        #endregion
+
+    }
+}
