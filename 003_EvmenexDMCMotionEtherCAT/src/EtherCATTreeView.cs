@@ -100,7 +100,7 @@ namespace Evmenex.DMCMotion.EtherCAT
         /// <returns></returns>
         protected virtual DeviceEditor GetDeviceEditor()
         {
-            return null;
+            return _DeviceEditor;
         }
 
         /// <summary>
@@ -625,7 +625,7 @@ namespace Evmenex.DMCMotion.EtherCAT
 
             EcCore.EcSlaveCfgMdp mdp = null;
             // MDP data is used only when the ENI slave reports MDP support.
-            if (slave.IsSupportedByEniSlave(EcEniEngine.EcEniSlave.EFeature.MDPSupport))
+            if (slave.IsSupportedByEniSlave(EcEniEngine.EcEniSlave.EFeature.MDP))
             {
                 mdp = slave.MdpData;
             }
@@ -895,8 +895,7 @@ namespace Evmenex.DMCMotion.EtherCAT
                 return;
             }
 
-            // The base class returns no editor, so editing does nothing unless a subclass
-            // overrides GetDeviceEditor.
+            // Without an editor set through SetDeviceEditor, editing does nothing.
             DeviceEditor editor = GetDeviceEditor();
             if (editor == null)
             {

@@ -43,9 +43,10 @@ namespace Evmenex.DMCMotion.EtherCAT
         #region Override
         protected override void OnLoad(EventArgs e)
         {
+            EtherCATContext.InitAppInstance();
+
             base.OnLoad(e);
 
-            EtherCATContext.InitAppInstance();
             UpdateTreeView();
         }
         #endregion
@@ -67,7 +68,7 @@ namespace Evmenex.DMCMotion.EtherCAT
 
         protected virtual DeviceEditor GetDeviceEditor()
         {
-            return null;
+            return _DeviceEditor;
         }
 
         public void SetDeviceEditor(DeviceEditor editor)
@@ -659,7 +660,8 @@ namespace Evmenex.DMCMotion.EtherCAT
             if (node == null) return;
 
             // The hook is called first so a subclass can create or show the editor before
-            // GetDeviceEditor returns it. The base class returns null, which makes this a no-op.
+            // GetDeviceEditor returns it. Without an editor set through SetDeviceEditor this is a
+            // no-op.
             this.ShowDeviceEditorForm();
             DeviceEditor frm = this.GetDeviceEditor();
             if (frm == null) return;

@@ -7,7 +7,6 @@ using System.Text;
 using System.Windows.Forms;
 using EcCore;
 using DY.Core.Forms;
-using DY.Core.Data;
 using EcEniEngine;
 using System.Collections.ObjectModel;
 using System.Linq;

@@ -63,7 +63,8 @@ namespace Evmenex.DMCMotion.EtherCAT.Controls
         {
             if (_IsRefresh) return;
 
-            if (e.StateChanged == DataGridViewElementStates.Selected)
+            // Tested as a flag: Mono passes the row's whole state here, not only the changed one.
+            if ((e.StateChanged & DataGridViewElementStates.Selected) == DataGridViewElementStates.Selected)
             {
                 OnSelectedPdoChanged();
             }
@@ -216,11 +217,13 @@ namespace Evmenex.DMCMotion.EtherCAT.Controls
 
         DataRow GetSelectedRow()
         {
-            if ( dataGridView1.SelectedRows.Count > 0 )
+            // The row state is read directly: Mono lists a row in SelectedRows only after its
+            // RowStateChanged event, from which this is called.
+            int selectedIndex = dataGridView1.Rows.GetFirstRow(DataGridViewElementStates.Selected);
+            if ( selectedIndex >= 0 )
             {
                 // MultiSelect is off, so there is at most one selected row. The grid row index
                 // equals the table row index because sorting and reordering are disabled.
-                int selectedIndex = dataGridView1.SelectedRows[0].Index;
                 if ( selectedIndex >= 0 && selectedIndex < _DataTable.Rows.Count )
                 {
                     return _DataTable.Rows[selectedIndex];
@@ -433,8 +436,9 @@ namespace Evmenex.DMCMotion.EtherCAT.Controls
 
         private void dataGridView1_SizeChanged(object sender, EventArgs e)
         {
-            // Column2 takes the width the other columns leave, minus a margin of 20 pixels.
-            Column2.Width = dataGridView1.Width - Column1.Width - Column3.Width - Column4.Width - 20;
+            // Column2 takes the width the other columns leave, minus a margin of 20 pixels, but no
+            // less than its minimum width (a narrow grid during layout would otherwise throw).
+            Column2.Width = Math.Max(Column2.MinimumWidth, dataGridView1.Width - Column1.Width - Column3.Width - Column4.Width - 20);
         }
     }
 }

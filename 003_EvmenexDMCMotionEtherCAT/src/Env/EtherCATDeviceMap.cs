@@ -73,7 +73,7 @@ namespace Evmenex.DMCMotion.EtherCAT.Env
                         {
                             EtherCATDeviceAxisMap amp = _AxisMap.NewItem() as EtherCATDeviceAxisMap;
                             amp.MapType = DeviceMapTypes.EtherCAT;
-                            amp.AxisType = slvinfo.DeviceType == EtherCATDeviceTypes.LocateModule ? DeviceAxisTypes.Step : DeviceAxisTypes.Servo;
+                            amp.AxisType = slvinfo.DeviceType == EtherCATDeviceTypes.LocateModule ? DeviceAxisTypes.Locate : DeviceAxisTypes.Driver;
                             amp.Slave = slave;
                             // SubAddress is the axis index within the slave. For example, a slave
                             // with AxisNum 4 gives entries 0 to 3.

@@ -946,15 +946,11 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
         /// <summary>
         /// Loads the master and root-device values into the controls. _IsInit stays true while the
         /// controls are filled, so the change handlers return early and do not write the values
-        /// straight back. _Slave and _Settings are read from dev before the null check below, so
-        /// dev must not be null.
+        /// straight back. _Slave and _Settings are read from dev inside the null check below.
         /// </summary>
         internal override void SetDevice(EcCore.EcDevice dev)
         {
             base.SetDevice(dev);
-
-            _Slave = dev.RootSlave;
-            _Settings = _Slave.SettingsData;
 
             _IsInit = true;
             // Every group panel starts disabled; only the matching tick box under the slave
@@ -967,6 +963,9 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             panel6.Enabled = false;//MaildBox Size
             if (dev != null)
             {
+                _Slave = dev.RootSlave;
+                _Settings = _Slave.SettingsData;
+
                 //master
                 numericUpDown_InitCmdsRetries.Value = dev.SettingsData.Settings.InitCmdsRetries;
                 RefreshTable();

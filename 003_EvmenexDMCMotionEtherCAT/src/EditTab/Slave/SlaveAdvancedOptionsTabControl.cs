@@ -3,7 +3,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 
-using Evmenex.DMCMotion.EtherCAT.EcCore;
+using EcCore;
 
 namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
 {

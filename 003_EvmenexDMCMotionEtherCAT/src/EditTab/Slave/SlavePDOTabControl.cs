@@ -1,8 +1,7 @@
 using System;
 using System.Windows.Forms;
 using EcCore;
-using EcEniEngine.EcEniSlave;
-using Evmenex.DMCMotion.EtherCAT.Wizards;
+using static EcEniEngine.EcEniSlave;
 using DY.Core.Forms;
 
 
