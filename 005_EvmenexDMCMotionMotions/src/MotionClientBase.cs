@@ -111,13 +111,16 @@ namespace Evmenex.DMCMotion.Motions
             if (array == null)
                 return arg.ToString();
 
+            // Large buffers (memory-file uploads hold megabytes) show their first elements only.
             StringBuilder builder = new StringBuilder("[");
-            for (int i = 0; i < array.Length; i++)
+            for (int i = 0; i < Math.Min(array.Length, 16); i++)
             {
                 if (i > 0)
                     builder.Append(",");
                 builder.Append(array.GetValue(i));
             }
+            if (array.Length > 16)
+                builder.AppendFormat(",...({0})", array.Length);
             builder.Append("]");
             return builder.ToString();
         }
