@@ -1,5 +1,4 @@
 using System;
-using System.Drawing;
 using System.Globalization;
 using System.IO;
 using System.Resources;
@@ -14,20 +13,30 @@ namespace Core.Tests
         [Fact]
         public void SettingsSavedAreLoadedBack()
         {
-            MotionConfig config = new MotionConfig();
-            config.PathAxisX = 3;
-            config.OutputMaxSizeK = 64;
-            config.CurveColors.Add(Color.Cyan);
-            config.AxisNames.Add(new MotionConfig.NameItem { Index = 2, Name = "Z轴" });
-            Assert.True(config.Save());
-            Assert.True(File.Exists(MotionContext.GetSetPath("set.config")));
+            // set/set.config sits beside the test host, which every test project shares: the test
+            // changes only settings nothing else reads, and puts the file back afterwards.
+            string path = MotionContext.GetSetPath("set.config");
+            byte[] before = File.Exists(path) ? File.ReadAllBytes(path) : null;
+            try
+            {
+                MotionConfig config = MotionConfig.Load() ?? new MotionConfig();
+                config.WorkPath = "/tmp/core-tests";
+                config.IOOutNames.Add(new MotionConfig.NameItem { Index = 90, Name = "测试输出" });
+                Assert.True(config.Save());
 
-            MotionConfig loaded = MotionConfig.Load();
-            Assert.Equal(3, loaded.PathAxisX);
-            Assert.Equal(64, loaded.OutputMaxSizeK);
-            Assert.Equal(Color.Cyan.ToArgb(), loaded.GetCurveColor(0).ToArgb());
-            Assert.Equal("Z轴", loaded.AxisNames.GetItemByIndex(2).Name);
-            Assert.Null(loaded.AxisNames.GetItemByIndex(0));
+                MotionConfig loaded = MotionConfig.Load();
+                Assert.Equal("/tmp/core-tests", loaded.WorkPath);
+                Assert.Equal("测试输出", loaded.IOOutNames.GetItemByIndex(90).Name);
+                Assert.Equal(config.PathAxisX, loaded.PathAxisX);
+                Assert.Null(loaded.IOOutNames.GetItemByIndex(91));
+            }
+            finally
+            {
+                if (before != null)
+                    File.WriteAllBytes(path, before);
+                else
+                    File.Delete(path);
+            }
         }
 
         [Fact]
