@@ -12,7 +12,6 @@ using DY.Core.Configs;
 using DY.Core.Forms;
 using DY.Core.Util;
 using DY.Drawing;
-using DY.Drawing.Util;
 
 using Evmenex.DMCMotion.Core;
 using Evmenex.DMCMotion.Motions;

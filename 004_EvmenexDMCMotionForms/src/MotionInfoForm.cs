@@ -233,19 +233,19 @@ namespace Evmenex.DMCMotion.Forms
                 // Driver types not listed in these cases fall to the localized "unknown" text.
                 switch (MotionContext.DriverType)
                 {
-                    case MotionContext.DriverTypes.X32:
+                    case MotionContext.DriverTypes.Win7_32:
                         str = "WIN7 X32";
                         break;
-                    case MotionContext.DriverTypes.X64:
+                    case MotionContext.DriverTypes.Win7_64:
                         str = "WIN7 X64";
                         break;
-                    case MotionContext.DriverTypes.X64_2:
+                    case MotionContext.DriverTypes.Win8_64:
                         str = "WIN8 X64";
                         break;
-                    case MotionContext.DriverTypes.X64_3:
+                    case MotionContext.DriverTypes.Win10_32:
                         str = "WIN10 X32";
                         break;
-                    case MotionContext.DriverTypes.X64_4:
+                    case MotionContext.DriverTypes.Win10_64:
                         str = "WIN10 X64";
                         break;
                     default:

@@ -1318,7 +1318,7 @@ namespace Evmenex.DMCMotion.Forms
             motion.LinerMode = LinerModes.MassLinear;
             LinerBufferStates buf = LinerBufferStates.All;
 
-            result = motion.LinerGetBufferState(crd, out buf);
+            result = motion.LinerGetBufferState(crd, ref buf);
             if (result != MotionControllerResult.Success)
             {
                 MotionFormUtil.ShowResultDialog(result);
@@ -1852,7 +1852,7 @@ namespace Evmenex.DMCMotion.Forms
                 MotionControllerResult result = MotionControllerResult.FunctionIsNoSupported;
 
                 LinerBufferStates bufferstate = LinerBufferStates.All;
-                result = motion.LinerGetBufferState(crd, out bufferstate);
+                result = motion.LinerGetBufferState(crd, ref bufferstate);
                 // The three readings are independent. A failed read leaves that text box showing
                 // its previous value.
                 if (result == MotionControllerResult.Success)
@@ -1872,7 +1872,7 @@ namespace Evmenex.DMCMotion.Forms
                 }
 
                 int remainnum = 0;
-                result = motion.LinerGetRemainBuffer(crd, out remainnum);
+                result = motion.LinerGetRemainBuffer(crd, ref remainnum);
                 if (result == MotionControllerResult.Success)
                 {
                     try
@@ -1889,7 +1889,7 @@ namespace Evmenex.DMCMotion.Forms
                 }
 
                 int mark = 0;
-                result = motion.LinerGetCurrentMark(crd, out mark);
+                result = motion.LinerGetCurrentMark(crd, ref mark);
                 if (result == MotionControllerResult.Success)
                 {
                     try

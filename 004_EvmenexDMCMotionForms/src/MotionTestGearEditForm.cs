@@ -5,7 +5,7 @@ using System.Windows.Forms;
 using Evmenex.DMCMotion.Motions;
 using Evmenex.DMCMotion.Core;
 using Evmenex.DMCMotion.Forms.Controls;
-using MELVILIX.Core.Configs;
+using DY.Core.Configs;
 
 namespace Evmenex.DMCMotion.Forms
 {

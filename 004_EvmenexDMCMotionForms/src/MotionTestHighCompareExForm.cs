@@ -770,7 +770,7 @@ namespace Evmenex.DMCMotion.Forms
             this._IsInit = true;
 
             CompareHModes mode = CompareHModes.ExtCompare;
-            MotionControllerResult r = m.CompareHGetMode(hcmp, out mode);
+            MotionControllerResult r = m.CompareHGetMode(hcmp, ref mode);
             if (r == MotionControllerResult.Success)
             {
                 // If the controller reports a mode that is not in the list, the current selection
@@ -789,7 +789,7 @@ namespace Evmenex.DMCMotion.Forms
             PositionSources psrc = PositionSources.Command;
             bool state = false;
             int pulsewidth = 0;
-            r = m.CompareHGet(hcmp, out ienc, out psrc, out state, out pulsewidth);
+            r = m.CompareHGet(hcmp, ref ienc, ref psrc, ref state, ref pulsewidth);
             if (r == MotionControllerResult.Success)
             {
                 // An encoder index outside the list is ignored, so the selection never points past
@@ -808,7 +808,7 @@ namespace Evmenex.DMCMotion.Forms
 
             double inc = 0;
             int num = 0;
-            r = m.CompareHGetLiner(hcmp, out inc, out num);
+            r = m.CompareHGetLiner(hcmp, ref inc, ref num);
             if (r == MotionControllerResult.Success)
             {
                 this.numericUpDown_linerinc.Value = new decimal(inc);
@@ -818,7 +818,7 @@ namespace Evmenex.DMCMotion.Forms
             int remain = 0;
             double crpos = 0;
             int runnum = 0;
-            r = m.CompareHGetState(hcmp, out remain, out crpos, out runnum);
+            r = m.CompareHGetState(hcmp, ref remain, ref crpos, ref runnum);
             if (r == MotionControllerResult.Success)
             {
                 this.textBox_remainedpoints.Text = remain.ToString();
@@ -1106,9 +1106,10 @@ namespace Evmenex.DMCMotion.Forms
 
             var hcmp = this.comboBox_hcmp.SelectedIndex;
             bool state = false;
-            // The current pin level is read, and that same value is then written back to the pin.
-            MotionControllerResult r = m.CompareHReadPin(hcmp, out state);
-            r = m.CompareHWirtePin(hcmp, state);
+            // The current pin level is read, and the opposite level is written back, so a click
+            // toggles the pin.
+            MotionControllerResult r = m.CompareHReadPin(hcmp, ref state);
+            r = m.CompareHWirtePin(hcmp, !state);
         }
 
         #region 指示灯图片
@@ -1280,7 +1281,7 @@ namespace Evmenex.DMCMotion.Forms
                 #region 读取位置
 
                 int _pos = 0;
-                r = m.GetEncoderPositionEx(enc, out _pos);
+                r = m.GetEncoderPositionEx(enc, ref _pos);
 
                 if (r == MotionControllerResult.Success)
                 {
@@ -1307,7 +1308,7 @@ namespace Evmenex.DMCMotion.Forms
                 int runnedcount = 0;
                 double currentpos = 0;
 
-                r = m.CompareHGetState(hcmp, out remaincount, out currentpos, out runnedcount);
+                r = m.CompareHGetState(hcmp, ref remaincount, ref currentpos, ref runnedcount);
 
                 if (r == MotionControllerResult.Success)
                 {
@@ -1332,7 +1333,7 @@ namespace Evmenex.DMCMotion.Forms
                 #region 读取电平状态
 
                 bool state1 = false;
-                r = m.CompareHReadPin(hcmp, out state1);
+                r = m.CompareHReadPin(hcmp, ref state1);
                 if (r == MotionControllerResult.Success)
                 {
                     // The picture is updated only when the pin level changes, to avoid an Invoke

@@ -831,7 +831,7 @@ namespace Evmenex.DMCMotion.Forms
             // receives its own copy rather than the object built on the UI thread.
             ThreadPool.QueueUserWorkItem(new WaitCallback(delegate(object state)
             {
-                motion.LinerBegin(crd);
+                motion.LinerBegin(crd, axislist.ToArray());
                 motion.LinerAdd(item.Clone());
                 motion.LinerEnd(crd);
                 // The chart is kept running for one second after the move has been handed over,

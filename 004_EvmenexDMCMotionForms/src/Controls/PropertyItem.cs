@@ -1,9 +1,6 @@
 using System;
-using Evmenex.DMCMotion.Forms.Container;
 using System.Windows.Forms;
-using Evmenex.DMCMotion.Forms.Elements;
 using Evmenex.DMCMotion.Motions;
-using System.Device.Motion;
 using System.ComponentModel;
 
 namespace Evmenex.DMCMotion.Forms.Controls

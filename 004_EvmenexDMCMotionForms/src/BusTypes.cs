@@ -1,0 +1,11 @@
+namespace Evmenex.DMCMotion.Forms
+{
+    /// <summary>
+    /// 总线类型
+    /// </summary>
+    public enum BusTypes
+    {
+        EtherCAT = 0,
+        RTEX = 1,
+    }
+}

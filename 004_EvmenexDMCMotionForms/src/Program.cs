@@ -1,0 +1,31 @@
+using System;
+using System.Globalization;
+using System.Windows.Forms;
+using DY.Core.Localization;
+using Evmenex.DMCMotion.Core;
+
+namespace Evmenex.DMCMotion.Forms
+{
+    static class Program
+    {
+        /// <summary>
+        /// 应用程序的主入口点
+        /// </summary>
+        [STAThread]
+        static void Main()
+        {
+            Application.EnableVisualStyles();
+            Application.SetCompatibleTextRenderingDefault(false);
+
+            MotionContext.Init();
+            // The language chosen in MotionLanguageForm takes effect from the next start.
+            if (!string.IsNullOrEmpty(MotionContext.Config.CultureName))
+            {
+                AppGlobalBase.AppCulture = new CultureInfo(MotionContext.Config.CultureName);
+                AppGlobalBase.SetCurrentCulture();
+            }
+
+            Application.Run(new MainForm());
+        }
+    }
+}
