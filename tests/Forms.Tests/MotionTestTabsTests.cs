@@ -36,6 +36,9 @@ namespace Forms.Tests
         /// </summary>
         private T OpenTab<T>(int modelid, out MainForm main, out MotionControllerBase motion) where T : MotionTestTabFormBase
         {
+            // The log window would stay open after the main window (see Close).
+            if (Evmenex.DMCMotion.Core.MotionContext.Config != null)
+                Evmenex.DMCMotion.Core.MotionContext.Config.OutputFormShow = false;
             main = _Main = new MainForm();
             main.Show();
             ListView list = Find<ListView>(main, "listView_dev");
