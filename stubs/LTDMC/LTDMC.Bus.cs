@@ -1064,14 +1064,14 @@ namespace DMC
 
         /// <summary>
         /// The recording as the card hands it over: one line per sample interval (bus cycle, or
-        /// 250 µs without a bus), per channel position then velocity as 4-byte floats; a channel
-        /// with bit 15 set is the encoder of the axis.
+        /// 500 µs without a bus, as the callers read it), per channel position then velocity as
+        /// 4-byte floats; a channel with bit 15 set is the encoder of the axis.
         /// </summary>
         private static byte[] TraceEncode(Card card, List<double[]> trace)
         {
             ushort[] channels = card.Bus.TraceChannels;
             if (trace == null || trace.Count == 0 || channels == null || channels.Length == 0) return new byte[0];
-            double interval = (card.IsBus ? CycleUs(card, 0) : 250) / 1e6;
+            double interval = (card.IsBus ? CycleUs(card, 0) : 500) / 1e6;
             double span = trace[trace.Count - 1][0] - trace[0][0];
             int lines = (int)Math.Min(span / interval + 1, 10485760 / (8 * channels.Length));
             var stream = new MemoryStream();

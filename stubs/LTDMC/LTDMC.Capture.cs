@@ -2,6 +2,8 @@
 // brought up to date it looks at how far every axis moved since the last look:
 //  - the latch inputs are simulated as an index mark every IndexPitch encoder counts; an armed latch
 //    keeps the encoder value of every mark passed (its flag is the count kept);
+//  - the home latch, when armed, keeps the encoder value where the axis passes the origin switch
+//    (position 0) in any move, until its flag is reset;
 //  - compare points (1-D, two-axis, high-speed, 2-D) are passed in order as the axes run over them,
 //    each counted and its output set.
 using System;
@@ -105,6 +107,7 @@ namespace DMC
                 Axis a = card.Axes[i];
                 if (cur[i] == a.Prev) continue;
                 SenseLatches(card, i, a.Prev + a.EncOffset, cur[i] + a.EncOffset);
+                if (Crosses(a.Prev, cur[i], 0, -1)) HomeLatch(card, i, a.EncOffset);
                 SenseCompare(card, i, a.Prev, cur[i], a.EncOffset);
                 card.Triggers.RemoveAll(t =>
                 {
@@ -159,7 +162,7 @@ namespace DMC
 
         private static void HomeLatch(Card card, ushort axis, double encoder)
         {
-            if (Param(card, "dmc_get_homelatch_mode", Key(axis), 0, (ushort)0) != 0)
+            if (Param(card, "dmc_get_homelatch_mode", Key(axis), 0, (ushort)0) != 0 && !card.Cap.HomeLatches.ContainsKey(axis))
             {
                 card.Cap.HomeLatches[axis] = encoder;
             }

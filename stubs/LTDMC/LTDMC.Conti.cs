@@ -244,8 +244,8 @@ namespace DMC
         }
 
         /// <summary>
-        /// Override and speed ratio scale the vector speed of the moves that start after them; the
-        /// callers send a ratio, 1 for full speed.
+        /// Override and speed ratio scale the vector speed of the moves that start after them (the
+        /// speed ratio also the move running now); the callers send a ratio, 1 for full speed.
         /// </summary>
         public static short dmc_conti_set_override(ushort CardNo, ushort Crd, double Percent)
         {
@@ -259,7 +259,23 @@ namespace DMC
 
         public static short dmc_conti_change_speed_ratio(ushort CardNo, ushort Crd, double Percent)
         {
-            return dmc_conti_set_override(CardNo, Crd, Percent);
+            return OnList(CardNo, Crd, false, (card, c) =>
+            {
+                if (Percent <= 0) return ERR;
+                Path old = c.Current;
+                if (old != null && c.State == ListRun && !double.IsInfinity(old.End))
+                {
+                    // The rest of the running move goes on from here at the new speed.
+                    double now = Now, done = old.Distance(now);
+                    Func<double, double[]> shape = old.Shape;
+                    Path path = Plan(old.Axes, d => shape(done + d), old.Length - done, old.Vel * Percent / c.Ratio, old.Tacc, old.Tdec, old.RunMode);
+                    path.OnDone = old.OnDone;
+                    c.Current = path;
+                    Start(card, path);
+                }
+                c.Ratio = Percent;
+                return OK;
+            });
         }
 
         public static short dmc_conti_set_profile_unit(ushort CardNo, ushort Crd, double Min_Vel, double Max_vel, double Tacc, double Tdec, double Stop_Vel)

@@ -901,37 +901,26 @@ namespace DMC
             }
         }
 
+        // The value is the move's new end position: the caller hands the target itself with Posi_mode 0,
+        // so the simulated card keeps Posi_mode only for the call's form.
         public static short dmc_reset_target_position(ushort CardNo, ushort Axis, int Dist, ushort Posi_mode)
         {
-            return NewTarget(CardNo, Axis, Dist, Posi_mode, false);
+            return Redirect(CardNo, Axis, Dist, double.NaN, false);
         }
 
         public static short dmc_update_target_position(ushort CardNo, ushort Axis, int Dist, ushort Posi_mode)
         {
-            return NewTarget(CardNo, Axis, Dist, Posi_mode, false);
+            return Redirect(CardNo, Axis, Dist, double.NaN, false);
         }
 
         public static short dmc_reset_target_position_unit(ushort CardNo, ushort Axis, double New_Pos)
         {
-            return NewTarget(CardNo, Axis, New_Pos, 1, true);
+            return Redirect(CardNo, Axis, New_Pos, double.NaN, true);
         }
 
         public static short dmc_update_target_position_unit(ushort CardNo, ushort Axis, double New_Pos)
         {
-            return NewTarget(CardNo, Axis, New_Pos, 1, true);
-        }
-
-        private static short NewTarget(ushort cardNo, ushort axis, double value, ushort posiMode, bool unit)
-        {
-            lock (Sync)
-            {
-                Card card = Find(cardNo);
-                Axis a = card == null ? null : card.Axis(axis);
-                if (a == null) return ERR;
-                // A relative value counts from where the current move started to head.
-                double target = posiMode == 1 ? value : a.Target / (unit ? Equiv(card, axis) : 1.0) + value;
-                return Redirect(cardNo, axis, target, double.NaN, unit);
-            }
+            return Redirect(CardNo, Axis, New_Pos, double.NaN, true);
         }
 
         public static short dmc_change_speed(ushort CardNo, ushort Axis, double Curr_Vel, double Taccdec)

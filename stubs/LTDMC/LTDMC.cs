@@ -2,8 +2,12 @@
 // It simulates the cards inside this process, so the programs run without the hardware:
 //   LTDMC_SIM_CARDS   card type codes, ids in order, e.g. "0x3800,0x3032,0x23032" (the default)
 //   LTDMC_SIM_SLAVES  bus slaves of each bus card: "drive" or "io:IN/OUT" items, default "drive,drive"
-// All state is process-wide and guarded by one lock. Every call returns 0 on success and 1 for a
-// card that is not present or an argument the simulated card can't take.
+//   LTDMC_SIM_BUS_ERRORS  bus error codes (port 0) set at dmc_board_init: "cardId:code" items, the code
+//                     decimal or 0x-hex, e.g. "1:0x1A,2:16"; nmc_clear_errcode clears them
+// All state is process-wide and guarded by one lock. Like real cards, the cards keep their state
+// while the driver is closed and opened again; they are built anew only when the settings above
+// them changed. Every call returns 0 on success and 1 for a card that is not present or closed, or an
+// argument the simulated card can't take.
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -22,6 +26,8 @@ namespace DMC
         private static readonly object Sync = new object();
         private static readonly Stopwatch Clock = Stopwatch.StartNew();
         private static List<Card> _Cards;
+        private static string _CardsSetting;
+        private static bool _Closed;
         private static ushort _DebugMode;
         private static string _DebugFile = "";
 
@@ -90,9 +96,26 @@ namespace DMC
                 if (_Cards == null)
                 {
                     _Cards = BuildCards();
+                    _CardsSetting = CardsSetting();
                 }
                 return _Cards;
             }
+        }
+
+        private static string CardsSetting()
+        {
+            return Environment.GetEnvironmentVariable("LTDMC_SIM_CARDS") + "|" + Environment.GetEnvironmentVariable("LTDMC_SIM_SLAVES");
+        }
+
+        /// <summary>
+        /// A number written in decimal or with 0x in hex.
+        /// </summary>
+        private static bool Number(string text, out uint value)
+        {
+            text = text.Trim();
+            return text.StartsWith("0x", StringComparison.OrdinalIgnoreCase)
+                ? uint.TryParse(text.Substring(2), NumberStyles.HexNumber, CultureInfo.InvariantCulture, out value)
+                : uint.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out value);
         }
 
         private static List<Card> BuildCards()
@@ -105,12 +128,8 @@ namespace DMC
             }
             foreach (string item in setting.Split(new[] { ',', ';', ' ' }, StringSplitOptions.RemoveEmptyEntries))
             {
-                string text = item.Trim();
                 uint type;
-                bool ok = text.StartsWith("0x", StringComparison.OrdinalIgnoreCase)
-                    ? uint.TryParse(text.Substring(2), NumberStyles.HexNumber, CultureInfo.InvariantCulture, out type)
-                    : uint.TryParse(text, NumberStyles.Integer, CultureInfo.InvariantCulture, out type);
-                if (ok)
+                if (Number(item, out type))
                 {
                     list.Add(NewCard((ushort)list.Count, type));
                 }
@@ -195,6 +214,7 @@ namespace DMC
 
         private static Card Find(ushort cardNo)
         {
+            if (_Closed) return null;
             foreach (Card card in Cards)
             {
                 if (card.Id == cardNo) return card;
@@ -280,10 +300,30 @@ namespace DMC
 
         #region board init / info
 
+        /// <summary>
+        /// Opens the cards: the same cards again after a close, a new set only when the settings
+        /// changed; the simulated bus errors are set on each open.
+        /// </summary>
         public static short dmc_board_init()
         {
             lock (Sync)
             {
+                if (_CardsSetting != CardsSetting())
+                {
+                    _Cards = null;
+                }
+                _Closed = false;
+                string setting = Environment.GetEnvironmentVariable("LTDMC_SIM_BUS_ERRORS") ?? "";
+                foreach (string item in setting.Split(new[] { ',', ';', ' ' }, StringSplitOptions.RemoveEmptyEntries))
+                {
+                    string[] parts = item.Split(':');
+                    uint id, code = 0;
+                    Card card = parts.Length == 2 && Number(parts[0], out id) && Number(parts[1], out code) ? Cards.Find(c => c.Id == id) : null;
+                    if (card != null)
+                    {
+                        card.Bus.ErrCode = (ushort)code;
+                    }
+                }
                 return (short)Cards.Count;
             }
         }
@@ -297,7 +337,7 @@ namespace DMC
         {
             lock (Sync)
             {
-                _Cards = null;
+                _Closed = true;
                 return OK;
             }
         }
