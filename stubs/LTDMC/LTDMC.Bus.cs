@@ -14,6 +14,7 @@ namespace DMC
         private const uint DefaultCycleUs = 1000;
         private const int AxisLogLimit = 100000;
         private const int TraceLimit = 1000000;
+        private const double TraceStep = 0.002;
 
         /// <summary>
         /// What the bus does at run time: enabled drives, error codes, logs, timing since the last clear.
@@ -993,16 +994,36 @@ namespace DMC
         {
             bool axisTrace = TracedAxes(card);
             if (card.Bus.Trace == null && !axisTrace) return;
-            var sample = new double[1 + 2 * card.Axes.Length];
-            sample[0] = now;
-            for (int i = 0; i < card.Axes.Length; i++)
-            {
-                sample[1 + 2 * i] = PosOf(card, i, now);
-                sample[2 + 2 * i] = sample[1 + 2 * i] + card.Axes[i].EncOffset;
-            }
+            double[] sample = Sample(card, now);
             foreach (List<double[]> log in new[] { card.Bus.Trace, axisTrace ? card.Bus.AxisLog : null })
             {
                 if (log != null && log.Count < TraceLimit && (log.Count == 0 || log[log.Count - 1][0] < now)) log.Add(sample);
+            }
+        }
+
+        private static double[] Sample(Card card, double t)
+        {
+            var sample = new double[1 + 2 * card.Axes.Length];
+            sample[0] = t;
+            for (int i = 0; i < card.Axes.Length; i++)
+            {
+                sample[1 + 2 * i] = PosOf(card, i, t);
+                sample[2 + 2 * i] = sample[1 + 2 * i] + card.Axes[i].EncOffset;
+            }
+            return sample;
+        }
+
+        /// <summary>
+        /// Fills the trace file's record from its last sample up to now out of the moves still
+        /// held (before they are finished), so it follows them while nothing looks at the card.
+        /// </summary>
+        private static void TraceFill(Card card, double now)
+        {
+            List<double[]> trace = card.Bus.Trace;
+            if (trace == null || trace.Count == 0) return;
+            for (double t = trace[trace.Count - 1][0] + TraceStep; t < now && trace.Count < TraceLimit; t += TraceStep)
+            {
+                trace.Add(Sample(card, t));
             }
         }
 

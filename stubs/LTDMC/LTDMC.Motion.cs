@@ -157,6 +157,7 @@ namespace DMC
         private static void Update(Card card)
         {
             double now = Now;
+            TraceFill(card, now);
             foreach (Crd crd in card.Crds.Values)
             {
                 AdvanceList(card, crd, now);

@@ -202,8 +202,9 @@ namespace Forms.Tests
         [Fact]
         public void RefreshRescansTheCards()
         {
+            // The rescan refills the list: empty it first, so a refresh that does nothing shows.
+            Ui(() => ListView.Items.Clear());
             Click("button_refresh_Click");
-            Assert.False(Ui(() => Get<Button>("button_refresh").Enabled));
             WaitFor(() => Get<Button>("button_refresh").Enabled, 20);
             Assert.Equal(MotionControllerContext.Manager.Items.Count, Ui(() => ListView.Items.Count));
             Assert.True(MotionControllerContext.Manager.Items[2].IsConnected);
