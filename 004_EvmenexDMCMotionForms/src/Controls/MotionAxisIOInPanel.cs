@@ -11,15 +11,9 @@ namespace Evmenex.DMCMotion.Forms.Controls
     /// <summary>
     /// 轴输入信号表：每轴一行，StatusTypes中的每个信号一列，有效时单元格为绿色，Start后定时刷新。
     /// </summary>
-    public class MotionAxisIOInPanel : UserControl
+    public class MotionAxisIOInPanel : MotionAxisGridPanel
     {
-        private DataGridView dataGridView1;
-        private Timer timer1;
-        private IContainer components = null;
-
-        private MotionControllerBase _Motion = null;
         private MotionControllerAxisIOInStatusTypes _StatusTypes = MotionControllerAxisIOInStatusTypes.None;
-        private bool _IsPaused = false;
         private List<MotionControllerAxisIOInStatusTypes> _Columns = new List<MotionControllerAxisIOInStatusTypes>();
 
         /// <summary>
@@ -40,39 +34,8 @@ namespace Evmenex.DMCMotion.Forms.Controls
         };
 
         public MotionAxisIOInPanel()
+            : base(200)
         {
-            this.components = new Container();
-            this.dataGridView1 = new DataGridView();
-            this.timer1 = new Timer(this.components);
-            ((ISupportInitialize)(this.dataGridView1)).BeginInit();
-            this.SuspendLayout();
-            this.dataGridView1.AllowUserToAddRows = false;
-            this.dataGridView1.AllowUserToDeleteRows = false;
-            this.dataGridView1.AllowUserToResizeRows = false;
-            this.dataGridView1.BackgroundColor = SystemColors.Window;
-            this.dataGridView1.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize;
-            this.dataGridView1.Dock = DockStyle.Fill;
-            this.dataGridView1.Name = "dataGridView1";
-            this.dataGridView1.ReadOnly = true;
-            this.dataGridView1.RowHeadersVisible = false;
-            this.timer1.Interval = 200;
-            this.timer1.Tick += new EventHandler(this.timer1_Tick);
-            this.Controls.Add(this.dataGridView1);
-            this.Name = "MotionAxisIOInPanel";
-            this.Size = new Size(400, 150);
-            ((ISupportInitialize)(this.dataGridView1)).EndInit();
-            this.ResumeLayout(false);
-        }
-
-        protected override void Dispose(bool disposing)
-        {
-            if (disposing)
-            {
-                timer1.Stop();
-                if (components != null)
-                    components.Dispose();
-            }
-            base.Dispose(disposing);
         }
 
         /// <summary>
@@ -89,76 +52,18 @@ namespace Evmenex.DMCMotion.Forms.Controls
             }
         }
 
-        /// <summary>
-        /// 按卡的轴数建表并开始刷新
-        /// </summary>
-        public void Start(MotionControllerBase motion)
-        {
-            _Motion = motion;
-            if (_Motion == null)
-                return;
-
-            LayoutUI();
-            _IsPaused = false;
-            RefreshState();
-            timer1.Start();
-        }
-
-        /// <summary>
-        /// 停止刷新
-        /// </summary>
-        public void Stop()
-        {
-            timer1.Stop();
-        }
-
-        /// <summary>
-        /// 暂停刷新
-        /// </summary>
-        public void Pause()
-        {
-            _IsPaused = true;
-        }
-
-        /// <summary>
-        /// 恢复刷新
-        /// </summary>
-        public void Resume()
-        {
-            _IsPaused = false;
-        }
-
-        private void LayoutUI()
+        protected override void LayoutUI()
         {
             _Columns.Clear();
-            dataGridView1.Rows.Clear();
-            dataGridView1.Columns.Clear();
-
-            DataGridViewTextBoxColumn axiscol = new DataGridViewTextBoxColumn();
-            axiscol.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.Controls.MotionAxisIOInPanel_1", "轴");
-            axiscol.SortMode = DataGridViewColumnSortMode.NotSortable;
-            axiscol.Width = 50;
-            dataGridView1.Columns.Add(axiscol);
-
+            List<string> headers = new List<string>();
             foreach (MotionControllerAxisIOInStatusTypes type in kTypes)
             {
                 if ((_StatusTypes & type) != type)
                     continue;
                 _Columns.Add(type);
-
-                DataGridViewTextBoxColumn col = new DataGridViewTextBoxColumn();
-                col.HeaderText = TypeToString(type);
-                col.SortMode = DataGridViewColumnSortMode.NotSortable;
-                col.Width = 50;
-                dataGridView1.Columns.Add(col);
+                headers.Add(TypeToString(type));
             }
-
-            int axisnum = _Motion.AxisFeature.AxisNum;
-            for (int axis = 0; axis < axisnum; axis++)
-            {
-                dataGridView1.Rows.Add();
-                dataGridView1.Rows[axis].Cells[0].Value = MotionContext.GetAxisName(axis);
-            }
+            LayoutGrid(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.Controls.MotionAxisIOInPanel_1", "轴"), 50, headers, 50);
         }
 
         private static string TypeToString(MotionControllerAxisIOInStatusTypes type)
@@ -217,17 +122,10 @@ namespace Evmenex.DMCMotion.Forms.Controls
             return false;
         }
 
-        private void timer1_Tick(object sender, EventArgs e)
-        {
-            if (_IsPaused || MotionControllerContext.Manager.IsFreeze)
-                return;
-            RefreshState();
-        }
-
         /// <summary>
         /// 读一次所有轴的输入信号并显示
         /// </summary>
-        private void RefreshState()
+        protected override void RefreshState()
         {
             if (_Motion == null || !_Motion.IsConnected)
                 return;
