@@ -347,7 +347,7 @@ namespace Forms.Tests
             Row(tab, "_AxisProfiles", "StartVel").SetValue(4, 500d);
             Row(tab, "_AxisProfiles", "TargetVel").SetValue(4, 5000d);
             Call(tab, "button_Run_Click");
-            WaitFor(() => Moving(motion, 4), 5);
+            WaitFor(() => Math.Abs(Pos(motion, 4)) < 0.001, 5);
             WaitStopped(motion, 4);
             Assert.Equal(0, Pos(motion, 4), 3);
             Close(main);
@@ -491,7 +491,7 @@ namespace Forms.Tests
             Row(tab, "_Data", "MidPos").SetValue(0, 50d);
             Row(tab, "_Data", "MidPos").SetValue(1, 200d);
             Call(tab, "button_run_Click");
-            WaitFor(() => Moving(motion, 0), 5);
+            WaitFor(() => Math.Abs(Pos(motion, 0)) < 0.001, 5);
             WaitStopped(motion, 0, 1);
             Assert.Equal(0, Pos(motion, 0), 3);
             Assert.Equal(200, Pos(motion, 1), 3);
@@ -624,7 +624,7 @@ namespace Forms.Tests
             Assert.Equal(0.3, preview.GetData(0)[preview.GetData(0).Count - 1].X, 3);
 
             Call(tab, "button_run_Click");
-            WaitFor(() => Moving(motion, 0), 5);
+            WaitFor(() => Pos(motion, 0) > 99.999, 5);
             WaitStopped(motion, 0);
             Assert.Equal(100, Pos(motion, 0), 3);
             Close(main);
@@ -765,11 +765,11 @@ namespace Forms.Tests
             Assert.Equal(MotionControllerResult.Success, motion.HomeLatchGetFlag(2, ref latched));
             Assert.True(latched);
 
-            Call(tab, "button_LocateOrigin_Click");
-            WaitFor(() => Moving(motion, 2), 5);
-            WaitStopped(motion, 2);
             double value = double.NaN;
             motion.HomeLatchGetValue(2, ref value);
+            Call(tab, "button_LocateOrigin_Click");
+            WaitFor(() => Math.Abs(Pos(motion, 2) - value) < 0.001, 5);
+            WaitStopped(motion, 2);
             Assert.Equal(value, Pos(motion, 2), 3);
             Close(main);
         }
