@@ -63,44 +63,22 @@ namespace Evmenex.DMCMotion.Forms
             return AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionControllerAddCmpPointForm_" + n, text);
         }
 
-        private NumericUpDown NewNumeric(int decimals, decimal min)
-        {
-            NumericUpDown n = new NumericUpDown();
-            n.DecimalPlaces = decimals;
-            n.Minimum = min;
-            n.Maximum = 100000000;
-            n.Width = 150;
-            return n;
-        }
-
-        private void AddRow(string text, Control control, bool visible)
-        {
-            Label label = new Label();
-            label.Text = text;
-            label.AutoSize = true;
-            label.Anchor = AnchorStyles.Left;
-            label.Visible = visible;
-            control.Visible = visible;
-            table.Controls.Add(label);
-            table.Controls.Add(control);
-        }
-
         private void InitializeComponent()
         {
             this.table = new TableLayoutPanel();
             this.comboBox_mode = new ComboBox();
             this.comboBox_mode.Name = "comboBox_mode";
-            this.numericUpDown_pos = NewNumeric(3, -100000000);
+            this.numericUpDown_pos = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_pos.Name = "numericUpDown_pos";
             this.comboBox_action = new ComboBox();
             this.comboBox_action.Name = "comboBox_action";
-            this.numericUpDown_param = NewNumeric(0, 0);
+            this.numericUpDown_param = MotionFormUtil.NewNumeric(0, 0);
             this.numericUpDown_param.Name = "numericUpDown_param";
-            this.numericUpDown_io = NewNumeric(0, 0);
+            this.numericUpDown_io = MotionFormUtil.NewNumeric(0, 0);
             this.numericUpDown_io.Name = "numericUpDown_io";
             this.comboBox_state = new ComboBox();
             this.comboBox_state.Name = "comboBox_state";
-            this.numericUpDown_cycle = NewNumeric(0, 0);
+            this.numericUpDown_cycle = MotionFormUtil.NewNumeric(0, 0);
             this.numericUpDown_cycle.Name = "numericUpDown_cycle";
             this.button_ok = new Button();
             this.button_ok.Name = "button_ok";
@@ -143,13 +121,13 @@ namespace Evmenex.DMCMotion.Forms
                 }
             }
 
-            AddRow(S(6, "比较方向"), comboBox_mode, true);
-            AddRow(S(7, "比较位置(unit)"), numericUpDown_pos, true);
-            AddRow(S(8, "比较动作"), comboBox_action, !_IsBus);
-            AddRow(S(9, "动作参数(轴号/输出口号)"), numericUpDown_param, !_IsBus);
-            AddRow(S(10, "输出口(DO)"), numericUpDown_io, _IsBus);
-            AddRow(S(11, "输出状态"), comboBox_state, _IsBus);
-            AddRow(S(12, "翻转周期数(0为不翻转)"), numericUpDown_cycle, _IsBus);
+            MotionFormUtil.AddRow(table, S(6, "比较方向"), comboBox_mode, true);
+            MotionFormUtil.AddRow(table, S(7, "比较位置(unit)"), numericUpDown_pos, true);
+            MotionFormUtil.AddRow(table, S(8, "比较动作"), comboBox_action, !_IsBus);
+            MotionFormUtil.AddRow(table, S(9, "动作参数(轴号/输出口号)"), numericUpDown_param, !_IsBus);
+            MotionFormUtil.AddRow(table, S(10, "输出口(DO)"), numericUpDown_io, _IsBus);
+            MotionFormUtil.AddRow(table, S(11, "输出状态"), comboBox_state, _IsBus);
+            MotionFormUtil.AddRow(table, S(12, "翻转周期数(0为不翻转)"), numericUpDown_cycle, _IsBus);
 
             this.button_ok.Text = S(13, "确定");
             this.button_ok.Click += new EventHandler(this.button_ok_Click);

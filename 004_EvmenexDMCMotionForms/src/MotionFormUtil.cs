@@ -133,5 +133,33 @@ namespace Evmenex.DMCMotion.Forms
 
             return ((double)num / 1000).ToString("0.###");
         }
+
+        /// <summary>
+        /// 对话框用的数值框：给定小数位和下限，上限100000000
+        /// </summary>
+        public static NumericUpDown NewNumeric(int decimals, decimal min)
+        {
+            NumericUpDown n = new NumericUpDown();
+            n.DecimalPlaces = decimals;
+            n.Minimum = min;
+            n.Maximum = 100000000;
+            n.Width = 150;
+            return n;
+        }
+
+        /// <summary>
+        /// 在两列的表格中加一行(标签、控件)，两者一同显示或隐藏
+        /// </summary>
+        public static void AddRow(TableLayoutPanel table, string text, Control control, bool visible)
+        {
+            Label label = new Label();
+            label.Text = text;
+            label.AutoSize = true;
+            label.Anchor = AnchorStyles.Left;
+            label.Visible = visible;
+            control.Visible = visible;
+            table.Controls.Add(label);
+            table.Controls.Add(control);
+        }
     }
 }

@@ -77,12 +77,7 @@ namespace Evmenex.DMCMotion.Forms
 
         private NumericUpDown NewNumeric(int decimals)
         {
-            NumericUpDown n = new NumericUpDown();
-            n.DecimalPlaces = decimals;
-            n.Minimum = decimals == 0 ? 0 : -100000000;
-            n.Maximum = 100000000;
-            n.Width = 150;
-            return n;
+            return MotionFormUtil.NewNumeric(decimals, decimals == 0 ? 0 : -100000000);
         }
 
         private ComboBox NewCombo()
@@ -95,12 +90,7 @@ namespace Evmenex.DMCMotion.Forms
 
         private void AddRow(string text, Control control, List<Control> group)
         {
-            Label label = new Label();
-            label.Text = text;
-            label.AutoSize = true;
-            label.Anchor = AnchorStyles.Left;
-            table.Controls.Add(label);
-            table.Controls.Add(control);
+            MotionFormUtil.AddRow(table, text, control, true);
             if (group != null) group.Add(control);
         }
 

@@ -57,46 +57,24 @@ namespace Evmenex.DMCMotion.Forms
             InitializeComponent();
         }
 
-        private NumericUpDown NewNumeric(int decimals)
-        {
-            NumericUpDown n = new NumericUpDown();
-            n.DecimalPlaces = decimals;
-            n.Minimum = -100000000;
-            n.Maximum = 100000000;
-            n.Width = 150;
-            return n;
-        }
-
-        private void AddRow(string text, Control control, bool visible)
-        {
-            Label label = new Label();
-            label.Text = text;
-            label.AutoSize = true;
-            label.Anchor = AnchorStyles.Left;
-            label.Visible = visible;
-            control.Visible = visible;
-            table.Controls.Add(label);
-            table.Controls.Add(control);
-        }
-
         private void InitializeComponent()
         {
             this.table = new TableLayoutPanel();
             this.checkedListBox_axis = new CheckedListBox();
             this.checkedListBox_axis.Name = "checkedListBox_axis";
-            this.numericUpDown_startspeed = NewNumeric(3);
+            this.numericUpDown_startspeed = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_startspeed.Name = "numericUpDown_startspeed";
-            this.numericUpDown_speed = NewNumeric(3);
+            this.numericUpDown_speed = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_speed.Name = "numericUpDown_speed";
-            this.numericUpDown_endspeed = NewNumeric(3);
+            this.numericUpDown_endspeed = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_endspeed.Name = "numericUpDown_endspeed";
-            this.numericUpDown_acc = NewNumeric(3);
+            this.numericUpDown_acc = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_acc.Name = "numericUpDown_acc";
-            this.numericUpDown_dec = NewNumeric(3);
+            this.numericUpDown_dec = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_dec.Name = "numericUpDown_dec";
-            this.numericUpDown_scurve = NewNumeric(3);
+            this.numericUpDown_scurve = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_scurve.Name = "numericUpDown_scurve";
-            this.numericUpDown_pos = NewNumeric(3);
+            this.numericUpDown_pos = MotionFormUtil.NewNumeric(3, -100000000);
             this.numericUpDown_pos.Name = "numericUpDown_pos";
             this.checkBox_repeat = new CheckBox();
             this.checkBox_repeat.Name = "checkBox_repeat";
@@ -106,7 +84,7 @@ namespace Evmenex.DMCMotion.Forms
             this.comboBox_homemode.Name = "comboBox_homemode";
             this.comboBox_homespeedmode = new ComboBox();
             this.comboBox_homespeedmode.Name = "comboBox_homespeedmode";
-            this.numericUpDown_homemodeinput = NewNumeric(0);
+            this.numericUpDown_homemodeinput = MotionFormUtil.NewNumeric(0, -100000000);
             this.numericUpDown_homemodeinput.Name = "numericUpDown_homemodeinput";
             this.button_ok = new Button();
             this.button_ok.Name = "button_ok";
@@ -150,19 +128,19 @@ namespace Evmenex.DMCMotion.Forms
             }
 
             bool home = _Mode == 2;
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_4", "运动轴"), checkedListBox_axis, true);
-            AddRow(home ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_5", "回零低速(unit/s)") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_6", "起始速度(unit/s)"), numericUpDown_startspeed, true);
-            AddRow(home ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_7", "回零高速(unit/s)") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_8", "最大速度(unit/s)"), numericUpDown_speed, true);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_9", "终止速度(unit/s)"), numericUpDown_endspeed, !home);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_10", "加速时间 (s)"), numericUpDown_acc, true);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_11", "减速时间 (s)"), numericUpDown_dec, true);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_12", "S 段时间 (s)"), numericUpDown_scurve, true);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_13", "目标位置(unit)"), numericUpDown_pos, _Mode == 0);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_14", "往返运动"), checkBox_repeat, _Mode == 0);
-            AddRow(home ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_15", "回零方向") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_16", "运动方向"), comboBox_dir, _Mode == 1 || home);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_17", "回零模式"), comboBox_homemode, home);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_18", "回零速度模式"), comboBox_homespeedmode, home);
-            AddRow(AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_19", "回零模式号"), numericUpDown_homemodeinput, home && _Motion != null && _Motion.HomeFeature.HomeModeInput);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_4", "运动轴"), checkedListBox_axis, true);
+            MotionFormUtil.AddRow(table, home ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_5", "回零低速(unit/s)") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_6", "起始速度(unit/s)"), numericUpDown_startspeed, true);
+            MotionFormUtil.AddRow(table, home ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_7", "回零高速(unit/s)") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_8", "最大速度(unit/s)"), numericUpDown_speed, true);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_9", "终止速度(unit/s)"), numericUpDown_endspeed, !home);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_10", "加速时间 (s)"), numericUpDown_acc, true);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_11", "减速时间 (s)"), numericUpDown_dec, true);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_12", "S 段时间 (s)"), numericUpDown_scurve, true);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_13", "目标位置(unit)"), numericUpDown_pos, _Mode == 0);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_14", "往返运动"), checkBox_repeat, _Mode == 0);
+            MotionFormUtil.AddRow(table, home ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_15", "回零方向") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_16", "运动方向"), comboBox_dir, _Mode == 1 || home);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_17", "回零模式"), comboBox_homemode, home);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_18", "回零速度模式"), comboBox_homespeedmode, home);
+            MotionFormUtil.AddRow(table, AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_19", "回零模式号"), numericUpDown_homemodeinput, home && _Motion != null && _Motion.HomeFeature.HomeModeInput);
 
             this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisMutiSetForm_20", "确定");
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
