@@ -89,6 +89,8 @@ namespace Evmenex.DMCMotion.Forms
                 return;
 
             ClearCurves();
+            // The first sample is taken here, so the curves start where the card is when started.
+            Sample(motion, 0);
             _IsRunning = true;
             _Thread = new Thread(() => RunSample(motion));
             _Thread.IsBackground = true;
@@ -145,6 +147,7 @@ namespace Evmenex.DMCMotion.Forms
         {
             Stopwatch sw = Stopwatch.StartNew();
             long lastDraw = 0;
+            Thread.Sleep(SampleIntervalMs);
             while (_IsRunning && !this.IsDisposed)
             {
                 // The manager is frozen while the cards are reset.
