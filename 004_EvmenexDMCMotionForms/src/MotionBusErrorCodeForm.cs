@@ -33,6 +33,9 @@ namespace Evmenex.DMCMotion.Forms
         public MotionBusErrorCodeForm()
         {
             InitializeComponent();
+            this.button_clear.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionBusErrorCodeForm_2", "清除错误");
+            this.button_close.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionBusErrorCodeForm_3", "关闭");
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionBusErrorCodeForm_4", "总线错误");
         }
 
         private void MotionBusErrorCodeForm_Load(object sender, EventArgs e)

@@ -14,6 +14,12 @@ namespace Evmenex.DMCMotion.Forms
         public MotionErrorCodeFindForm(MotionControllerBase motion)
         {
             InitializeComponent();
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionErrorCodeFindForm_3", "错误码:");
+            this.radioButton_card.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionErrorCodeFindForm_4", "控制卡");
+            this.radioButton_bus.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionErrorCodeFindForm_5", "总线");
+            this.button_find.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionErrorCodeFindForm_6", "查询");
+            this.button_close.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionErrorCodeFindForm_7", "关闭");
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionErrorCodeFindForm_8", "错误码查询");
             _Motion = motion;
         }
 

@@ -21,6 +21,11 @@ namespace Evmenex.DMCMotion.Forms
         public MotionFirmwareUpdateForm(MotionControllerBase motion)
         {
             InitializeComponent();
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionFirmwareUpdateForm_7", "固件文件:");
+            this.button_browse.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionFirmwareUpdateForm_8", "浏览...");
+            this.button_update.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionFirmwareUpdateForm_9", "升级");
+            this.button_close.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionFirmwareUpdateForm_10", "关闭");
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionFirmwareUpdateForm_11", "固件升级");
             _Motion = motion;
         }
 

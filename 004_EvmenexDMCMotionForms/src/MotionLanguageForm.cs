@@ -12,6 +12,11 @@ namespace Evmenex.DMCMotion.Forms
         public MotionLanguageForm()
         {
             InitializeComponent();
+            this.groupBox1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionLanguageForm_1", "语言");
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionLanguageForm_2", "重启软件后生效.");
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionLanguageForm_3", "确定");
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionLanguageForm_4", "取消");
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionLanguageForm_5", "语言设置");
         }
 
         private void MotionLanguageForm_Load(object sender, EventArgs e)

@@ -23,6 +23,22 @@ namespace Evmenex.DMCMotion.Forms
         public SetForm()
         {
             InitializeComponent();
+            this.tabPage_color.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_11", "曲线颜色");
+            this.Column_item.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_12", "项目");
+            this.Column_color.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_13", "颜色(双击修改)");
+            this.tabPage_other.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_14", "轨迹/输出");
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_15", "轨迹X轴:");
+            this.label2.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_16", "轨迹Y轴:");
+            this.label3.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_17", "轨迹Z轴:");
+            this.label4.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_18", "消息输出大小(K):");
+            this.tabPage_name.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_19", "名称");
+            this.Column_index.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_20", "序号");
+            this.Column_axis.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_21", "轴名称");
+            this.Column_in.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_22", "输入IO名称");
+            this.Column_out.HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_23", "输出IO名称");
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_24", "确定");
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_25", "取消");
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.SetForm_26", "系统设置");
         }
 
         private void SetForm_Load(object sender, EventArgs e)
