@@ -1,11 +1,10 @@
 // Stand-in for the DY.Core library's localisation base: the chosen UI culture and the language strings.
-// Strings come from "lang/<base>.<culture>.resources" files beside the program; with none there a lookup
+// Strings come from "lang/<base>.<culture>.resources" files beside the program (its assemblies' folder); with none there a lookup
 // finds nothing and callers use their default text.
 using System.Globalization;
 using System.IO;
 using System.Resources;
 using System.Threading;
-using System.Windows.Forms;
 
 namespace DY.Core.Localization
 {
@@ -21,7 +20,7 @@ namespace DY.Core.Localization
             {
                 if (_Resources == null)
                 {
-                    _Resources = ResourceManager.CreateFileBasedResourceManager(GetType().Namespace, Path.Combine(Application.StartupPath, "lang"), null);
+                    _Resources = ResourceManager.CreateFileBasedResourceManager(GetType().Namespace, Path.Combine(Path.GetDirectoryName(GetType().Assembly.Location), "lang"), null);
                 }
                 return _Resources;
             }
