@@ -339,28 +339,28 @@ namespace Evmenex.DMCMotion.EtherCAT
             // 
             this.menuStrip1.Items.AddRange(new ToolStripItem[] { this.toolStripMenuItem_project, this.toolStripMenuItem_tools, this.toolStripMenuItem_card });
             this.menuStrip1.Name = "menuStrip1";
-            this.toolStripMenuItem_project.Text = "工程";
+            this.toolStripMenuItem_project.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_9", "工程");
             this.toolStripMenuItem_project.DropDownItems.AddRange(new ToolStripItem[] { this.toolStripMenuItem_project_open, this.toolStripMenuItem_project_save, this.toolStripMenuItem_project_saveas, this.toolStripMenuItem_project_close });
-            this.toolStripMenuItem_project_open.Text = "打开工程...";
+            this.toolStripMenuItem_project_open.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_10", "打开工程...");
             this.toolStripMenuItem_project_open.Image = Properties.Resources.open;
             this.toolStripMenuItem_project_open.Click += new EventHandler(this.toolStripMenuItem_project_open_Click);
-            this.toolStripMenuItem_project_save.Text = "保存工程";
+            this.toolStripMenuItem_project_save.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_11", "保存工程");
             this.toolStripMenuItem_project_save.Click += new EventHandler(this.toolStripMenuItem_project_save_Click);
-            this.toolStripMenuItem_project_saveas.Text = "工程另存为...";
+            this.toolStripMenuItem_project_saveas.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_12", "工程另存为...");
             this.toolStripMenuItem_project_saveas.Click += new EventHandler(this.toolStripMenuItem_project_saveas_Click);
-            this.toolStripMenuItem_project_close.Text = "关闭工程";
+            this.toolStripMenuItem_project_close.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_13", "关闭工程");
             this.toolStripMenuItem_project_close.Click += new EventHandler(this.toolStripMenuItem_project_close_Click);
-            this.toolStripMenuItem_tools.Text = "工具";
+            this.toolStripMenuItem_tools.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_14", "工具");
             this.toolStripMenuItem_tools.DropDownItems.AddRange(new ToolStripItem[] { this.toolStripMenuItem_esi });
-            this.toolStripMenuItem_esi.Text = "ESI管理器...";
+            this.toolStripMenuItem_esi.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_15", "ESI管理器...");
             this.toolStripMenuItem_esi.Click += new EventHandler(this.toolStripMenuItem_esi_Click);
-            this.toolStripMenuItem_card.Text = "控制卡";
+            this.toolStripMenuItem_card.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_16", "控制卡");
             this.toolStripMenuItem_card.DropDownItems.AddRange(new ToolStripItem[] { this.toolStripMenuItem_download, this.toolStripMenuItem_upload, this.toolStripMenuItem_originalreset });
-            this.toolStripMenuItem_download.Text = "下载配置";
+            this.toolStripMenuItem_download.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_17", "下载配置");
             this.toolStripMenuItem_download.Click += new EventHandler(this.toolStripMenuItem_download_Click);
-            this.toolStripMenuItem_upload.Text = "上传配置";
+            this.toolStripMenuItem_upload.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_18", "上传配置");
             this.toolStripMenuItem_upload.Click += new EventHandler(this.toolStripMenuItem_upload_Click);
-            this.toolStripMenuItem_originalreset.Text = "原始复位";
+            this.toolStripMenuItem_originalreset.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_19", "原始复位");
             this.toolStripMenuItem_originalreset.Click += new EventHandler(this.toolStripMenuItem_originalreset_Click);
             // 
             // splitContainer1
@@ -402,7 +402,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.MainMenuStrip = this.menuStrip1;
             this.Name = "EtherCATConfigForm";
             this.StartPosition = FormStartPosition.CenterScreen;
-            this.Text = "EtherCAT总线配置";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EtherCATConfigForm_20", "EtherCAT总线配置");
             this.menuStrip1.ResumeLayout(false);
             this.menuStrip1.PerformLayout();
             this.splitContainer1.Panel1.ResumeLayout(false);

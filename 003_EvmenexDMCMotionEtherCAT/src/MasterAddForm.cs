@@ -79,7 +79,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.SuspendLayout();
             this.label1.Location = new Point(12, 15);
             this.label1.Size = new Size(70, 20);
-            this.label1.Text = "主站类型:";
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.MasterAddForm_2", "主站类型:");
             this.comboBox_emi.DropDownStyle = ComboBoxStyle.DropDownList;
             this.comboBox_emi.Location = new Point(88, 12);
             this.comboBox_emi.Size = new Size(220, 21);
@@ -87,18 +87,18 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.comboBox_emi.SelectedIndexChanged += new EventHandler(this.comboBox_emi_SelectedIndexChanged);
             this.label2.Location = new Point(12, 45);
             this.label2.Size = new Size(70, 20);
-            this.label2.Text = "名称:";
+            this.label2.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.MasterAddForm_3", "名称:");
             this.textBox_name.Location = new Point(88, 42);
             this.textBox_name.Size = new Size(220, 21);
             this.textBox_name.Name = "textBox_name";
             this.button_ok.Location = new Point(152, 80);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.MasterAddForm_4", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(233, 80);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.MasterAddForm_5", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.ClientSize = new Size(324, 117);
@@ -107,7 +107,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "添加主站";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.MasterAddForm_6", "添加主站");
             this.ResumeLayout(false);
             this.PerformLayout();
         }

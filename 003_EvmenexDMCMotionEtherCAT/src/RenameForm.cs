@@ -53,18 +53,18 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.SuspendLayout();
             this.label1.Location = new Point(12, 15);
             this.label1.Size = new Size(50, 20);
-            this.label1.Text = "名称:";
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.RenameForm_2", "名称:");
             this.textBox_name.Location = new Point(68, 12);
             this.textBox_name.Size = new Size(240, 21);
             this.textBox_name.Name = "textBox_name";
             this.button_ok.Location = new Point(152, 48);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.RenameForm_3", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(233, 48);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.RenameForm_4", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.AcceptButton = this.button_ok;
@@ -74,7 +74,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "重命名";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.RenameForm_5", "重命名");
             this.ResumeLayout(false);
             this.PerformLayout();
         }

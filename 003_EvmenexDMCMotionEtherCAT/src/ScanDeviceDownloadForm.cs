@@ -38,15 +38,15 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.SuspendLayout();
             this.label1.Location = new Point(12, 15);
             this.label1.Size = new Size(300, 40);
-            this.label1.Text = "扫描完成,是否立即下载配置到控制卡?";
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceDownloadForm_1", "扫描完成,是否立即下载配置到控制卡?");
             this.button_ok.Location = new Point(156, 62);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "下载";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceDownloadForm_2", "下载");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(237, 62);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceDownloadForm_3", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.ClientSize = new Size(324, 99);
@@ -55,7 +55,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "下载配置";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceDownloadForm_4", "下载配置");
             this.ResumeLayout(false);
         }
     }

@@ -108,11 +108,11 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.SuspendLayout();
             this.label_state.Location = new Point(12, 15);
             this.label_state.Size = new Size(300, 40);
-            this.label_state.Text = "正在扫描总线,请等待...";
+            this.label_state.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceForm_6", "正在扫描总线,请等待...");
             this.label_state.Name = "label_state";
             this.button_close.Location = new Point(237, 62);
             this.button_close.Size = new Size(75, 25);
-            this.button_close.Text = "关闭";
+            this.button_close.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceForm_7", "关闭");
             this.button_close.Name = "button_close";
             this.button_close.Enabled = false;
             this.button_close.Click += new EventHandler(this.button_close_Click);
@@ -122,7 +122,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "扫描设备";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.ScanDeviceForm_8", "扫描设备");
             this.ResumeLayout(false);
         }
     }

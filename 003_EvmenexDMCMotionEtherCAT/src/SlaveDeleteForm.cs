@@ -72,12 +72,12 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.listBox_slaves.Name = "listBox_slaves";
             this.button_ok.Location = new Point(156, 202);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.SlaveDeleteForm_3", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(237, 202);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.SlaveDeleteForm_4", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.ClientSize = new Size(324, 239);
@@ -86,7 +86,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "删除从站";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.SlaveDeleteForm_5", "删除从站");
             this.ResumeLayout(false);
         }
     }

@@ -78,12 +78,12 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             this.listBox_slaves.Name = "listBox_slaves";
             this.button_ok.Location = new Point(156, 222);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.DeviceMapSelectSlaveForm_1", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(237, 222);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.DeviceMapSelectSlaveForm_2", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.ClientSize = new Size(324, 259);
@@ -92,7 +92,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "选择从站";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.DeviceMapSelectSlaveForm_3", "选择从站");
             this.ResumeLayout(false);
         }
     }

@@ -21,11 +21,11 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
         {
             base.SetDevice(dev);
             DataTable table = new DataTable();
-            table.Columns.Add("从站");
-            table.Columns.Add("变量");
-            table.Columns.Add("方向");
-            table.Columns.Add("偏移(bit)", typeof(uint));
-            table.Columns.Add("大小(bit)", typeof(uint));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_1", "从站"));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_2", "变量"));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_3", "方向"));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_4", "偏移(bit)"), typeof(uint));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_5", "大小(bit)"), typeof(uint));
             if (dev != null)
             {
                 foreach (EcSlave slave in dev.Slaves)
@@ -33,7 +33,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
                     foreach (EcSlaveCfgVariables.Variable var in slave.VariablesData.Variables)
                     {
                         if (var.IsAlignmentEntry) continue;
-                        table.Rows.Add(string.Format("[{0}] {1}", slave.Address, slave.DisplayName), var.Name, var.IsOutput ? "输出" : "输入", var.Offset, var.Size);
+                        table.Rows.Add(string.Format("[{0}] {1}", slave.Address, slave.DisplayName), var.Name, var.IsOutput ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_6", "输出") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterProcessDataImageTabControl_7", "输入"), var.Offset, var.Size);
                     }
                 }
             }

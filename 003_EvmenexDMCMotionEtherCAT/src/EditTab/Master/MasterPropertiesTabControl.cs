@@ -26,10 +26,10 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
                 return;
             }
 
-            listView1.Items.Add(new ListViewItem(new string[] { "名称", dev.Name ?? "" }));
-            listView1.Items.Add(new ListViewItem(new string[] { "主站描述", dev.Emi.Description }));
-            listView1.Items.Add(new ListViewItem(new string[] { "从站数量", dev.Slaves.Count.ToString() }));
-            listView1.Items.Add(new ListViewItem(new string[] { "周期时间(us)", dev.SettingsData.Settings.CycleTimeUs.ToString() }));
+            listView1.Items.Add(new ListViewItem(new string[] { AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterPropertiesTabControl_1", "名称"), dev.Name ?? "" }));
+            listView1.Items.Add(new ListViewItem(new string[] { AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterPropertiesTabControl_2", "主站描述"), dev.Emi.Description }));
+            listView1.Items.Add(new ListViewItem(new string[] { AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterPropertiesTabControl_3", "从站数量"), dev.Slaves.Count.ToString() }));
+            listView1.Items.Add(new ListViewItem(new string[] { AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterPropertiesTabControl_4", "周期时间(us)"), dev.SettingsData.Settings.CycleTimeUs.ToString() }));
             foreach (KeyValuePair<string, EcEmiProperty> pair in dev.Emi.MasterGrp.Properties)
             {
                 listView1.Items.Add(new ListViewItem(new string[] { pair.Value.Description, pair.Value.Value }));
@@ -43,8 +43,8 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             this.listView1.Dock = DockStyle.Fill;
             this.listView1.View = View.Details;
             this.listView1.FullRowSelect = true;
-            this.listView1.Columns.Add("属性", 200);
-            this.listView1.Columns.Add("值", 300);
+            this.listView1.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterPropertiesTabControl_5", "属性"), 200);
+            this.listView1.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.MasterPropertiesTabControl_6", "值"), 300);
             this.listView1.Name = "listView1";
             this.Controls.Add(this.listView1);
             this.Name = "MasterPropertiesTabControl";

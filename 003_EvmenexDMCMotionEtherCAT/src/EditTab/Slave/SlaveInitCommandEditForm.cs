@@ -171,43 +171,43 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.odGroupListView1.Size = new Size(472, 220);
             this.odGroupListView1.Name = "odGroupListView1";
             this.odGroupListView1.Columns.AddRange(new DataGridViewColumn[] {
-                new GroupListViewColumn { DataPropertyName = "Index", HeaderText = "索引", Width = 140 },
-                new GroupListViewTextColumn { DataPropertyName = "Name", HeaderText = "名称", Width = 160 },
-                new GroupListViewTextColumn { DataPropertyName = "Type", HeaderText = "类型", Width = 70 },
-                new GroupListViewTextColumn { DataPropertyName = "Value", HeaderText = "值", Width = 80 } });
+                new GroupListViewColumn { DataPropertyName = "Index", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_4", "索引"), Width = 140 },
+                new GroupListViewTextColumn { DataPropertyName = "Name", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_5", "名称"), Width = 160 },
+                new GroupListViewTextColumn { DataPropertyName = "Type", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_6", "类型"), Width = 70 },
+                new GroupListViewTextColumn { DataPropertyName = "Value", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_7", "值"), Width = 80 } });
             this.label1.Location = new Point(12, 245);
             this.label1.Size = new Size(70, 20);
-            this.label1.Text = "索引:";
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_8", "索引:");
             this.hexEditTextBox_index.Location = new Point(88, 242);
             this.hexEditTextBox_index.Size = new Size(100, 21);
             this.hexEditTextBox_index.Name = "hexEditTextBox_index";
             this.label2.Location = new Point(300, 245);
             this.label2.Size = new Size(70, 20);
-            this.label2.Text = "子索引:";
+            this.label2.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_9", "子索引:");
             this.numericUpDown_subindex.Location = new Point(376, 242);
             this.numericUpDown_subindex.Size = new Size(80, 21);
             this.numericUpDown_subindex.Maximum = 255;
             this.numericUpDown_subindex.Name = "numericUpDown_subindex";
             this.label3.Location = new Point(12, 275);
             this.label3.Size = new Size(70, 20);
-            this.label3.Text = "值:";
+            this.label3.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_10", "值:");
             this.textBox_value.Location = new Point(88, 272);
             this.textBox_value.Size = new Size(200, 21);
             this.textBox_value.Name = "textBox_value";
             this.label4.Location = new Point(12, 305);
             this.label4.Size = new Size(70, 20);
-            this.label4.Text = "注释:";
+            this.label4.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_11", "注释:");
             this.textBox_comment.Location = new Point(88, 302);
             this.textBox_comment.Size = new Size(484, 21);
             this.textBox_comment.Name = "textBox_comment";
             this.button_ok.Location = new Point(416, 336);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_12", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(497, 336);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_13", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.ClientSize = new Size(584, 373);
@@ -216,7 +216,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "添加启动参数";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandEditForm_14", "添加启动参数");
             ((System.ComponentModel.ISupportInitialize)(this.odGroupListView1)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.numericUpDown_subindex)).EndInit();
             this.ResumeLayout(false);

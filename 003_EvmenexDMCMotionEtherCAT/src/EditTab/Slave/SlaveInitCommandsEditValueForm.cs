@@ -65,12 +65,12 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.textBox_value.Name = "textBox_value";
             this.button_ok.Location = new Point(156, 70);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandsEditValueForm_2", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(237, 70);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandsEditValueForm_3", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.AcceptButton = this.button_ok;
@@ -80,7 +80,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "修改值";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveInitCommandsEditValueForm_4", "修改值");
             this.ResumeLayout(false);
             this.PerformLayout();
         }

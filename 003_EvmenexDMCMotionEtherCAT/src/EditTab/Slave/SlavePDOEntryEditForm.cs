@@ -142,32 +142,32 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.odGroupListView1.Size = new Size(560, 220);
             this.odGroupListView1.Name = "odGroupListView1";
             this.odGroupListView1.Columns.AddRange(new DataGridViewColumn[] {
-                new GroupListViewColumn { DataPropertyName = "Index", HeaderText = "索引", Width = 140 },
-                new GroupListViewTextColumn { DataPropertyName = "Name", HeaderText = "名称", Width = 200 },
-                new GroupListViewTextColumn { DataPropertyName = "Flags", HeaderText = "标志", Width = 80 },
-                new GroupListViewTextColumn { DataPropertyName = "Type", HeaderText = "类型", Width = 80 } });
+                new GroupListViewColumn { DataPropertyName = "Index", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_3", "索引"), Width = 140 },
+                new GroupListViewTextColumn { DataPropertyName = "Name", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_4", "名称"), Width = 200 },
+                new GroupListViewTextColumn { DataPropertyName = "Flags", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_5", "标志"), Width = 80 },
+                new GroupListViewTextColumn { DataPropertyName = "Type", HeaderText = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_6", "类型"), Width = 80 } });
             this.label1.Location = new Point(12, 245);
             this.label1.Size = new Size(70, 20);
-            this.label1.Text = "名称:";
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_7", "名称:");
             this.textBox_name.Location = new Point(88, 242);
             this.textBox_name.Size = new Size(200, 21);
             this.textBox_name.Name = "textBox_name";
             this.label2.Location = new Point(300, 245);
             this.label2.Size = new Size(70, 20);
-            this.label2.Text = "索引:";
+            this.label2.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_8", "索引:");
             this.hexEditTextBox_index.Location = new Point(376, 242);
             this.hexEditTextBox_index.Size = new Size(100, 21);
             this.hexEditTextBox_index.Name = "hexEditTextBox_index";
             this.label3.Location = new Point(12, 275);
             this.label3.Size = new Size(70, 20);
-            this.label3.Text = "子索引:";
+            this.label3.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_9", "子索引:");
             this.numericUpDown_subindex.Location = new Point(88, 272);
             this.numericUpDown_subindex.Size = new Size(80, 21);
             this.numericUpDown_subindex.Maximum = 255;
             this.numericUpDown_subindex.Name = "numericUpDown_subindex";
             this.label4.Location = new Point(300, 275);
             this.label4.Size = new Size(70, 20);
-            this.label4.Text = "位长度:";
+            this.label4.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_10", "位长度:");
             this.numericUpDown_bitlen.Location = new Point(376, 272);
             this.numericUpDown_bitlen.Size = new Size(80, 21);
             this.numericUpDown_bitlen.Maximum = 65535;
@@ -175,24 +175,24 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.numericUpDown_bitlen.Name = "numericUpDown_bitlen";
             this.label5.Location = new Point(12, 305);
             this.label5.Size = new Size(70, 20);
-            this.label5.Text = "数据类型:";
+            this.label5.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_11", "数据类型:");
             this.textBox_datatype.Location = new Point(88, 302);
             this.textBox_datatype.Size = new Size(200, 21);
             this.textBox_datatype.Name = "textBox_datatype";
             this.label6.Location = new Point(12, 335);
             this.label6.Size = new Size(70, 20);
-            this.label6.Text = "注释:";
+            this.label6.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_12", "注释:");
             this.textBox_comment.Location = new Point(88, 332);
             this.textBox_comment.Size = new Size(484, 21);
             this.textBox_comment.Name = "textBox_comment";
             this.button_ok.Location = new Point(416, 366);
             this.button_ok.Size = new Size(75, 25);
-            this.button_ok.Text = "确定";
+            this.button_ok.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_13", "确定");
             this.button_ok.Name = "button_ok";
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
             this.button_cancel.Location = new Point(497, 366);
             this.button_cancel.Size = new Size(75, 25);
-            this.button_cancel.Text = "取消";
+            this.button_cancel.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_14", "取消");
             this.button_cancel.Name = "button_cancel";
             this.button_cancel.Click += new EventHandler(this.button_cancel_Click);
             this.ClientSize = new Size(584, 403);
@@ -201,7 +201,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.MaximizeBox = false;
             this.MinimizeBox = false;
             this.StartPosition = FormStartPosition.CenterParent;
-            this.Text = "添加PDO映射项";
+            this.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePDOEntryEditForm_15", "添加PDO映射项");
             ((System.ComponentModel.ISupportInitialize)(this.odGroupListView1)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.numericUpDown_subindex)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.numericUpDown_bitlen)).EndInit();

@@ -40,7 +40,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             textBox_name.Text = Slave == null ? "" : Slave.DisplayName;
             comboBox_devicetype.SelectedItem = info == null ? EtherCATDeviceTypes.ServoDriver : info.DeviceType;
             numericUpDown_axisnum.Value = info == null ? 1 : Math.Max(0, Math.Min(info.AxisNum, (int)numericUpDown_axisnum.Maximum));
-            label_io.Text = info == null ? "" : string.Format("IO输入:{0}点 IO输出:{1}点", info.IOInNum, info.IOOutNum);
+            label_io.Text = info == null ? "" : string.Format(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePropertiesTabControl_1", "IO输入:{0}点 IO输出:{1}点"), info.IOInNum, info.IOOutNum);
             // A slave without an ESI file has no model to store information for.
             button_apply.Enabled = Slave != null && EtherCATContext.GetDeviceEsiFile(Slave) != null;
             _IsInit = false;
@@ -126,21 +126,21 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.SuspendLayout();
             this.label1.Location = new Point(12, 15);
             this.label1.Size = new Size(80, 20);
-            this.label1.Text = "名称:";
+            this.label1.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePropertiesTabControl_2", "名称:");
             this.textBox_name.Location = new Point(98, 12);
             this.textBox_name.Size = new Size(260, 21);
             this.textBox_name.ReadOnly = true;
             this.textBox_name.Name = "textBox_name";
             this.label2.Location = new Point(12, 45);
             this.label2.Size = new Size(80, 20);
-            this.label2.Text = "设备类型:";
+            this.label2.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePropertiesTabControl_3", "设备类型:");
             this.comboBox_devicetype.DropDownStyle = ComboBoxStyle.DropDownList;
             this.comboBox_devicetype.Location = new Point(98, 42);
             this.comboBox_devicetype.Size = new Size(160, 21);
             this.comboBox_devicetype.Name = "comboBox_devicetype";
             this.label3.Location = new Point(12, 75);
             this.label3.Size = new Size(80, 20);
-            this.label3.Text = "轴数:";
+            this.label3.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePropertiesTabControl_4", "轴数:");
             this.numericUpDown_axisnum.Location = new Point(98, 72);
             this.numericUpDown_axisnum.Size = new Size(80, 21);
             this.numericUpDown_axisnum.Maximum = 64;
@@ -150,7 +150,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             this.label_io.Name = "label_io";
             this.button_apply.Location = new Point(98, 132);
             this.button_apply.Size = new Size(75, 25);
-            this.button_apply.Text = "应用";
+            this.button_apply.Text = AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlavePropertiesTabControl_5", "应用");
             this.button_apply.Name = "button_apply";
             this.button_apply.Click += new EventHandler(this.button_apply_Click);
             this.Controls.AddRange(new Control[] { this.label1, this.textBox_name, this.label2, this.comboBox_devicetype, this.label3, this.numericUpDown_axisnum, this.label_io, this.button_apply });

@@ -22,18 +22,18 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             base.SetSlave(slave);
 
             DataTable table = new DataTable();
-            table.Columns.Add("名称");
-            table.Columns.Add("方向");
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_1", "名称"));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_2", "方向"));
             table.Columns.Add("PDO");
-            table.Columns.Add("索引");
-            table.Columns.Add("偏移(bit)", typeof(uint));
-            table.Columns.Add("大小(bit)", typeof(uint));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_3", "索引"));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_4", "偏移(bit)"), typeof(uint));
+            table.Columns.Add(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_5", "大小(bit)"), typeof(uint));
             if (Slave != null)
             {
                 foreach (EcSlaveCfgVariables.Variable var in Slave.VariablesData.Variables)
                 {
                     if (var.IsAlignmentEntry) continue;
-                    table.Rows.Add(var.Name, var.IsOutput ? "输出" : "输入", string.Format("0x{0:X4}", var.PdoIndex),
+                    table.Rows.Add(var.Name, var.IsOutput ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_6", "输出") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Slave.SlaveVariablesTabControl_7", "输入"), string.Format("0x{0:X4}", var.PdoIndex),
                         string.Format("0x{0:X4}:{1:00}", var.PdoEntryIndex, var.PdoEntrySubIndex), var.Offset, var.Size);
                 }
             }
