@@ -27,6 +27,7 @@ namespace Evmenex.DMCMotion.RTEX
 
         private void InitializeComponent()
         {
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(RTEXConfigForm));
             this.toolStrip1 = new System.Windows.Forms.ToolStrip();
             this.toolStripButton_scan = new System.Windows.Forms.ToolStripButton();
             this.toolStripButton_download = new System.Windows.Forms.ToolStripButton();
@@ -50,14 +51,14 @@ namespace Evmenex.DMCMotion.RTEX
             // 
             this.toolStripButton_scan.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
             this.toolStripButton_scan.Name = "toolStripButton_scan";
-            this.toolStripButton_scan.Text = "扫描从站";
+            resources.ApplyResources(this.toolStripButton_scan, "toolStripButton_scan");
             this.toolStripButton_scan.Click += new System.EventHandler(this.toolStripButton_scan_Click);
             // 
             // toolStripButton_download
             // 
             this.toolStripButton_download.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
             this.toolStripButton_download.Name = "toolStripButton_download";
-            this.toolStripButton_download.Text = "下载配置";
+            resources.ApplyResources(this.toolStripButton_download, "toolStripButton_download");
             this.toolStripButton_download.Click += new System.EventHandler(this.toolStripButton_download_Click);
             // 
             // splitContainer1
@@ -90,7 +91,7 @@ namespace Evmenex.DMCMotion.RTEX
             this.Name = "RTEXConfigForm";
             this.ShowIcon = false;
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
-            this.Text = "RTEX总线配置";
+            resources.ApplyResources(this, "$this");
             this.Load += new System.EventHandler(this.RTEXConfigForm_Load);
             this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.RTEXConfigForm_FormClosing);
             this.FormClosed += new System.Windows.Forms.FormClosedEventHandler(this.RTEXConfigForm_FormClosed);
@@ -196,7 +197,7 @@ namespace Evmenex.DMCMotion.RTEX
             }
             if (!ScanSlaves())
             {
-                FormHelper.ShowErrorMessage("扫描从站失败!");
+                FormHelper.ShowErrorMessage(new System.ComponentModel.ComponentResourceManager(typeof(RTEXConfigForm)).GetString("ScanFailed"));
             }
             masterConfigControl1.RefreshUI();
         }

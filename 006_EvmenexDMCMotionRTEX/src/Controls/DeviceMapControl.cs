@@ -9,6 +9,7 @@ namespace Evmenex.DMCMotion.RTEX.Controls
     public class DeviceMapControl : UserControl
     {
         private ListView listView1;
+        private System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(DeviceMapControl));
 
         public DeviceMapControl()
         {
@@ -17,13 +18,13 @@ namespace Evmenex.DMCMotion.RTEX.Controls
             listView1.View = View.Details;
             listView1.FullRowSelect = true;
             listView1.GridLines = true;
-            listView1.Columns.Add("映射", 90);
-            listView1.Columns.Add("序号", 50);
+            listView1.Columns.Add(resources.GetString("column_map"), 90);
+            listView1.Columns.Add(resources.GetString("column_index"), 50);
             listView1.Columns.Add("MAC-ID", 60);
-            listView1.Columns.Add("名称", 120);
-            listView1.Columns.Add("偏移地址", 70);
-            listView1.Columns.Add("Modbus地址", 80);
-            listView1.Columns.Add("数据大小", 70);
+            listView1.Columns.Add(resources.GetString("column_name"), 120);
+            listView1.Columns.Add(resources.GetString("column_offset"), 70);
+            listView1.Columns.Add(resources.GetString("column_modbus"), 80);
+            listView1.Columns.Add(resources.GetString("column_size"), 70);
             Controls.Add(listView1);
         }
 
@@ -38,11 +39,11 @@ namespace Evmenex.DMCMotion.RTEX.Controls
             for (int i = 0; i < device.Slaves.Count; i++)
             {
                 RTEXDeviceSlave slave = device.Slaves[i];
-                string map = slave.Mode == RTEXDeviceSlave.SlaveModes.Generic ? "轴" : "模块";
+                string map = slave.Mode == RTEXDeviceSlave.SlaveModes.Generic ? resources.GetString("map_axis") : resources.GetString("map_module");
                 listView1.Items.Add(new ListViewItem(new string[] { map, i.ToString(), slave.MacId.ToString(), slave.DevName, "", "", "" }));
             }
-            AddRegMap("输入寄存器", device.RegInMap);
-            AddRegMap("输出寄存器", device.RegOutMap);
+            AddRegMap(resources.GetString("map_regin"), device.RegInMap);
+            AddRegMap(resources.GetString("map_regout"), device.RegOutMap);
             listView1.EndUpdate();
         }
 
