@@ -18,12 +18,9 @@ namespace Evmenex.DMCMotion.Forms
             Application.SetCompatibleTextRenderingDefault(false);
 
             MotionContext.Init();
-            // The language chosen in MotionLanguageForm takes effect from the next start.
-            if (!string.IsNullOrEmpty(MotionContext.Config.CultureName))
-            {
-                AppGlobalBase.AppCulture = new CultureInfo(MotionContext.Config.CultureName);
-                AppGlobalBase.SetCurrentCulture();
-            }
+            // The language chosen in MotionLanguageForm takes effect from the next start; none chosen is Chinese.
+            AppGlobalBase.AppCulture = new CultureInfo(MotionContext.IsLanguageCN ? "zh-CN" : MotionContext.Config.CultureName);
+            AppGlobalBase.SetCurrentCulture();
 
             Application.Run(new MainForm());
         }
