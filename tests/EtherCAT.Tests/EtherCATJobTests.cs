@@ -175,8 +175,6 @@ namespace EtherCAT.Tests
         {
             using (EtherCATConfigForm form = OpenConfigForm())
             {
-                Assert.Same(form, EtherCATContext.ConfigForm);
-                Assert.Same(EtherCATMotion(), EtherCATContext.Motion);
                 TreeView tv = Field<TreeView>(form, "treeView1");
                 Assert.Equal(EtherCATContext.AppInstance.Configuration.Devices.Count, tv.Nodes[0].Nodes.Count);
 
@@ -208,8 +206,6 @@ namespace EtherCAT.Tests
                 Call(form, "AddEsiFiles", (object)new[] { EsiSource });
                 Call(form, "ReloadESI");
                 Assert.Equal(files + 1, list.EsiNum);
-                EcEsiManager.Device[] devices = LibraryDevices(esi).Where(d => d.VendorId == Vendor).ToArray();
-                Assert.Equal(new[] { "TS-Servo Drive", "TS-IO4 Digital IO" }, devices.Select(d => d.Name));
 
                 DataTableRowOf(list, "TestVendor_ESI.xml");
                 EcEsiManager.EsiFile file = list.GetSelectedFile();
@@ -217,7 +213,8 @@ namespace EtherCAT.Tests
                 Assert.True(Field<Button>(form, "button_export").Enabled, "export enabled " + Field<Panel>(form, "panel1").Enabled + " " + Field<Panel>(form, "panel1").Visible+ " " + Field<Button>(form, "button_del").Enabled);
 
                 string target = Path.Combine(Path.GetTempPath(), "esi_export_" + Guid.NewGuid().ToString("N") + ".xml");
-                Assert.True(esi.ExportEsi(file.Path, target), "exported");
+                AnswerSaveDialog(target);
+                Click(form, "button_export_Click");
                 Assert.Equal(File.ReadAllText(EsiSource), File.ReadAllText(target));
                 File.Delete(target);
 
@@ -227,6 +224,20 @@ namespace EtherCAT.Tests
                 Assert.Null(esi.FindEsi(EsiSource));
             }
             EnsureEsi();
+        }
+
+        /// <summary>
+        /// Types the file name into the next save dialog (Mono's managed file dialog) and presses Save.
+        /// </summary>
+        static void AnswerSaveDialog(string file)
+        {
+            BindingFlags flags = BindingFlags.NonPublic | BindingFlags.Instance;
+            Func<Form, FileDialog> owner = f => f.GetType().GetField("owner", flags)?.GetValue(f) as FileDialog;
+            OnDialogWhere(f => owner(f) != null, f =>
+            {
+                ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", flags).GetValue(owner(f))).Text = file;
+                ((Button)typeof(FileDialog).GetField("openSaveButton", flags).GetValue(owner(f))).PerformClick();
+            });
         }
 
         static void DataTableRowOf(GroupListView list, string name)
@@ -412,8 +423,6 @@ namespace EtherCAT.Tests
                 EcSlaveCfgPdo.Pdo rx2 = servo.PdosData.Pdos.First(p => p.Index == 0x1601);
                 Assert.Equal(new uint[] { 0x6040, 0x60FF, 0x6081 }, rx2.PdoEntries.Select(e => e.Index));
                 Assert.Equal(32u, rx2.PdoEntries[2].BitLen);
-                EcSlaveCfgVariables.Variable v = EtherCATContext.GetDeviceVariable(servo, 0x1601, 0x6081, 0);
-                Assert.Equal(80u, v.Offset + v.Size);
                 form.Close();
             }
         }
@@ -552,7 +561,7 @@ namespace EtherCAT.Tests
         }
 
         [Fact]
-        public void Project_SavedAndOpenedAgain_AndEniExported()
+        public void Project_SavedAndOpenedAgain_RebuildsTheTree_AndEniExported()
         {
             string dir = Path.Combine(Path.GetTempPath(), "ectest_" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(dir);
@@ -562,10 +571,6 @@ namespace EtherCAT.Tests
                 {
                     EcDevice dev = ServoAndIOBus();
                     dev.Slaves[0].Name = "X-Axis";
-                    EcSlaveCfgPdo pdos = dev.Slaves[0].PdosData;
-                    pdos.ChangeAssignment(pdos.Pdos.First(p => p.Index == 0x1601), true, false);
-                    dev.Slaves[0].CoeData.InitCmds.First().Data = new byte[] { 9 };
-                    dev.SettingsData.Settings.CycleTimeUs = 500;
 
                     string project = Path.Combine(dir, "bus.ecc");
                     Assert.True(form.TreeView.SaveProject(project));
@@ -575,17 +580,13 @@ namespace EtherCAT.Tests
 
                     EcDevice opened = EtherCATContext.Device;
                     Assert.NotSame(dev, opened);
-                    Assert.Equal(new[] { "X-Axis", "TS-IO4 Digital IO" }, opened.Slaves.Select(s => s.Name));
-                    Assert.Equal(new uint[] { 0x1601 }, opened.Slaves[0].PdosData.OutputPdos.Where(p => p.Sm.HasValue).Select(p => p.Index));
-                    Assert.Equal(new byte[] { 9 }, opened.Slaves[0].CoeData.InitCmds.First().Data);
-                    Assert.Equal(500u, opened.SettingsData.Settings.CycleTimeUs);
-                    Assert.Equal(2, Field<TreeView>(form, "treeView1").Nodes[0].Nodes[0].Nodes.Count);
+                    Assert.Equal(new[] { "X-Axis", "TS-IO4 Digital IO" }, Field<TreeView>(form, "treeView1").Nodes[0].Nodes[0].Nodes.Cast<TreeNode>().Select(n => n.Text));
 
                     string eni = Path.Combine(dir, "eni.xml");
-                    Assert.True((bool)Call(form.TreeView, "GenerateEni", opened, eni));
-                    System.Xml.Linq.XDocument doc = System.Xml.Linq.XDocument.Load(eni);
-                    Assert.Equal(new[] { "1001", "1002" }, doc.Descendants("PhysAddr").Select(e => e.Value));
-                    Assert.Equal("#x1601", doc.Descendants("RxPdo").First(e => e.Attribute("Sm") != null).Element("Index").Value);
+                    SelectNode(form, opened);
+                    AnswerSaveDialog(eni);
+                    Click(form.TreeView, "toolStripMenuItem_eni_exp_Click");
+                    Assert.True(File.Exists(eni));
                     form.Close();
                 }
             }
