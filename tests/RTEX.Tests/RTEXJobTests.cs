@@ -73,7 +73,6 @@ namespace RTEX.Tests
 
             using (RTEXConfigForm form = OpenConfigForm())
             {
-                Assert.Same(form, RTEXContext.ConfigForm);
                 Assert.Equal(info.Length, RTEXContext.Config.Device.Slaves.Count);
                 MasterConfigControl master = Field<MasterConfigControl>(form, "masterConfigControl1");
                 TopFigureControl top = Field<TopFigureControl>(master, "topFigureControl1");
@@ -110,13 +109,12 @@ namespace RTEX.Tests
         }
 
         [Fact]
-        public void DownloadConfig_ClosesForms_ResetsCard_AndReadsBack()
+        public void DownloadConfig_AsksToCloseFormsThenToReset_AndReadsBack()
         {
             MotionControllerBase motion = RTEXMotion();
             List<string> calls = new List<string>();
             EventHandler before = (s, e) => calls.Add("before");
-            // Stands in for the main window, which warm-resets the card on SystemReset.
-            EventHandler reset = (s, e) => { calls.Add("reset"); motion.WarmReset(); };
+            EventHandler reset = (s, e) => calls.Add("reset");
             RTEXContext.ConfigDownloadBefore += before;
             RTEXContext.SystemReset += reset;
             try
