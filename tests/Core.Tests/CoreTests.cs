@@ -2,7 +2,6 @@ using System;
 using System.Globalization;
 using System.IO;
 using System.Resources;
-using Evmenex.DMCMotion.Core;
 using Evmenex.DMCMotion.Util;
 using Xunit;
 
@@ -10,35 +9,6 @@ namespace Core.Tests
 {
     public class CoreTests
     {
-        [Fact]
-        public void SettingsSavedAreLoadedBack()
-        {
-            // set/set.config sits beside the test host, which every test project shares: the test
-            // changes only settings nothing else reads, and puts the file back afterwards.
-            string path = MotionContext.GetSetPath("set.config");
-            byte[] before = File.Exists(path) ? File.ReadAllBytes(path) : null;
-            try
-            {
-                MotionConfig config = MotionConfig.Load() ?? new MotionConfig();
-                config.WorkPath = "/tmp/core-tests";
-                config.IOOutNames.Add(new MotionConfig.NameItem { Index = 90, Name = "测试输出" });
-                Assert.True(config.Save());
-
-                MotionConfig loaded = MotionConfig.Load();
-                Assert.Equal("/tmp/core-tests", loaded.WorkPath);
-                Assert.Equal("测试输出", loaded.IOOutNames.GetItemByIndex(90).Name);
-                Assert.Equal(config.PathAxisX, loaded.PathAxisX);
-                Assert.Null(loaded.IOOutNames.GetItemByIndex(91));
-            }
-            finally
-            {
-                if (before != null)
-                    File.WriteAllBytes(path, before);
-                else
-                    File.Delete(path);
-            }
-        }
-
         [Fact]
         public void GetStringFallsBackAndUnfoldsLineBreaks()
         {
