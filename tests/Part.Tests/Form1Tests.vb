@@ -53,10 +53,12 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Load_InitsTheCardAndStartsTheDisplay()
+        ' A closed card takes no position; only the card Load opens shows the one set here.
+        LTDMC.dmc_board_close()
         Dim form = Open()
         Try
-            Assert.Equal(CShort(0), form._CardID)
-            Assert.True(WaitFor(Function() Find(Of TextBox)(form, "XActVel").Text.EndsWith(" Pluse/s"), 5))
+            LTDMC.dmc_set_position(0, 0, 4321)
+            Assert.True(WaitFor(Function() Shows(form, "XActPos", "4321 Pluse"), 5))
         Finally
             form.Close()
         End Try
