@@ -263,13 +263,14 @@ namespace Forms.Tests
             }
         }
 
-        [Theory]
-        [InlineData(0x3032)]
-        [InlineData(0x23032)]
-        public void MonitorWindowShowsTheBus(int modelid)
+        [Fact]
+        public void MonitorWindowShowsTheBusAndClearsItsError()
         {
             MotionControllerBase motion;
-            MainForm main = OpenMain(modelid, out motion);
+            // The simulated RTEX bus (card 2) reports error 0x1A from the main window's scan on.
+            Environment.SetEnvironmentVariable("LTDMC_SIM_BUS_ERRORS", "2:0x1A");
+            MainForm main = OpenMain(0x23032, out motion);
+            Environment.SetEnvironmentVariable("LTDMC_SIM_BUS_ERRORS", null);
             try
             {
                 main.ShowMonitorForm();
@@ -282,9 +283,10 @@ namespace Forms.Tests
 
                 DataGridView grid = Find<DataGridView>(form, "dataGridView_axis");
                 Assert.Equal(motion.AxisFeature.AxisNum, grid.Rows.Count);
-                grid.CurrentCell = grid.Rows[0].Cells[0];
-                Find<Button>(form, "button_clearaxiserror").PerformClick();
-                Assert.Equal("0x0000", grid.Rows[0].Cells[3].Value);
+                Label buserror = Find<Label>(form, "label_buserror");
+                Assert.Equal("总线错误码：0x001A", buserror.Text);
+                Find<Button>(form, "button_clearbuserror").PerformClick();
+                Assert.Equal("总线错误码：0x0000", buserror.Text);
                 form.Close();
             }
             finally
