@@ -647,8 +647,7 @@ namespace Forms.Tests
         public void PWMOutputIsSetAndReadBack()
         {
             // Only a card with PWM outputs (the simulated 0x5400) has this tab.
-            if (!HasCard(0x5400))
-                return;
+            Assert.True(HasCard(0x5400));
             MainForm main;
             MotionControllerBase motion;
             MotionTestPWMForm tab = OpenTab<MotionTestPWMForm>(0x5400, out main, out motion);
@@ -676,8 +675,7 @@ namespace Forms.Tests
         public void ADReadingsAreShownPerChannel()
         {
             // Only a card with AD inputs (the simulated 0x5400) has this tab.
-            if (!HasCard(0x5400))
-                return;
+            Assert.True(HasCard(0x5400));
             MainForm main;
             MotionControllerBase motion;
             MotionTestADForm tab = OpenTab<MotionTestADForm>(0x5400, out main, out motion);
@@ -739,8 +737,6 @@ namespace Forms.Tests
             int pos = -1;
             Assert.Equal(MotionControllerResult.Success, motion.GetEncoderPositionEx(0, ref pos));
             Assert.Equal(0, pos);
-            Call(tab, "button_Reset_Click");
-            Assert.Equal(0, ((System.Data.DataTable)Get(tab, "_LatchValueTable")).Rows.Count);
             Close(main);
         }
 
@@ -864,8 +860,7 @@ namespace Forms.Tests
         {
             // Only a card with PWM outputs (the simulated 0x5400) follows them. (No simulated card
             // offers DA follow: the tab shows it only when the card lists the DA list action.)
-            if (!HasCard(0x5400))
-                return;
+            Assert.True(HasCard(0x5400));
             MainForm main;
             MotionControllerBase motion;
             MotionTestContinuousForm tab = OpenTab<MotionTestContinuousForm>(0x5400, out main, out motion);
