@@ -309,9 +309,9 @@ namespace Forms.Tests
         }
 
         [Fact]
-        public void ErrorCodeLookupFindsCardAndBusCodes()
+        public void ErrorCodeLookupFindsACardCodeAndReportsAnUnknownBusCode()
         {
-            MotionControllerBase motion = Select(1);
+            Select(1);
             Click("toolStripMenuItem_errorcode_Click");
             MotionErrorCodeFindForm form = Get<MotionErrorCodeFindForm>("_ErrorCodeFindForm");
             Ui(() =>
@@ -319,14 +319,13 @@ namespace Forms.Tests
                 Get<TextBox>("textBox_code", form).Text = "2";
                 Get<Button>("button_find", form).PerformClick();
             });
-            Assert.Equal(motion.GetErrorCodeDescription(2), Ui(() => Get<TextBox>("textBox_description", form).Text));
+            Assert.Equal("参数错误", Ui(() => Get<TextBox>("textBox_description", form).Text));
             Ui(() =>
             {
                 Get<RadioButton>("radioButton_bus", form).Checked = true;
                 Get<Button>("button_find", form).PerformClick();
             });
-            string bus = motion.BusGetErrorCodeDescription(2);
-            Assert.Equal(string.IsNullOrEmpty(bus) ? "未找到错误码2的描述!" : bus, Ui(() => Get<TextBox>("textBox_description", form).Text));
+            Assert.Equal("未找到错误码2的描述!", Ui(() => Get<TextBox>("textBox_description", form).Text));
             Ui(() => form.Close());
         }
 
