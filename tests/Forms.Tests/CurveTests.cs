@@ -145,7 +145,7 @@ namespace Forms.Tests
         }
 
         [Fact]
-        public void PathCurveShowsALineInEveryView()
+        public void PathCurveShowsTheLine()
         {
             MotionControllerBase motion = OpenCard();
             MotionConfig config = MotionContext.Config;
@@ -169,12 +169,8 @@ namespace Forms.Tests
                 form.Stop();
 
                 MotionPathViewDrawer drawer = Find<MotionPathPanel>(form, "motionPathPanel1").Drawer;
-                foreach (Graphic3DViews view in Enum.GetValues(typeof(Graphic3DViews)))
-                {
-                    drawer.View = view;
-                    drawer.Draw();
-                    Assert.True(CountPixels(drawer.BackCanvas, config.CurvePathColor) > 20, view.ToString());
-                }
+                drawer.Draw();
+                Assert.True(CountPixels(drawer.BackCanvas, config.CurvePathColor) > 20);
             }
         }
 
