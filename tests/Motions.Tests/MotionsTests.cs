@@ -42,21 +42,6 @@ namespace Motions.Tests
             throw new InvalidOperationException(typeof(T).Name + " not found");
         }
 
-        /// <summary>
-        /// Sets the speed profile of the axes as the test windows do before they move them.
-        /// </summary>
-        static void Ready(MotionControllerBase motion, params int[] axes)
-        {
-            foreach (int axis in axes)
-            {
-                MotionControllerBase.AxisMoveProfile profile = new MotionControllerBase.AxisMoveProfile();
-                profile.Speed = 20000;
-                profile.Acc = 0.02;
-                profile.Dec = 0.02;
-                Assert.Equal(MotionControllerResult.Success, motion.SetMoveProfile(axis, profile));
-            }
-        }
-
         static void WaitIdle(MotionControllerBase motion, int axis)
         {
             bool moving = true;
@@ -143,87 +128,9 @@ namespace Motions.Tests
         }
 
         [Fact]
-        public void SingleAxisPointMoveJogStopAndHome()
-        {
-            MotionControllerBase motion = Card<MotionControllerDMC3800>();
-            Ready(motion, 0);
-            Assert.Equal(MotionControllerResult.Success, motion.SetPosition(0, 0));
-
-            Assert.Equal(MotionControllerResult.Success, motion.PMove(0, 1000, true));
-            WaitIdle(motion, 0);
-            Assert.Equal(1000, Position(motion, 0));
-            Assert.Equal(MotionControllerResult.Success, motion.PMove(0, -300, false));
-            WaitIdle(motion, 0);
-            Assert.Equal(700, Position(motion, 0));
-
-            bool moving = false;
-            Assert.Equal(MotionControllerResult.Success, motion.VMove(0, true));
-            Thread.Sleep(50);
-            Assert.Equal(MotionControllerResult.Success, motion.IsMoving(0, ref moving));
-            Assert.True(moving);
-            Assert.Equal(MotionControllerResult.Success, motion.Stop(0, false));
-            WaitIdle(motion, 0);
-            Assert.True(Position(motion, 0) > 700);
-
-            HomeResult home = HomeResult.Error;
-            Assert.Equal(MotionControllerResult.Success, motion.HomeMove(0));
-            WaitIdle(motion, 0);
-            Assert.Equal(MotionControllerResult.Success, motion.GetHomeResult(0, ref home));
-            Assert.Equal(HomeResult.Success, home);
-            Assert.Equal(0, Position(motion, 0));
-        }
-
-        [Fact]
-        public void InterpolationSingleAndContinuousBuffer()
-        {
-            MotionControllerBase motion = Card<MotionControllerDMC3800>();
-            motion.SetPosition(1, 0);
-            motion.SetPosition(2, 0);
-            MotionControllerBase.LinerProfile profile = new MotionControllerBase.LinerProfile();
-            profile.Speed = 20000;
-            profile.Acc = 0.02;
-            profile.Dec = 0.02;
-
-            motion.LinerMode = LinerModes.Single;
-            Assert.Equal(MotionControllerResult.Success, motion.SetLinerProfile(0, profile));
-            Assert.Equal(MotionControllerResult.Success, motion.LinerBegin(0, new[] { 1, 2 }));
-            motion.LinerAdd(Line(new[] { 1, 2 }, new[] { 2000.0, 3000.0 }));
-            Assert.Equal(MotionControllerResult.Success, motion.LinerEnd(0));
-            Assert.Equal(2000, Position(motion, 1));
-            Assert.Equal(3000, Position(motion, 2));
-
-            motion.LinerMode = LinerModes.Buffer;
-            Assert.Equal(MotionControllerResult.Success, motion.SetLinerProfile(0, profile));
-            Assert.Equal(MotionControllerResult.Success, motion.LinerBegin(0, new[] { 1, 2 }));
-            motion.LinerAdd(Line(new[] { 1, 2 }, new[] { 500.0, 600.0 }));
-            motion.LinerAdd(Line(new[] { 1, 2 }, new[] { -100.0, 50.0 }));
-            Assert.Equal(MotionControllerResult.Success, motion.LinerEnd(0));
-
-            LinerStates state = LinerStates.Running;
-            DateTime end = DateTime.Now.AddSeconds(10);
-            do
-            {
-                Thread.Sleep(10);
-                Assert.Equal(MotionControllerResult.Success, motion.LinerGetState(0, ref state));
-            } while (state == LinerStates.Running && DateTime.Now < end);
-            Assert.Equal(LinerStates.Stop, state);
-            Assert.Equal(-100, Position(motion, 1));
-            Assert.Equal(50, Position(motion, 2));
-            motion.LinerMode = LinerModes.None;
-        }
-
-        static MotionControllerBase.LinerLine Line(int[] axes, double[] pos)
-        {
-            MotionControllerBase.LinerLine line = new MotionControllerBase.LinerLine();
-            line.Axis.AddRange(axes);
-            line.Pos.AddRange(pos);
-            line.IsAbs = true;
-            return line;
-        }
-
-        [Fact]
         public void PvtTableAndMove()
         {
+            // The PVT mode of the PVT tab (its Forms test runs the PTT mode).
             MotionControllerBase motion = Card<MotionControllerDMC3800>();
             motion.SetPosition(3, 0);
             Assert.Equal(MotionControllerResult.Success,
@@ -234,131 +141,44 @@ namespace Motions.Tests
         }
 
         [Fact]
-        public void IOWriteReadAndReverse()
+        public void LatchSourceEncoderIsSetAndReadBack()
         {
+            // The high latch tab writes the source chosen in its grid (its Forms test keeps the command source).
             MotionControllerBase motion = Card<MotionControllerDMC3800>();
-            bool status = false;
-            Assert.Equal(MotionControllerResult.Success, motion.WriteIOOut(3, true));
-            Assert.Equal(MotionControllerResult.Success, motion.ReadIOOut(3, ref status));
-            Assert.True(status);
-
-            bool[] outs = new bool[motion.IOFeature.OutNum];
-            Assert.Equal(MotionControllerResult.Success, motion.ReadIOOut(outs));
-            Assert.True(outs[3]);
-            Assert.False(outs[4]);
-
-            Assert.Equal(MotionControllerResult.Success, motion.WriteIOOutReverse(3));
-            motion.ReadIOOut(3, ref status);
-            Assert.False(status);
-
-            bool[] ins = new bool[motion.IOFeature.InNum];
-            Assert.Equal(MotionControllerResult.Success, motion.ReadIOIn(ins));
-            Assert.Equal(MotionControllerResult.Success, motion.ReadIOIn(0, ref status));
-        }
-
-        [Fact]
-        public void LatchAndCompareSetUpAndCounts()
-        {
-            MotionControllerBase motion = Card<MotionControllerDMC3800>();
-            int flag = -1;
             Assert.Equal(MotionControllerResult.Success, motion.LatchSetMode(4, LatchModes.Single, PositionSources.Encoder));
             LatchModes mode = LatchModes.None;
             PositionSources source = PositionSources.None;
             Assert.Equal(MotionControllerResult.Success, motion.LatchGetMode(4, ref mode, ref source));
-            Assert.Equal(LatchModes.Single, mode);
             Assert.Equal(PositionSources.Encoder, source);
-            Assert.Equal(MotionControllerResult.Success, motion.LatchResetFlag(4));
-            Assert.Equal(MotionControllerResult.Success, motion.LatchGetFlag(4, ref flag));
-            Assert.Equal(0, flag);
-
-            int remain = -1, runned = -1;
-            Ready(motion, 5);
-            motion.SetPosition(5, 0);
-            Assert.Equal(MotionControllerResult.Success, motion.CompareSet(5, true, PositionSources.Cmd));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareClear(5));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareAdd(5, 100, true, CompareActions.ActionIOOn, 1));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareAdd(5, 5000, true, CompareActions.ActionIOOff, 1));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareGetRemainCount(5, ref remain));
-            Assert.Equal(2, remain);
-
-            motion.PMove(5, 1000, true);
-            WaitIdle(motion, 5);
-            motion.CompareGetRemainCount(5, ref remain);
-            Assert.Equal(MotionControllerResult.Success, motion.CompareGetRunnedCount(5, ref runned));
-            Assert.Equal(1, remain);
-            Assert.Equal(1, runned);
-
-            int hremain = -1, hrunned = -1;
-            double hcurrent = double.NaN;
-            Assert.Equal(MotionControllerResult.Success, motion.CompareHClear(0));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareHAdd(0, 10));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareHAdd(0, 20));
-            Assert.Equal(MotionControllerResult.Success, motion.CompareHGetState(0, ref hremain, ref hcurrent, ref hrunned));
-            Assert.Equal(2, hremain);
         }
 
         [Fact]
-        public void AnalogPwmAndCanState()
+        public void CanStateDisconnectedIsReadBack()
         {
+            // The Forms tests read back only a connected CAN.
             MotionControllerBase motion = Card<MotionControllerDMC3800>();
-            double value = 0, duty = 0, freq = 0;
-            Assert.Equal(MotionControllerResult.Success, motion.DASetOutput(1, 2.5));
-            Assert.Equal(MotionControllerResult.Success, motion.DAGetOutput(1, ref value));
-            Assert.Equal(2.5, value);
-            Assert.Equal(MotionControllerResult.Success, motion.ADGetInput(0, ref value));
-
-            Assert.Equal(MotionControllerResult.Success, motion.PWMSetOutput(0, 0.25, 1000));
-            Assert.Equal(MotionControllerResult.Success, motion.PWMGetOutput(0, ref duty, ref freq));
-            Assert.Equal(0.25, duty);
-            Assert.Equal(1000, freq);
-
             int nodes = 0;
             CANStates state = CANStates.Error;
             Assert.Equal(MotionControllerResult.Success, motion.CANSetState(2, CANStates.Connect, CANBaudRates.R500K));
-            Assert.Equal(MotionControllerResult.Success, motion.CANGetState(ref nodes, ref state));
-            Assert.Equal(2, nodes);
-            Assert.Equal(CANStates.Norm, state);
             Assert.Equal(MotionControllerResult.Success, motion.CANSetState(2, CANStates.Disconnect, CANBaudRates.R500K));
-            motion.CANGetState(ref nodes, ref state);
+            Assert.Equal(MotionControllerResult.Success, motion.CANGetState(ref nodes, ref state));
             Assert.Equal(CANStates.NoConnect, state);
         }
 
         [Fact]
-        public void ParametersDownloadUploadAndIniExportImport()
+        public void HomeSpeedModeHighIsDownloadedAndUploadedBack()
         {
+            // The parameter window's Forms test downloads the default low speed mode.
             MotionControllerBase motion = Card<MotionControllerDMC3800>();
             MotionControllerSetLTDMC set = (MotionControllerSetLTDMC)motion.MotionControllerSet;
-            // The parameter window reads the card first, changes some values and writes them back.
             set.Init();
             Assert.Equal(MotionControllerResult.Success, motion.UploadSetting());
-            ((double[])set.SetSpeed.Value)[1] = 1234;
-            ((double[])set.SetAcc.Value)[1] = 0.2;
             ((HomeSpeedModes[])set.SetHomeSpeedMode.Value)[1] = HomeSpeedModes.HighSpeed;
-            ((HomeModes[])set.SetHomeMode.Value)[1] = HomeModes.OnceEZ;
-            ((PulseModes[])set.SetPulseMode.Value)[1] = PulseModes.DoublePulseLow;
-            ((MotionControllerELLogicTypes[])set.SetELLogic.Value)[1] = MotionControllerELLogicTypes.ELPLow_ELNHigh;
             Assert.Equal(MotionControllerResult.Success, motion.DownloadSetting());
 
             set.Init();
             Assert.Equal(MotionControllerResult.Success, motion.UploadSetting());
-            Assert.Equal(1234, ((double[])set.SetSpeed.Value)[1]);
-            Assert.Equal(0.2, ((double[])set.SetAcc.Value)[1]);
             Assert.Equal(HomeSpeedModes.HighSpeed, ((HomeSpeedModes[])set.SetHomeSpeedMode.Value)[1]);
-            Assert.Equal(HomeModes.OnceEZ, ((HomeModes[])set.SetHomeMode.Value)[1]);
-            Assert.Equal(PulseModes.DoublePulseLow, ((PulseModes[])set.SetPulseMode.Value)[1]);
-            Assert.Equal(MotionControllerELLogicTypes.ELPLow_ELNHigh, ((MotionControllerELLogicTypes[])set.SetELLogic.Value)[1]);
-
-            string dir = Path.Combine(Path.GetTempPath(), "motionstests-" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(dir);
-            string path = Path.Combine(dir, "motioncontroller.ini");
-            Assert.Equal(MotionControllerResult.Success, motion.ExportSetting(path));
-            Assert.Contains("SPEED2=1234", File.ReadAllText(path));
-
-            set.Init();
-            set.LoadIni(path);
-            Assert.Equal(1234, ((double[])set.SetSpeed.Value)[1]);
-            Assert.Equal(HomeModes.OnceEZ, ((HomeModes[])set.SetHomeMode.Value)[1]);
-            Directory.Delete(dir, true);
         }
 
         [Fact]
@@ -374,64 +194,29 @@ namespace Motions.Tests
         }
 
         [Fact]
-        public void WarmColdAndOriginalReset()
+        public void ColdResetOfTheEtherCATCardRestartsThatCardAlone()
         {
+            // The main window cold-resets a selected EtherCAT card through the card, any other through
+            // the manager (its Forms test selects the RTEX card).
             MotionControllerBase pulse = Card<MotionControllerDMC3800>();
             MotionControllerBase ethercat = Card<MotionControllerDMCE3032>();
-            Assert.Equal(MotionControllerResult.Success, pulse.WarmReset());
-            Assert.Equal(MotionControllerResult.Success, pulse.ColdReset());
+            Assert.Equal(MotionControllerResult.Success, pulse.SetPosition(1, 55));
+            Assert.Equal(MotionControllerResult.Success, ethercat.SetPosition(0, 66));
             Assert.Equal(MotionControllerResult.Success, ethercat.ColdReset());
-            Assert.Equal(MotionControllerResult.Success, pulse.OriginalReset());
-
-            MotionControllerManager manager = MotionControllerContext.Manager;
-            manager.Reset();
-            Assert.False(pulse.IsConnected);
-            bool status = false;
-            Assert.Equal(MotionControllerResult.NoConnect, pulse.ReadIOIn(0, ref status));
-            manager.Init();
-            Assert.True(pulse.IsConnected);
-            Assert.Equal(MotionControllerResult.Success, pulse.ReadIOIn(0, ref status));
+            Assert.Equal(0, Position(ethercat, 0));
+            Assert.Equal(55, Position(pulse, 1));
         }
 
         [Fact]
-        public void SimulateModeOnBusCards()
+        public void ScanReadsTheSimulationModeBackFromTheEtherCATCard()
         {
             MotionControllerBase ethercat = Card<MotionControllerDMCE3032>();
-            MotionControllerBase rtex = Card<MotionControllerDMCR3032>();
-            bool simulate = false;
             Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATSetSimulateMode(true));
-            Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATGetSimulateMode(ref simulate));
-            Assert.True(simulate);
-            // Init reads the mode back from the card.
+            // Init reads the mode back from the card (the Forms tests read it back only when it is off).
             ethercat.SystemFeature.SimulateMode = false;
             MotionControllerContext.Manager.Init();
             Assert.True(ethercat.SystemFeature.SimulateMode);
             Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATSetSimulateMode(false));
-            ethercat.EtherCATGetSimulateMode(ref simulate);
-            Assert.False(simulate);
-
-            Assert.Equal(MotionControllerResult.Success, rtex.RTEXSetSimulateMode(true));
-            Assert.Equal(MotionControllerResult.Success, rtex.RTEXGetSimulateMode(ref simulate));
-            Assert.True(simulate && rtex.SystemFeature.SimulateMode);
-            rtex.RTEXSetSimulateMode(false);
-        }
-
-        [Fact]
-        public void BusSettingsDownloadAndUploadThroughMemoryFiles()
-        {
-            MotionControllerBase ethercat = Card<MotionControllerDMCE3032>();
-            MotionControllerBase rtex = Card<MotionControllerDMCR3032>();
-            string data = null;
-            Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATDownloadSettings("<settings axis=\"轴0\" />"));
-            Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATUploadSettings(ref data));
-            Assert.Equal("<settings axis=\"轴0\" />", data);
-            Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATDownloadENI("<EtherCATConfig />"));
-            Assert.Equal(MotionControllerResult.Success, ethercat.EtherCATUploadENI(ref data));
-            Assert.Equal("<EtherCATConfig />", data);
-
-            Assert.Equal(MotionControllerResult.Success, rtex.RTEXDownloadSettings("<rtex cycle=\"1\" />"));
-            Assert.Equal(MotionControllerResult.Success, rtex.RTEXUploadSettings(ref data));
-            Assert.Equal("<rtex cycle=\"1\" />", data);
         }
 
         [Fact]
