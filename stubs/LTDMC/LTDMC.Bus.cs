@@ -196,12 +196,22 @@ namespace DMC
             return SlaveInfo(CardNo, axis, pbyte, ref count, s => SimVersion);
         }
 
+        /// <summary>
+        /// Scans the bus: the slaves found are written to the card's scan file (type 202) as ENI
+        /// text, one Slave with its vendor id, product code and revision in bus order.
+        /// </summary>
         public static short nmc_start_scan_ethercat(ushort CardNo, ushort addr)
         {
             return OnCard(CardNo, card =>
             {
                 if (!card.IsBus) return ERR;
                 card.Bus.Scanning = true;
+                var eni = new StringBuilder("<EtherCATConfig><Config>");
+                foreach (Slave slave in card.Slaves)
+                {
+                    eni.AppendFormat("<Slave><Info><VendorId>#x{0:X8}</VendorId><ProductCode>#x{1:X8}</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>", slave.VendorId, slave.ProductCode);
+                }
+                card.Files[FileKey(202, null)] = Encoding.UTF8.GetBytes(eni.Append("</Config></EtherCATConfig>").ToString());
                 return OK;
             });
         }

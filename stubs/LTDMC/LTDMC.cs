@@ -1,7 +1,10 @@
 // Stand-in for the LTDMC motion-card driver (the native LTDMC library behind class DMC.LTDMC).
 // It simulates the cards inside this process, so the programs run without the hardware:
 //   LTDMC_SIM_CARDS   card type codes, ids in order, e.g. "0x3800,0x3032,0x23032" (the default)
-//   LTDMC_SIM_SLAVES  bus slaves of each bus card: "drive" or "io:IN/OUT" items, default "drive,drive"
+//   LTDMC_SIM_SLAVES  bus slaves of each bus card: "drive" or "io:IN/OUT" items, default "drive,drive";
+//                     an item may end in "@VENDOR:PRODUCT", the slave's vendor id and product code
+//                     (decimal or 0x-hex; else vendor 0x1, product 0x1 for a drive, 0x2 for an IO
+//                     module), e.g. "drive@0x999:0x10001,io:8/8@0x999:0x20001"
 //   LTDMC_SIM_BUS_ERRORS  bus error codes (port 0) set at dmc_board_init: "cardId:code" items, the code
 //                     decimal or 0x-hex, e.g. "1:0x1A,2:16"; nmc_clear_errcode clears them
 // All state is process-wide and guarded by one lock. Like real cards, the cards keep their state
@@ -87,6 +90,8 @@ namespace DMC
             public ushort InNum;
             public ushort OutNum;
             public ushort Address;
+            public uint VendorId;
+            public uint ProductCode;
         }
 
         private static List<Card> Cards
@@ -189,7 +194,11 @@ namespace DMC
                 foreach (string item in setting.Split(new[] { ',', ';', ' ' }, StringSplitOptions.RemoveEmptyEntries))
                 {
                     var slave = new Slave { IsDrive = true, Address = (ushort)(card.Slaves.Count + 1) };
-                    string text = item.Trim().ToLowerInvariant();
+                    string[] parts = item.Trim().ToLowerInvariant().Split('@');
+                    string text = parts[0];
+                    string[] ids = parts.Length == 2 ? parts[1].Split(':') : new string[0];
+                    uint vendor = 1, product = 0;
+                    bool identified = ids.Length == 2 && Number(ids[0], out vendor) && Number(ids[1], out product);
                     if (text.StartsWith("io"))
                     {
                         slave.IsDrive = false;
@@ -200,6 +209,8 @@ namespace DMC
                         if (counts.Length == 2 && ushort.TryParse(counts[0], out n)) slave.InNum = n;
                         if (counts.Length == 2 && ushort.TryParse(counts[1], out n)) slave.OutNum = n;
                     }
+                    slave.VendorId = identified ? vendor : 1;
+                    slave.ProductCode = identified ? product : slave.IsDrive ? 1u : 2u;
                     card.Slaves.Add(slave);
                 }
             }

@@ -331,16 +331,22 @@ namespace EtherCAT.Tests
             Application.DoEvents();
         }
 
+        /// <summary>
+        /// Puts these slaves on the simulated bus (null: its default ones) and opens the cards again.
+        /// </summary>
+        static void SimulatedBus(string slaves)
+        {
+            Environment.SetEnvironmentVariable("LTDMC_SIM_SLAVES", slaves);
+            MotionControllerContext.Manager.Close();
+            MotionControllerContext.Manager.Init();
+        }
+
         [Fact]
         public void ScanTheSimulatedBus_BuildsTheTreeAndDownloads()
         {
             MotionControllerBase motion = EtherCATMotion();
             // What the card finds on its bus: a servo drive and an IO module.
-            string found = "<EtherCATConfig><Config>"
-                + "<Slave><Info><VendorId>#x00000999</VendorId><ProductCode>#x00010001</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>"
-                + "<Slave><Info><VendorId>#x00000999</VendorId><ProductCode>#x00020001</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>"
-                + "</Config></EtherCATConfig>";
-            Assert.Equal(MotionControllerResult.Success, motion.EtherCATWriteScanData(Encoding.UTF8.GetBytes(found)));
+            SimulatedBus("drive@0x999:0x10001,io@0x999:0x20001");
 
             int resets = 0;
             EventHandler onReset = (s, e) => resets++;
@@ -369,6 +375,7 @@ namespace EtherCAT.Tests
             finally
             {
                 EtherCATContext.SystemReset -= onReset;
+                SimulatedBus(null);
             }
         }
 
@@ -701,11 +708,7 @@ namespace EtherCAT.Tests
         public void Scan_WithAnUnknownSlave_IsReportedAndNotDownloaded()
         {
             MotionControllerBase motion = EtherCATMotion();
-            string found = "<EtherCATConfig><Config>"
-                + "<Slave><Info><VendorId>#x00000999</VendorId><ProductCode>#x00010001</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>"
-                + "<Slave><Info><VendorId>#x00000999</VendorId><ProductCode>#x00777777</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>"
-                + "</Config></EtherCATConfig>";
-            Assert.Equal(MotionControllerResult.Success, motion.EtherCATWriteScanData(Encoding.UTF8.GetBytes(found)));
+            SimulatedBus("drive@0x999:0x10001,drive@0x999:0x777777");
             int resets = 0;
             EventHandler onReset = (s, e) => resets++;
             EtherCATContext.SystemReset += onReset;
@@ -728,6 +731,7 @@ namespace EtherCAT.Tests
             finally
             {
                 EtherCATContext.SystemReset -= onReset;
+                SimulatedBus(null);
             }
         }
 
