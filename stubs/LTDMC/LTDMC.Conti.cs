@@ -128,7 +128,9 @@ namespace DMC
             }
             return OnList(CardNo, Crd, false, (card, c) =>
             {
-                if (c.State == ListRun || c.State == ListPause) return ERR;
+                if (c.State == ListRun) return ERR;
+                // A paused list is dropped for the new one; its axes stay where it paused.
+                if (c.State == ListPause) StopList(card, c, StopByCommand);
                 c.ListAxes = new ushort[AxisNum];
                 Array.Copy(AxisList, c.ListAxes, AxisNum);
                 c.Queue.Clear();

@@ -594,6 +594,25 @@ namespace Forms.Tests
         }
 
         [Fact]
+        public void ContinuousRunAfterPauseRunsTheListAgain()
+        {
+            MainForm main;
+            MotionControllerBase motion;
+            MotionTestContinuousForm tab = OpenContinuous(out main, out motion, this);
+            Find<NumericUpDown>(tab, "numericUpDown_speed").Value = 1000;
+            AddSegment(tab, f => LineTo(f, 300, 0));
+            Call(tab, "button_run_Click");
+            // The run has handed its list over and closed it.
+            WaitFor(() => Pos(motion, 0) > 10 && !(bool)Get(motion, "IsLinerBegin"));
+            Call(tab, "button_pause_Click");
+            WaitFor(() => Speed(motion, 0) == 0);
+            Call(tab, "button_run_Click");
+            WaitFor(() => Pos(motion, 0) > 299.999);
+            WaitStopped(motion, 0);
+            Close(main);
+        }
+
+        [Fact]
         public void PVTTableRunsWithAPreview()
         {
             MainForm main;
