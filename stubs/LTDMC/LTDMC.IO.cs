@@ -175,12 +175,18 @@ namespace DMC
             return Param(card, "servo#on", Key(axis), 0, (ushort)1) != 0;
         }
 
+        /// <summary>
+        /// Axis 255 sets the pin of every axis.
+        /// </summary>
         private static short SetPin(ushort cardNo, ushort axis, string pin, ushort level)
         {
             return OnCard(cardNo, card =>
             {
-                if (card.Axis(axis) == null) return ERR;
-                card.Params[pin + "#" + Key(axis)] = new object[] { level };
+                if (card.Axis(axis) == null && axis != 255) return ERR;
+                for (int i = 0; i < card.Axes.Length; i++)
+                {
+                    if (axis == 255 || i == axis) card.Params[pin + "#" + Key(i)] = new object[] { level };
+                }
                 return OK;
             });
         }
