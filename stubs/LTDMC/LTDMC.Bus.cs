@@ -2,6 +2,9 @@
 // the card, trace recording and the remaining card services. A bus card's slaves come from
 // LTDMC_SIM_SLAVES; each drive is one bus axis (numbered after the card's local axes), each IO
 // module a node with its inputs and outputs, addressed 1, 2, ... in bus order.
+// TxPDO image (nmc_read_txpdo_extra, byte addresses from 0, little-endian): each slave's inputs in
+// bus order; a drive 6 bytes, its status word (2 bytes) then its actual (encoder) position (4 bytes);
+// an IO module one bit per input, (inputs + 7) / 8 bytes.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -365,13 +368,19 @@ namespace DMC
         }
 
         // CiA 402 words: 0x0237 operation enabled, 0x0250 switch-on disabled; control 0x0F / 0x06.
+        private static int StatusWord(Card card, ushort axis)
+        {
+            int value = card.Bus.Enabled.Contains(axis) ? 0x0237 : 0x0250;
+            if (card.Bus.Enabled.Contains(axis) && card.Axes[axis].Path == null) value |= 0x0400;
+            return value;
+        }
+
         public static short nmc_get_axis_statusword(ushort CardNo, ushort axis, ref int word)
         {
             int value = 0;
             short result = OnBusAxis(CardNo, axis, (card, drive) =>
             {
-                value = card.Bus.Enabled.Contains(axis) ? 0x0237 : 0x0250;
-                if (card.Bus.Enabled.Contains(axis) && card.Axes[axis].Path == null) value |= 0x0400;
+                value = StatusWord(card, axis);
                 return OK;
             });
             if (result == OK) word = value;
@@ -737,11 +746,44 @@ namespace DMC
             return result;
         }
 
-        // The simulated slaves send no extra process data.
+        /// <summary>
+        /// The TxPDO image as laid out at the top of this file.
+        /// </summary>
+        private static byte[] TxPdo(Card card)
+        {
+            var image = new List<byte>();
+            ushort axis = (ushort)card.LocalAxes;
+            foreach (Slave slave in card.Slaves)
+            {
+                if (slave.IsDrive)
+                {
+                    image.AddRange(BitConverter.GetBytes((ushort)StatusWord(card, axis)));
+                    image.AddRange(BitConverter.GetBytes((int)Math.Round(EncoderOf(card, axis, Now))));
+                    axis++;
+                }
+                else
+                {
+                    // Nothing is wired to the simulated modules' inputs: they read off.
+                    image.AddRange(new byte[(slave.InNum + 7) / 8]);
+                }
+            }
+            return image.ToArray();
+        }
+
+        /// <summary>
+        /// len (1 to 4) bytes of the TxPDO image from addr; beyond the image is an error.
+        /// </summary>
         public static short nmc_read_txpdo_extra(ushort CardNo, ushort port, ushort addr, ushort len, ref uint value)
         {
-            short result = OnCard(CardNo, card => card.IsBus ? OK : ERR);
-            if (result == OK) value = 0;
+            uint v = 0;
+            short result = OnCard(CardNo, card =>
+            {
+                byte[] image = TxPdo(card);
+                if (!card.IsBus || len < 1 || len > 4 || addr + len > image.Length) return ERR;
+                for (int i = len - 1; i >= 0; i--) v = v << 8 | image[addr + i];
+                return OK;
+            });
+            if (result == OK) value = v;
             return result;
         }
 

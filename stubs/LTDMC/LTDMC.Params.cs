@@ -902,16 +902,28 @@ namespace DMC
             return result;
         }
 
+        // A slave object keeps one value, whatever bit width it is written or read with; a node
+        // that is not on the bus gives an error.
         public static short nmc_set_node_od(ushort CardNo, ushort port, ushort nodeid, ushort index, ushort subindex, ushort datasize, int value)
         {
-            return Put(CardNo, "nmc_get_node_od", Key(port, nodeid, index, subindex, datasize), value);
+            return OnCard(CardNo, card =>
+            {
+                if (NodeOf(card, nodeid) == null) return ERR;
+                card.Params["nmc_get_node_od#" + Key(port, nodeid, index, subindex)] = new object[] { value };
+                return OK;
+            });
         }
 
         public static short nmc_get_node_od(ushort CardNo, ushort port, ushort nodeid, ushort index, ushort subindex, ushort datasize, ref int value)
         {
-            object[] v;
-            short result = Take(CardNo, "nmc_get_node_od", Key(port, nodeid, index, subindex, datasize), out v);
-            if (v != null) { value = (int)v[0]; }
+            int v = 0;
+            short result = OnCard(CardNo, card =>
+            {
+                if (NodeOf(card, nodeid) == null) return ERR;
+                v = Param(card, "nmc_get_node_od", Key(port, nodeid, index, subindex), 0, 0);
+                return OK;
+            });
+            if (result == OK) value = v;
             return result;
         }
     }
