@@ -711,12 +711,12 @@ namespace DMC
         }
 
         /// <summary>
-        /// Nothing is wired to the simulated analog inputs: they read 0.
+        /// A node's analog inputs read the same volts as the card's own (LTDMC_SIM_AD).
         /// </summary>
         public static short nmc_get_ad_input(ushort CardNo, ushort nodeid, ushort channel, ref double value)
         {
             short result = OnCard(CardNo, card => NodeOf(card, nodeid) != null ? OK : ERR);
-            if (result == OK) value = 0;
+            if (result == OK) value = AdVolts(channel);
             return result;
         }
 

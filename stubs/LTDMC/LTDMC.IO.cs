@@ -1,8 +1,10 @@
 // Stand-in for the LTDMC motion-card driver: IO images. Outputs keep what was written (32 bits a
 // port); the simulated inputs have nothing wired to them and read the input image, all off. Timed
-// output changes (reverse, delayed turn) wait in a list that every call works off.
+// output changes (reverse, delayed turn) wait in a list that every call works off. The analog
+// inputs read the volts that LTDMC_SIM_AD gives.
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 
 namespace DMC
 {
@@ -383,12 +385,20 @@ namespace DMC
         #region analog
 
         /// <summary>
-        /// Nothing is wired to the simulated analog inputs: they read 0 V.
+        /// The volts at an analog input, from LTDMC_SIM_AD (one value a channel, in order); a
+        /// channel not given reads 0 V.
         /// </summary>
+        private static double AdVolts(int channel)
+        {
+            string[] volts = (Environment.GetEnvironmentVariable("LTDMC_SIM_AD") ?? "").Split(new[] { ',', ';', ' ' }, StringSplitOptions.RemoveEmptyEntries);
+            double value;
+            return channel < volts.Length && double.TryParse(volts[channel], NumberStyles.Float, CultureInfo.InvariantCulture, out value) ? value : 0;
+        }
+
         public static short dmc_get_ad_input(ushort CardNo, ushort channel, ref double vout)
         {
             short result = OnCard(CardNo, card => OK);
-            if (result == OK) vout = 0;
+            if (result == OK) vout = AdVolts(channel);
             return result;
         }
 

@@ -5,6 +5,8 @@
 //                     an item may end in "@VENDOR:PRODUCT", the slave's vendor id and product code
 //                     (decimal or 0x-hex; else vendor 0x1, product 0x1 for a drive, 0x2 for an IO
 //                     module), e.g. "drive@0x999:0x10001,io:8/8@0x999:0x20001"
+//   LTDMC_SIM_AD      volts at the analog inputs, one value a channel in order, e.g. "1.5,-2.25";
+//                     a channel not given reads 0 V
 //   LTDMC_SIM_BUS_ERRORS  bus error codes (port 0) set at dmc_board_init: "cardId:code" items, the code
 //                     decimal or 0x-hex, e.g. "1:0x1A,2:16"; nmc_clear_errcode clears them
 // All state is process-wide and guarded by one lock. Like real cards, the cards keep their state
