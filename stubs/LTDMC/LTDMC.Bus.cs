@@ -81,6 +81,16 @@ namespace DMC
             return Param(card, "nmc#cycletime", Key(port), 0, DefaultCycleUs);
         }
 
+        /// <summary>
+        /// The port whose cycle the program reads for the bus: 4 (the first RTEX port) on an RTEX
+        /// card, 1 on an EtherCAT card.
+        /// </summary>
+        private static ushort BusPort(Card card)
+        {
+            uint type = card.Type & 0xFFFFF;
+            return (ushort)(type == 0x23032 || type == 0x25032 ? 4 : 1);
+        }
+
         #region inventory
 
         public static short nmc_get_total_axes(ushort CardNo, ref uint axisnum)
@@ -1136,15 +1146,15 @@ namespace DMC
         }
 
         /// <summary>
-        /// The recording as the card hands it over: one line per sample interval (bus cycle, or
-        /// 500 µs without a bus, as the callers read it), per channel position then velocity as
-        /// 4-byte floats; a channel with bit 15 set is the encoder of the axis.
+        /// The recording as the card hands it over: one line per sample interval (the cycle of the
+        /// bus port, BusPort, or 500 µs without a bus, as the callers read it), per channel position
+        /// then velocity as 4-byte floats; a channel with bit 15 set is the encoder of the axis.
         /// </summary>
         private static byte[] TraceEncode(Card card, List<double[]> trace)
         {
             ushort[] channels = card.Bus.TraceChannels;
             if (trace == null || trace.Count == 0 || channels == null || channels.Length == 0) return new byte[0];
-            double interval = (card.IsBus ? CycleUs(card, 0) : 500) / 1e6;
+            double interval = (card.IsBus ? CycleUs(card, BusPort(card)) : 500) / 1e6;
             double span = trace[trace.Count - 1][0] - trace[0][0];
             int lines = (int)Math.Min(span / interval + 1, 10485760 / (8 * channels.Length));
             var stream = new MemoryStream();
