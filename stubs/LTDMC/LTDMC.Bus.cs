@@ -804,9 +804,10 @@ namespace DMC
         private const int LogLimit = 10000;
 
         /// <summary>
-        /// One bus frame of a node: 16 bytes it received (RX), then 16 it sent (TX). Each half holds
-        /// the node address, the cycle counter (4 bytes, low first), the drive's command (RX) or
-        /// encoder (TX) position (4 bytes) and whether the drive is enabled.
+        /// One bus frame of a node (its index in bus order, from 0, as the log reader lists them):
+        /// 16 bytes it received (RX), then 16 it sent (TX). Each half holds the node, the cycle
+        /// counter (4 bytes, low first), the drive's command (RX) or encoder (TX) position (4 bytes)
+        /// and whether the drive is enabled.
         /// </summary>
         private static byte[] Frame(Card card, ushort node, uint cycle)
         {
@@ -815,7 +816,7 @@ namespace DMC
             Slave drive = null;
             foreach (Slave slave in card.Slaves)
             {
-                if (slave.Address == node && slave.IsDrive) drive = slave;
+                if (slave.Address == node + 1 && slave.IsDrive) drive = slave;
                 if (slave.IsDrive && drive == null) axis++;
             }
             double now = Now;
