@@ -1001,10 +1001,25 @@ namespace DMC
                 Card card = Find(CardNo);
                 if (card == null || card.Axis(Axis) == null) return ERR;
                 Update(card);
-                double e = Equiv(card, Axis);
-                double vel = Param(card, "dmc_get_home_profile_unit", Key(Axis), 1, 10000.0) * e;
-                return Home(card, Axis, vel);
+                return Home(card, Axis, HomeVel(card, Axis));
             }
+        }
+
+        /// <summary>
+        /// The home speed (pulses/s) as the program set it: a bus drive's nmc_set_home_profile high
+        /// speed; else, by the speed mode of dmc_set_homemode (0 low, 1 high), the low or high
+        /// speed of dmc_set_home_profile_unit or, that never set, of the axis profile.
+        /// </summary>
+        private static double HomeVel(Card card, ushort axis)
+        {
+            string key = Key(axis);
+            double e = Equiv(card, axis);
+            if (DriveOf(card, axis) != null && card.Params.ContainsKey("nmc_get_home_profile#" + key))
+                return Param(card, "nmc_get_home_profile", key, 2, 0.0) * e;
+            int high = Param(card, "dmc_get_homemode", key, 1, 1.0) != 0 ? 1 : 0;
+            if (card.Params.ContainsKey("dmc_get_home_profile_unit#" + key))
+                return Param(card, "dmc_get_home_profile_unit", key, high, 0.0) * e;
+            return Param(card, "dmc_get_profile", key, high, 0.0);
         }
 
         public static short nmc_home_move(ushort CardNo, ushort axis)
@@ -1014,8 +1029,7 @@ namespace DMC
                 Card card = Find(CardNo);
                 if (card == null || card.Axis(axis) == null) return ERR;
                 Update(card);
-                double vel = Param(card, "nmc_get_home_profile", Key(axis), 2, 10000.0);
-                return Home(card, axis, vel);
+                return Home(card, axis, HomeVel(card, axis));
             }
         }
 
