@@ -83,21 +83,34 @@ namespace DY.Drawing
         }
 
         /// <summary>
-        /// 绘制折线
+        /// 绘制折线。A sampling thread may append to the list (or drop its first point when it is
+        /// full) while this draws: the points it holds when drawing begins are drawn, as far as
+        /// they can still be read.
         /// </summary>
         protected void DrawPoint3DList(Graphics g, Pen pen, List<Point3D> points)
         {
-            if (points.Count == 1)
+            List<PointF> ps = new List<PointF>();
+            try
+            {
+                for (int i = 0, count = points.Count; i < count; i++)
+                {
+                    // A point just being appended may not be stored yet.
+                    Point3D p = points[i];
+                    if (p != null)
+                        ps.Add(ToScreen(p.X, p.Y, p.Z));
+                }
+            }
+            catch (ArgumentOutOfRangeException)
+            {
+                // The list dropped its first point while it was read.
+            }
+            if (ps.Count == 1)
             {
                 DrawPoint3D(g, pen.Color, points[0]);
                 return;
             }
-            PointF[] ps = new PointF[points.Count];
-            for (int i = 0; i < points.Count; i++)
-            {
-                ps[i] = ToScreen(points[i].X, points[i].Y, points[i].Z);
-            }
-            g.DrawLines(pen, ps);
+            if (ps.Count > 1)
+                g.DrawLines(pen, ps.ToArray());
         }
 
         /// <summary>
