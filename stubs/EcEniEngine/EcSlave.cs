@@ -102,7 +102,17 @@ namespace EcCore
         public uint RevisionNo { get; private set; }
         /// <summary>Fixed station address; set by the configuration tool.</summary>
         public int Address { get; set; }
-        public string Name { get; set; }
+        private string _Name;
+        /// <summary>The root slave's name is its device's name.</summary>
+        public string Name
+        {
+            get { return IsRootSlave ? Device.Name : _Name; }
+            set
+            {
+                if (IsRootSlave) Device.Name = value;
+                else _Name = value;
+            }
+        }
         public string Description { get; private set; }
         public string DisplayName
         {
