@@ -1,7 +1,6 @@
 ' Stand-in for ModuleCard, the VB declaration module of the LTDMC motion-card driver. Each function
 ' forwards to DMC.LTDMC, the simulated card (stubs/LTDMC), so that VB and C# programs drive the same
 ' simulation.
-Imports DMC
 
 Public Module ModuleCard
 

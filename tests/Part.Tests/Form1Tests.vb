@@ -1,9 +1,3 @@
-Imports System.Collections.Generic
-Imports System.Diagnostics
-Imports System.Linq
-Imports DMC
-Imports 高速位置比较_锁存
-
 ''' <summary>
 ''' The bench form's jobs, done through its buttons as a user would, against the simulated card
 ''' (default card set: card 0 is a pulse card). Timer1 shows speeds, positions and the latch count.
