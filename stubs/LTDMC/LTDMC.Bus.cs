@@ -2,6 +2,9 @@
 // the card, trace recording and the remaining card services. A bus card's slaves come from
 // LTDMC_SIM_SLAVES; each drive is one bus axis (numbered after the card's local axes), each IO
 // module a node with its inputs and outputs, addressed 1, 2, ... in bus order.
+// TxPDO image (nmc_read_txpdo_extra, byte addresses from 0, little-endian): each slave's inputs in
+// bus order; a drive 6 bytes, its status word (2 bytes) then its actual (encoder) position (4 bytes);
+// an IO module one bit per input, (inputs + 7) / 8 bytes.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -76,6 +79,16 @@ namespace DMC
         private static uint CycleUs(Card card, ushort port)
         {
             return Param(card, "nmc#cycletime", Key(port), 0, DefaultCycleUs);
+        }
+
+        /// <summary>
+        /// The port whose cycle the program reads for the bus: 4 (the first RTEX port) on an RTEX
+        /// card, 1 on an EtherCAT card.
+        /// </summary>
+        private static ushort BusPort(Card card)
+        {
+            uint type = card.Type & 0xFFFFF;
+            return (ushort)(type == 0x23032 || type == 0x25032 ? 4 : 1);
         }
 
         #region inventory
@@ -196,12 +209,22 @@ namespace DMC
             return SlaveInfo(CardNo, axis, pbyte, ref count, s => SimVersion);
         }
 
+        /// <summary>
+        /// Scans the bus: the slaves found are written to the card's scan file (type 202) as ENI
+        /// text, one Slave with its vendor id, product code and revision in bus order.
+        /// </summary>
         public static short nmc_start_scan_ethercat(ushort CardNo, ushort addr)
         {
             return OnCard(CardNo, card =>
             {
                 if (!card.IsBus) return ERR;
                 card.Bus.Scanning = true;
+                var eni = new StringBuilder("<EtherCATConfig><Config>");
+                foreach (Slave slave in card.Slaves)
+                {
+                    eni.AppendFormat("<Slave><Info><VendorId>#x{0:X8}</VendorId><ProductCode>#x{1:X8}</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>", slave.VendorId, slave.ProductCode);
+                }
+                card.Files[FileKey(202, null)] = Encoding.UTF8.GetBytes(eni.Append("</Config></EtherCATConfig>").ToString());
                 return OK;
             });
         }
@@ -355,13 +378,19 @@ namespace DMC
         }
 
         // CiA 402 words: 0x0237 operation enabled, 0x0250 switch-on disabled; control 0x0F / 0x06.
+        private static int StatusWord(Card card, ushort axis)
+        {
+            int value = card.Bus.Enabled.Contains(axis) ? 0x0237 : 0x0250;
+            if (card.Bus.Enabled.Contains(axis) && card.Axes[axis].Path == null) value |= 0x0400;
+            return value;
+        }
+
         public static short nmc_get_axis_statusword(ushort CardNo, ushort axis, ref int word)
         {
             int value = 0;
             short result = OnBusAxis(CardNo, axis, (card, drive) =>
             {
-                value = card.Bus.Enabled.Contains(axis) ? 0x0237 : 0x0250;
-                if (card.Bus.Enabled.Contains(axis) && card.Axes[axis].Path == null) value |= 0x0400;
+                value = StatusWord(card, axis);
                 return OK;
             });
             if (result == OK) word = value;
@@ -692,12 +721,12 @@ namespace DMC
         }
 
         /// <summary>
-        /// Nothing is wired to the simulated analog inputs: they read 0.
+        /// A node's analog inputs read the same volts as the card's own (LTDMC_SIM_AD).
         /// </summary>
         public static short nmc_get_ad_input(ushort CardNo, ushort nodeid, ushort channel, ref double value)
         {
             short result = OnCard(CardNo, card => NodeOf(card, nodeid) != null ? OK : ERR);
-            if (result == OK) value = 0;
+            if (result == OK) value = AdVolts(channel);
             return result;
         }
 
@@ -727,11 +756,44 @@ namespace DMC
             return result;
         }
 
-        // The simulated slaves send no extra process data.
+        /// <summary>
+        /// The TxPDO image as laid out at the top of this file.
+        /// </summary>
+        private static byte[] TxPdo(Card card)
+        {
+            var image = new List<byte>();
+            ushort axis = (ushort)card.LocalAxes;
+            foreach (Slave slave in card.Slaves)
+            {
+                if (slave.IsDrive)
+                {
+                    image.AddRange(BitConverter.GetBytes((ushort)StatusWord(card, axis)));
+                    image.AddRange(BitConverter.GetBytes((int)Math.Round(EncoderOf(card, axis, Now))));
+                    axis++;
+                }
+                else
+                {
+                    // Nothing is wired to the simulated modules' inputs: they read off.
+                    image.AddRange(new byte[(slave.InNum + 7) / 8]);
+                }
+            }
+            return image.ToArray();
+        }
+
+        /// <summary>
+        /// len (1 to 4) bytes of the TxPDO image from addr; beyond the image is an error.
+        /// </summary>
         public static short nmc_read_txpdo_extra(ushort CardNo, ushort port, ushort addr, ushort len, ref uint value)
         {
-            short result = OnCard(CardNo, card => card.IsBus ? OK : ERR);
-            if (result == OK) value = 0;
+            uint v = 0;
+            short result = OnCard(CardNo, card =>
+            {
+                byte[] image = TxPdo(card);
+                if (!card.IsBus || len < 1 || len > 4 || addr + len > image.Length) return ERR;
+                for (int i = len - 1; i >= 0; i--) v = v << 8 | image[addr + i];
+                return OK;
+            });
+            if (result == OK) value = v;
             return result;
         }
 
@@ -742,9 +804,10 @@ namespace DMC
         private const int LogLimit = 10000;
 
         /// <summary>
-        /// One bus frame of a node: 16 bytes it received (RX), then 16 it sent (TX). Each half holds
-        /// the node address, the cycle counter (4 bytes, low first), the drive's command (RX) or
-        /// encoder (TX) position (4 bytes) and whether the drive is enabled.
+        /// One bus frame of a node (its index in bus order, from 0, as the log reader lists them):
+        /// 16 bytes it received (RX), then 16 it sent (TX). Each half holds the node, the cycle
+        /// counter (4 bytes, low first), the drive's command (RX) or encoder (TX) position (4 bytes)
+        /// and whether the drive is enabled.
         /// </summary>
         private static byte[] Frame(Card card, ushort node, uint cycle)
         {
@@ -753,7 +816,7 @@ namespace DMC
             Slave drive = null;
             foreach (Slave slave in card.Slaves)
             {
-                if (slave.Address == node && slave.IsDrive) drive = slave;
+                if (slave.Address == node + 1 && slave.IsDrive) drive = slave;
                 if (slave.IsDrive && drive == null) axis++;
             }
             double now = Now;
@@ -1084,15 +1147,15 @@ namespace DMC
         }
 
         /// <summary>
-        /// The recording as the card hands it over: one line per sample interval (bus cycle, or
-        /// 500 µs without a bus, as the callers read it), per channel position then velocity as
-        /// 4-byte floats; a channel with bit 15 set is the encoder of the axis.
+        /// The recording as the card hands it over: one line per sample interval (the cycle of the
+        /// bus port, BusPort, or 500 µs without a bus, as the callers read it), per channel position
+        /// then velocity as 4-byte floats; a channel with bit 15 set is the encoder of the axis.
         /// </summary>
         private static byte[] TraceEncode(Card card, List<double[]> trace)
         {
             ushort[] channels = card.Bus.TraceChannels;
             if (trace == null || trace.Count == 0 || channels == null || channels.Length == 0) return new byte[0];
-            double interval = (card.IsBus ? CycleUs(card, 0) : 500) / 1e6;
+            double interval = (card.IsBus ? CycleUs(card, BusPort(card)) : 500) / 1e6;
             double span = trace[trace.Count - 1][0] - trace[0][0];
             int lines = (int)Math.Min(span / interval + 1, 10485760 / (8 * channels.Length));
             var stream = new MemoryStream();
