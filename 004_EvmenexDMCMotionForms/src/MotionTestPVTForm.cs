@@ -648,6 +648,8 @@ namespace Evmenex.DMCMotion.Forms
 
         private void dataGridView1_UserAddedRow(object sender, DataGridViewRowEventArgs e)
         {
+            // Mono raises DataBindingComplete only on binding; a row the user adds gets its defaults here.
+            DataDelayChanged();
 
         }
 

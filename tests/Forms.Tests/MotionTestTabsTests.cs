@@ -630,6 +630,31 @@ namespace Forms.Tests
             Close(main);
         }
 
+        [Fact]
+        public void PVTRowAddedInTheGridGetsItsDefaultsAndRuns()
+        {
+            MainForm main;
+            MotionControllerBase motion;
+            MotionTestPVTForm tab = OpenTab<MotionTestPVTForm>(0x3800, out main, out motion);
+            FlowLayoutPanel axes = Find<FlowLayoutPanel>(tab, "flowLayoutPanel1");
+            for (int i = 0; i < axes.Controls.Count; i++)
+                ((CheckBox)axes.Controls[i]).Checked = i == 0;
+            Call(tab, "button_clear_Click");
+            System.Data.DataTable table = (System.Data.DataTable)Get(tab, "_Table");
+            WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
+            // Going into the grid's new row, as a click does, adds a table row of empty cells.
+            DataGridView grid = Find<DataGridView>(tab, "dataGridView1");
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            Assert.NotEqual(0, table.Rows.Count);
+            WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
+            foreach (System.Data.DataRow row in table.Rows)
+                Assert.DoesNotContain(DBNull.Value, row.ItemArray);
+            Assert.Equal(0d, table.Rows[0]["Time"]);
+            Call(tab, "button_run_Click");
+            Assert.False(Find<Button>(tab, "button_run").Enabled);
+            Close(main);
+        }
+
         private static bool HasCard(int modelid)
         {
             MotionControllerManager manager = MotionControllerContext.Manager;
