@@ -65,7 +65,7 @@ namespace Evmenex.DMCMotion.Forms
                     AddTab(new MotionTestHomeLatchForm(motion));
                 if (motion.CompareFeature.Enabled)
                     AddTab(new MotionTestSingleAxisCompareForm(motion));
-                if (motion.CompareHFeature.Enabled)
+                if (motion.CompareHFeature.Enabled && motion.CompareHFeature.CompareExEnabled)
                     AddTab(new MotionTestHighCompareExForm(motion));
             }
         }

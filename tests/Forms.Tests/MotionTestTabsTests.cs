@@ -225,7 +225,7 @@ namespace Forms.Tests
             TabControl tabs = Find<TabControl>(test, "tabControl1");
             Assert.Equal(test.Tabs.Count, tabs.TabPages.Count);
             Assert.Equal("单轴测试", tabs.TabPages[0].Text);
-            Assert.Contains(test.Tabs, t => t is MotionTestHighCompareExForm);
+            Assert.DoesNotContain(test.Tabs, t => t is MotionTestHighCompareExForm);
             Assert.DoesNotContain(test.Tabs, t => t is MotionTestHighLatchExForm);
             foreach (MotionTestTabFormBase tab in test.Tabs)
             {
