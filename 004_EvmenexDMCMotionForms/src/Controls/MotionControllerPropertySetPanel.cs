@@ -567,7 +567,7 @@ namespace Evmenex.DMCMotion.Forms.Controls
                 }
                 if (!found)
                 {
-                    list.Add(new Choice(current, current.ToString()));
+                    list.Add(new Choice(current, current is LatchModes ? MotionControllerBase.LatchModeToString((LatchModes)current) : current.ToString()));
                 }
             }
             return list;
