@@ -306,6 +306,8 @@ namespace Evmenex.DMCMotion.EtherCAT
                         {
                             button_ok.Enabled = true;
                             button_cancel.Enabled = true;
+                            // The port list follows the new parent, so the next OK hangs on its port.
+                            if (this._Mode == EMode.ESlaveSelectAppend) InitComboBoxOutputPort();
                         });
                     }
                     catch (Exception)

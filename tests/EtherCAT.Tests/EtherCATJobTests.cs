@@ -300,6 +300,32 @@ namespace EtherCAT.Tests
             }
         }
 
+        [Fact]
+        public void SlaveAdd_ASecondOkChainsOntoTheSlaveJustAdded()
+        {
+            using (EtherCATConfigForm form = OpenConfigForm())
+            {
+                EcDevice dev = EtherCATContext.Device;
+                dev.ClearAllSlaves();
+                EtherCATContext.OnSlaveChanged();
+                SelectNode(form, dev);
+                OnDialog<SlaveAddForm>(dlg =>
+                {
+                    SlaveGroupListView list = Field<SlaveGroupListView>(dlg, "slaveGroupListView1");
+                    DataTableRowOf(list, "TS-IO4 Digital IO");
+                    Press(dlg, "button_ok");
+                    When(() => dev.Slaves.Count == 1 && Field<Button>(dlg, "button_ok").Enabled, () =>
+                    {
+                        DataTableRowOf(list, "TS-IO4 Digital IO");
+                        Press(dlg, "button_ok");
+                        When(() => dev.Slaves.Count == 2 && Field<Button>(dlg, "button_cancel").Enabled, () => Press(dlg, "button_cancel"));
+                    });
+                });
+                Call(form.TreeView, "Append");
+                Assert.Contains(dev.Slaves[0].Ports, p => p.IsOutput && p.ConnectedSlave == dev.Slaves[1]);
+            }
+        }
+
         static int RowOf(System.Data.DataTable table, Func<System.Data.DataRow, bool> match)
         {
             for (int i = 0; i < table.Rows.Count; i++)
