@@ -22,6 +22,7 @@ namespace Evmenex.DMCMotion.EtherCAT
         private ToolStripMenuItem toolStripMenuItem_project_close;
         private ToolStripMenuItem toolStripMenuItem_tools;
         private ToolStripMenuItem toolStripMenuItem_esi;
+        private ToolStripMenuItem toolStripMenuItem_advopt;
         private ToolStripMenuItem toolStripMenuItem_card;
         private ToolStripMenuItem toolStripMenuItem_download;
         private ToolStripMenuItem toolStripMenuItem_upload;
@@ -291,6 +292,12 @@ namespace Evmenex.DMCMotion.EtherCAT
             form.ShowDialog(this);
         }
 
+        private void toolStripMenuItem_advopt_Click(object sender, EventArgs e)
+        {
+            // The master's DC, advanced options, process image and axis map tabs
+            deviceEditor1.MasterTab.SetAdvOptVisible(true);
+        }
+
         private void toolStripMenuItem_download_Click(object sender, EventArgs e)
         {
             DownloadConfig();
@@ -320,6 +327,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.toolStripMenuItem_project_close = new ToolStripMenuItem();
             this.toolStripMenuItem_tools = new ToolStripMenuItem();
             this.toolStripMenuItem_esi = new ToolStripMenuItem();
+            this.toolStripMenuItem_advopt = new ToolStripMenuItem();
             this.toolStripMenuItem_card = new ToolStripMenuItem();
             this.toolStripMenuItem_download = new ToolStripMenuItem();
             this.toolStripMenuItem_upload = new ToolStripMenuItem();
@@ -351,9 +359,11 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.toolStripMenuItem_project_close.Text = "关闭工程";
             this.toolStripMenuItem_project_close.Click += new EventHandler(this.toolStripMenuItem_project_close_Click);
             this.toolStripMenuItem_tools.Text = "工具";
-            this.toolStripMenuItem_tools.DropDownItems.AddRange(new ToolStripItem[] { this.toolStripMenuItem_esi });
+            this.toolStripMenuItem_tools.DropDownItems.AddRange(new ToolStripItem[] { this.toolStripMenuItem_esi, this.toolStripMenuItem_advopt });
             this.toolStripMenuItem_esi.Text = "ESI管理器...";
             this.toolStripMenuItem_esi.Click += new EventHandler(this.toolStripMenuItem_esi_Click);
+            this.toolStripMenuItem_advopt.Text = "显示高级选项";
+            this.toolStripMenuItem_advopt.Click += new EventHandler(this.toolStripMenuItem_advopt_Click);
             this.toolStripMenuItem_card.Text = "控制卡";
             this.toolStripMenuItem_card.DropDownItems.AddRange(new ToolStripItem[] { this.toolStripMenuItem_download, this.toolStripMenuItem_upload, this.toolStripMenuItem_originalreset });
             this.toolStripMenuItem_download.Text = "下载配置";

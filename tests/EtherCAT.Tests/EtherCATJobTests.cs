@@ -505,6 +505,23 @@ namespace EtherCAT.Tests
         }
 
         [Fact]
+        public void Master_AdvancedTabsAreShownFromTheWindowMenu()
+        {
+            using (EtherCATConfigForm form = OpenConfigForm())
+            {
+                SelectNode(form, EtherCATContext.Device);
+                MasterTabControl master = form.DeviceEditor.MasterTab;
+                TabControl tabs = Field<TabControl>(master, "tabControl1");
+                int shown = tabs.TabPages.Count;
+                Assert.False(master.IsAdvOptVisible);
+                form.MainMenuStrip.Items.OfType<ToolStripMenuItem>().SelectMany(m => m.DropDownItems.OfType<ToolStripMenuItem>()).First(i => i.Text == "显示高级选项").PerformClick();
+                Assert.True(master.IsAdvOptVisible);
+                Assert.Equal(shown + 4, tabs.TabPages.Count);
+                form.Close();
+            }
+        }
+
+        [Fact]
         public void Master_CycleTimeDcAndAdvancedOptionsForAllSlaves()
         {
             using (EtherCATConfigForm form = OpenConfigForm())
