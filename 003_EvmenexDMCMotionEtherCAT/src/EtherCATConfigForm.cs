@@ -50,6 +50,8 @@ namespace Evmenex.DMCMotion.EtherCAT
             treeView1.Nodes.Add(_RootNode);
             etherCATTreeView1.UpdateTreeView(_RootNode);
             _RootNode.ExpandAll();
+            // The tree's menu is set once here, so the first right-click already shows it.
+            if (_RootNode.Nodes.Count > 0) etherCATTreeView1.OnMouseRightDown(_RootNode.Nodes[0]);
 
             EtherCATContext.SlaveChanged += EtherCATContext_SlaveChanged;
         }
