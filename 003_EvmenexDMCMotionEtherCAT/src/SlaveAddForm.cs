@@ -306,6 +306,14 @@ namespace Evmenex.DMCMotion.EtherCAT
                         {
                             button_ok.Enabled = true;
                             button_cancel.Enabled = true;
+                            // The port list follows the new parent, so the next OK hangs on its port;
+                            // the device picked stays picked for that OK.
+                            if (this._Mode == EMode.ESlaveSelectAppend)
+                            {
+                                this.comboBox_outputport.SelectedIndexChanged -= this.comboBox_outputport_SelectedIndexChanged;
+                                InitComboBoxOutputPort();
+                                this.comboBox_outputport.SelectedIndexChanged += this.comboBox_outputport_SelectedIndexChanged;
+                            }
                         });
                     }
                     catch (Exception)

@@ -311,6 +311,31 @@ namespace EtherCAT.Tests
             }
         }
 
+        [Fact]
+        public void SlaveAdd_ASecondOkChainsOntoTheSlaveJustAdded()
+        {
+            using (EtherCATConfigForm form = OpenConfigForm())
+            {
+                EcDevice dev = EtherCATContext.Device;
+                dev.ClearAllSlaves();
+                EtherCATContext.OnSlaveChanged();
+                SelectNode(form, dev);
+                OnDialog<SlaveAddForm>(dlg =>
+                {
+                    SlaveGroupListView list = Field<SlaveGroupListView>(dlg, "slaveGroupListView1");
+                    DataTableRowOf(list, "TS-IO4 Digital IO");
+                    Press(dlg, "button_ok");
+                    When(() => dev.Slaves.Count == 1 && Field<Button>(dlg, "button_ok").Enabled, () =>
+                    {
+                        Press(dlg, "button_ok");
+                        When(() => dev.Slaves.Count == 2 && Field<Button>(dlg, "button_cancel").Enabled, () => Press(dlg, "button_cancel"));
+                    });
+                });
+                Call(form.TreeView, "Append");
+                Assert.Contains(dev.Slaves[0].Ports, p => p.IsOutput && p.ConnectedSlave == dev.Slaves[1]);
+            }
+        }
+
         static int RowOf(System.Data.DataTable table, Func<System.Data.DataRow, bool> match)
         {
             for (int i = 0; i < table.Rows.Count; i++)
@@ -490,6 +515,23 @@ namespace EtherCAT.Tests
                 Field<NumericUpDown>(advTab, "numericUpDown_SDOAccess").Value = 3000;
                 Assert.True(servo.SettingsData.Settings.CheckSerialNo);
                 Assert.Equal(3000u, servo.SettingsData.Settings.MailboxAccessTimout);
+                form.Close();
+            }
+        }
+
+        [Fact]
+        public void Master_AdvancedTabsAreShownFromTheWindowMenu()
+        {
+            using (EtherCATConfigForm form = OpenConfigForm())
+            {
+                SelectNode(form, EtherCATContext.Device);
+                MasterTabControl master = form.DeviceEditor.MasterTab;
+                TabControl tabs = Field<TabControl>(master, "tabControl1");
+                int shown = tabs.TabPages.Count;
+                Assert.False(master.IsAdvOptVisible);
+                form.MainMenuStrip.Items.OfType<ToolStripMenuItem>().SelectMany(m => m.DropDownItems.OfType<ToolStripMenuItem>()).First(i => i.Text == "显示高级选项").PerformClick();
+                Assert.True(master.IsAdvOptVisible);
+                Assert.Equal(shown + 4, tabs.TabPages.Count);
                 form.Close();
             }
         }

@@ -225,7 +225,7 @@ namespace Forms.Tests
             TabControl tabs = Find<TabControl>(test, "tabControl1");
             Assert.Equal(test.Tabs.Count, tabs.TabPages.Count);
             Assert.Equal("单轴测试", tabs.TabPages[0].Text);
-            Assert.Contains(test.Tabs, t => t is MotionTestHighCompareExForm);
+            Assert.DoesNotContain(test.Tabs, t => t is MotionTestHighCompareExForm);
             Assert.DoesNotContain(test.Tabs, t => t is MotionTestHighLatchExForm);
             foreach (MotionTestTabFormBase tab in test.Tabs)
             {
@@ -646,6 +646,31 @@ namespace Forms.Tests
             WaitFor(() => Pos(motion, 0) > 99.999, 5);
             WaitStopped(motion, 0);
             Assert.Equal(100, Pos(motion, 0), 3);
+            Close(main);
+        }
+
+        [Fact]
+        public void PVTRowAddedInTheGridGetsItsDefaultsAndRuns()
+        {
+            MainForm main;
+            MotionControllerBase motion;
+            MotionTestPVTForm tab = OpenTab<MotionTestPVTForm>(0x3800, out main, out motion);
+            FlowLayoutPanel axes = Find<FlowLayoutPanel>(tab, "flowLayoutPanel1");
+            for (int i = 0; i < axes.Controls.Count; i++)
+                ((CheckBox)axes.Controls[i]).Checked = i == 0;
+            Call(tab, "button_clear_Click");
+            System.Data.DataTable table = (System.Data.DataTable)Get(tab, "_Table");
+            WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
+            // Going into the grid's new row, as a click does, adds a table row of empty cells.
+            DataGridView grid = Find<DataGridView>(tab, "dataGridView1");
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            Assert.NotEqual(0, table.Rows.Count);
+            WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
+            foreach (System.Data.DataRow row in table.Rows)
+                Assert.DoesNotContain(DBNull.Value, row.ItemArray);
+            Assert.Equal(0d, table.Rows[0]["Time"]);
+            Call(tab, "button_run_Click");
+            Assert.False(Find<Button>(tab, "button_run").Enabled);
             Close(main);
         }
 
