@@ -454,7 +454,7 @@ namespace Evmenex.DMCMotion.Forms
                                 {
                                     DataRow rowNew = latchTable.NewRow();
                                     latchTable.Rows.Add(rowNew);
-                                    latchTable.Rows[k]["Id"] = (k + 1).ToString();
+                                    latchTable.Rows[rowNum + k]["Id"] = (rowNum + k + 1).ToString();
                                 }
                             };
                             Invoke(rowNumDelegate);

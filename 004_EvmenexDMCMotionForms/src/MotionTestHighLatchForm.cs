@@ -827,7 +827,7 @@ namespace Evmenex.DMCMotion.Forms
                                         {
                                             DataRow dataRow = dt.NewRow();
                                             dt.Rows.Add(dataRow);
-                                            dt.Rows[j]["Id"] = (j + 1).ToString();
+                                            dt.Rows[rowNum + j]["Id"] = (rowNum + j + 1).ToString();
                                         }
                                     };
                                 }

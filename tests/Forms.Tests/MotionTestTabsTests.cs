@@ -758,6 +758,13 @@ namespace Forms.Tests
             Assert.Equal(MotionControllerResult.Success, motion.LatchGetFlag(0, ref flag));
             Assert.Equal(0, flag);
             Assert.Equal(0, values.Rows.Count);
+            // A run after the reset numbers its rows from 1 again.
+            Call(tab, "button_Run_Click");
+            WaitFor(() => values.Rows.Count >= 4);
+            Call(tab, "button_Stop_Click");
+            WaitStopped(motion, 0);
+            for (int i = 0; i < values.Rows.Count; i++)
+                Assert.Equal((i + 1).ToString(), Convert.ToString(values.Rows[i]["Id"]));
             Close(main);
         }
 
