@@ -5,6 +5,8 @@
 // TxPDO image (nmc_read_txpdo_extra, byte addresses from 0, little-endian): each slave's inputs in
 // bus order; a drive 6 bytes, its status word (2 bytes) then its actual (encoder) position (4 bytes);
 // an IO module one bit per input, (inputs + 7) / 8 bytes.
+// RxPDO image (nmc_write/read_rxpdo_extra): a byte image per port, little-endian, holding what the
+// program wrote; the rest reads 0.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -38,6 +40,7 @@ namespace DMC
             public List<byte[]> LogRecords = new List<byte[]>();
             public List<double[]> Trace;
             public List<double[]> AxisLog = new List<double[]>();
+            public Dictionary<ushort, byte[]> RxPdo = new Dictionary<ushort, byte[]>();
             public ushort[] TraceChannels;
             public double TraceStart;
             public Dictionary<ushort, int> TraceRead = new Dictionary<ushort, int>();
@@ -743,16 +746,39 @@ namespace DMC
             return result;
         }
 
+        /// <summary>
+        /// len (1 to 4) bytes of the port's RxPDO image from addr, little-endian; the image grows to
+        /// hold what is written.
+        /// </summary>
         public static short nmc_write_rxpdo_extra(ushort CardNo, ushort port, ushort addr, ushort len, uint value)
         {
-            return Put(CardNo, "nmc#rxpdo", Key(port, addr, len), value);
+            return OnCard(CardNo, card =>
+            {
+                if (!card.IsBus || len < 1 || len > 4) return ERR;
+                byte[] image;
+                card.Bus.RxPdo.TryGetValue(port, out image);
+                if (image == null || image.Length < addr + len) Array.Resize(ref image, addr + len);
+                for (int i = 0; i < len; i++) image[addr + i] = (byte)(value >> 8 * i);
+                card.Bus.RxPdo[port] = image;
+                return OK;
+            });
         }
 
+        /// <summary>
+        /// len (1 to 4) bytes of the port's RxPDO image from addr; what was never written reads 0.
+        /// </summary>
         public static short nmc_read_rxpdo_extra(ushort CardNo, ushort port, ushort addr, ushort len, ref uint value)
         {
-            object[] v;
-            short result = Take(CardNo, "nmc#rxpdo", Key(port, addr, len), out v);
-            if (v != null) value = (uint)v[0];
+            uint v = 0;
+            short result = OnCard(CardNo, card =>
+            {
+                if (!card.IsBus || len < 1 || len > 4) return ERR;
+                byte[] image;
+                card.Bus.RxPdo.TryGetValue(port, out image);
+                for (int i = len - 1; i >= 0; i--) v = v << 8 | (image != null && addr + i < image.Length ? image[addr + i] : 0u);
+                return OK;
+            });
+            if (result == OK) value = v;
             return result;
         }
 
