@@ -106,7 +106,7 @@ namespace DY.Drawing
             }
             if (ps.Count == 1)
             {
-                DrawPoint3D(g, pen.Color, points[0]);
+                DrawPoint(g, pen.Color, ps[0]);
                 return;
             }
             if (ps.Count > 1)
@@ -118,7 +118,11 @@ namespace DY.Drawing
         /// </summary>
         protected void DrawPoint3D(Graphics g, Color color, Point3D pt)
         {
-            PointF p = ToScreen(pt.X, pt.Y, pt.Z);
+            DrawPoint(g, color, ToScreen(pt.X, pt.Y, pt.Z));
+        }
+
+        private static void DrawPoint(Graphics g, Color color, PointF p)
+        {
             using (Brush brush = new SolidBrush(color))
             {
                 g.FillEllipse(brush, p.X - 3, p.Y - 3, 6, 6);
