@@ -1,5 +1,8 @@
-// Stand-in for the DY.Core library's message boxes: plain Windows Forms message boxes.
+// Stand-in for the DY.Core library's message boxes: plain Windows Forms message boxes, titled in the
+// chosen language (AppGlobalBase.AppCulture, else the thread's): Chinese for zh, English for any other.
+using System.Globalization;
 using System.Windows.Forms;
+using DY.Core.Localization;
 
 namespace DY.Core.Forms
 {
@@ -7,17 +10,23 @@ namespace DY.Core.Forms
     {
         public static void ShowErrorMessage(string msg)
         {
-            MessageBox.Show(msg, "错误", MessageBoxButtons.OK, MessageBoxIcon.Error);
+            MessageBox.Show(msg, Title("错误", "Error"), MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
 
         public static void ShowSystemMessage(string msg)
         {
-            MessageBox.Show(msg, "提示", MessageBoxButtons.OK, MessageBoxIcon.Information);
+            MessageBox.Show(msg, Title("提示", "Information"), MessageBoxButtons.OK, MessageBoxIcon.Information);
         }
 
         public static bool ShowSystemQuestion(string msg)
         {
-            return MessageBox.Show(msg, "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes;
+            return MessageBox.Show(msg, Title("提示", "Information"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes;
+        }
+
+        private static string Title(string zh, string en)
+        {
+            CultureInfo culture = AppGlobalBase.AppCulture ?? CultureInfo.CurrentUICulture;
+            return culture.TwoLetterISOLanguageName == "zh" ? zh : en;
         }
     }
 }
