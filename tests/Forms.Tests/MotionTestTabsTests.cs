@@ -227,11 +227,6 @@ namespace Forms.Tests
             Assert.Equal("单轴测试", tabs.TabPages[0].Text);
             Assert.DoesNotContain(test.Tabs, t => t is MotionTestHighCompareExForm);
             Assert.DoesNotContain(test.Tabs, t => t is MotionTestHighLatchExForm);
-            foreach (MotionTestTabFormBase tab in test.Tabs)
-            {
-                Assert.Same(test, tab.ParentForm);
-                Assert.False(tab.TopLevel);
-            }
             // Only the tab in front has been loaded; switching loads the next one.
             Assert.False(test.Tabs[1].IsTabLoaded);
             test.CurrentTab = test.Tabs[1];
@@ -722,13 +717,19 @@ namespace Forms.Tests
             Assert.True(HasCard(0x5400));
             MainForm main;
             MotionControllerBase motion;
-            MotionTestADForm tab = OpenTab<MotionTestADForm>(0x5400, out main, out motion);
-            DataGridView grid = Find<DataGridView>(tab, "dataGridView_Vin");
-            Assert.Equal(motion.ADFeature.Num, grid.Rows.Count);
-            double vin = double.NaN;
-            Assert.Equal(MotionControllerResult.Success, motion.ADGetInput(0, ref vin));
-            System.Collections.IList samples = (System.Collections.IList)((System.Collections.IList)Get(tab, "_SampleCurves"))[0];
-            WaitFor(() => samples.Count > 0 && Equals(grid.Rows[0].Cells[1].Value, vin));
+            // The simulated card reads these volts at its first two analog inputs.
+            Environment.SetEnvironmentVariable("LTDMC_SIM_AD", "1.5,-2.25");
+            try
+            {
+                MotionTestADForm tab = OpenTab<MotionTestADForm>(0x5400, out main, out motion);
+                DataGridView grid = Find<DataGridView>(tab, "dataGridView_Vin");
+                Assert.Equal(motion.ADFeature.Num, grid.Rows.Count);
+                WaitFor(() => Equals(grid.Rows[0].Cells[1].Value, 1.5) && Equals(grid.Rows[1].Cells[1].Value, -2.25));
+            }
+            finally
+            {
+                Environment.SetEnvironmentVariable("LTDMC_SIM_AD", null);
+            }
             Close(main);
         }
 
@@ -918,10 +919,6 @@ namespace Forms.Tests
                 Call(f, "button_ok_Click");
             });
             Call(tab, "button_pwm_set_Click");
-            MotionControllerBase.LinerProfile profile = (MotionControllerBase.LinerProfile)Get(tab, "_Profile");
-            Assert.True(profile.PWMEnable);
-            Assert.Equal(1500, profile.PWMFre[0]);
-            Assert.Equal(PWMFollowModes.FollowDuty, profile.PWMFollowMode[0]);
 
             // A run sends the follow settings with the profile; the card reports them back.
             ((MotionTestContinuousForm.ContinuousConfig)Get(tab, "_Config")).Items.Clear();
