@@ -18,11 +18,18 @@ namespace Evmenex.DMCMotion.Forms
             Application.SetCompatibleTextRenderingDefault(false);
 
             MotionContext.Init();
-            // The language chosen in MotionLanguageForm takes effect from the next start; none chosen is Chinese.
-            AppGlobalBase.AppCulture = new CultureInfo(MotionContext.IsLanguageCN ? "zh-CN" : MotionContext.Config.CultureName);
-            AppGlobalBase.SetCurrentCulture();
+            SetCulture();
 
             Application.Run(new MainForm());
+        }
+
+        /// <summary>
+        /// The language chosen in MotionLanguageForm takes effect from the next start; none chosen is Chinese.
+        /// </summary>
+        static void SetCulture()
+        {
+            AppGlobalBase.AppCulture = new CultureInfo(MotionContext.IsLanguageCN ? "zh-CN" : MotionContext.Config.CultureName);
+            AppGlobalBase.SetCurrentCulture();
         }
     }
 }

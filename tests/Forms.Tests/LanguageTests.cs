@@ -1,5 +1,6 @@
 using System;
 using System.Globalization;
+using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using DY.Core.Localization;
@@ -46,8 +47,8 @@ namespace Forms.Tests
         /// </summary>
         private static string[] MainWindowTexts()
         {
-            AppGlobalBase.AppCulture = new CultureInfo(MotionContext.IsLanguageCN ? "zh-CN" : MotionContext.Config.CultureName);
-            AppGlobalBase.SetCurrentCulture();
+            typeof(MainForm).Assembly.GetType("Evmenex.DMCMotion.Forms.Program")
+                .GetMethod("SetCulture", BindingFlags.NonPublic | BindingFlags.Static).Invoke(null, null);
             MotionContext.Config.OutputFormShow = false;
             MainForm main = new MainForm();
             try
