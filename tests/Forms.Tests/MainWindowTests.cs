@@ -189,11 +189,13 @@ namespace Forms.Tests
         {
             MotionControllerManager manager = MotionControllerContext.Manager;
             Assert.Equal(manager.Items.Count, Ui(() => ListView.Items.Count));
-            for (int i = 0; i < manager.Items.Count; i++)
+            // The simulated cards (test.runsettings): 0x3800, 0x3032 and 0x23032 with two drives each, 0x5400.
+            string[] labels = { "DMC3800-0", "DMC-E3032-1", "DMC-R3032-2", "DMC5400-3" };
+            int[] axes = { 8, 2, 2, 4 };
+            for (int i = 0; i < labels.Length; i++)
             {
-                MotionControllerBase motion = manager.Items[i];
-                Assert.Equal(motion.ControllerFeature.ModelName + "-" + i + (motion.SystemFeature.SimulateMode ? "(仿真)" : ""), ItemText(i));
-                Assert.Contains("轴数:" + motion.AxisFeature.AxisNum, Ui(() => ListView.Items[i].ToolTipText));
+                Assert.Equal(labels[i], ItemText(i));
+                Assert.Contains("轴数:" + axes[i] + "\r\n", Ui(() => ListView.Items[i].ToolTipText));
             }
             Assert.Equal(0x3800, manager.Items[0].ControllerFeature.ModelId);
             Assert.Equal("控制卡数:" + manager.Items.Count, Ui(() => Get<ToolStripStatusLabel>("toolStripStatusLabel_num").Text));
@@ -263,7 +265,7 @@ namespace Forms.Tests
                 typeof(Control).GetMethod("OnMouseClick", BindingFlags.Instance | BindingFlags.NonPublic)
                     .Invoke(box, new object[] { new MouseEventArgs(MouseButtons.Left, 1, pt.X + 2, pt.Y + 2, 0) })));
             Form lookup = WaitForOpenForm(f => f is MotionErrorCodeFindForm);
-            Assert.Equal(motion.GetErrorCodeDescription(1), Ui(() => Get<TextBox>("textBox_description", lookup).Text));
+            Assert.Equal("执行失败", Ui(() => Get<TextBox>("textBox_description", lookup).Text));
             Ui(() => lookup.Close());
             Ui(() => output.Close());
             Assert.False(MotionContext.Config.OutputFormShow);
@@ -272,12 +274,12 @@ namespace Forms.Tests
         [Fact]
         public void CardInfoShowsTheVersions()
         {
-            MotionControllerBase motion = Select(1);
+            Select(1);
             Post("toolStripMenuItem_info_Click", _Form, EventArgs.Empty);
             Form info = WaitForOpenForm(f => f is MotionInfoForm);
-            uint type = 0, sub = 0;
-            motion.GetCardSoftVersion(ref type, ref sub);
-            Assert.Equal("固件类型:" + type.ToString("X"), Ui(() => Get<Label>("label1", info).Text));
+            // The simulated 0x3032 card gives its type code and version 0x010000.
+            Assert.Equal("固件类型:3032", Ui(() => Get<Label>("label1", info).Text));
+            Assert.Equal("固件版本:65536", Ui(() => Get<Label>("label2", info).Text));
             Assert.Equal("卡号:1", Ui(() => Get<Label>("label5", info).Text));
             Ui(() => info.Close());
         }
