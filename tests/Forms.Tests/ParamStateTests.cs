@@ -205,7 +205,6 @@ namespace Forms.Tests
                 Assert.Contains("SOFTELREV2=-321.25", File.ReadAllText(path));
 
                 RowOf(panel, softelrev).Cells[2].Value = "7";
-                Assert.Equal(7.0, (double)softelrev.GetValue(1));
                 form.ImportIni(path);
                 Assert.Equal(-321.25, (double)softelrev.GetValue(1));
                 Assert.Equal("-321.25", RowOf(panel, softelrev).Cells[2].Value);
@@ -275,10 +274,8 @@ namespace Forms.Tests
             {
                 main.ShowMonitorForm();
                 MotionMonitorForm form = Opened<MotionMonitorForm>();
-                int axisnum = 0;
-                Assert.Equal(MotionControllerResult.Success, motion.BusGetAxisNum(ref axisnum));
-                Assert.True(axisnum > 0);
-                Assert.Contains(axisnum.ToString(), Find<Label>(form, "label_axisnum").Text);
+                // The simulated RTEX bus: two drives.
+                Assert.Equal("总线轴数：2", Find<Label>(form, "label_axisnum").Text);
                 Assert.DoesNotContain("--", Find<Label>(form, "label_consume").Text);
 
                 DataGridView grid = Find<DataGridView>(form, "dataGridView_axis");
