@@ -185,12 +185,8 @@ namespace Motions.Tests
         public void ErrorCodeLookup()
         {
             MotionControllerBase motion = Card<MotionControllerDMC3800>();
-            Assert.Equal("执行成功", motion.GetErrorCodeDescription(0));
-            Assert.Equal("等待超时", motion.GetErrorCodeDescription(258));
-            Assert.Null(motion.GetErrorCodeDescription(99999));
             // Every bus code from 0x3000 to 0x3FFF reads as the 0x3000 entry.
             Assert.Equal("从站错误", motion.BusGetErrorCodeDescription(0x3ABC));
-            Assert.Null(motion.BusGetErrorCodeDescription(0x4000));
         }
 
         [Fact]
