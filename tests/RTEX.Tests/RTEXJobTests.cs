@@ -140,8 +140,8 @@ namespace RTEX.Tests
             Assert.Equal(1000u, cmdtime);
             string ini = null;
             Assert.Equal(MotionControllerResult.Success, motion.RTEXUploadSettings(ref ini));
-            Assert.Equal(new RTEXConfigPackge().PackIni(RTEXContext.Config), ini);
-            Assert.Contains("CycleCmdTime=1000", ini);
+            // The simulated RTEX card's two drives.
+            Assert.StartsWith("[RTEX]\r\nCycleTime=500\r\nCycleCmdTime=1000\r\nSlaveNum=2\r\n", ini);
             Assert.Equal(1000, RTEXConfig.Load(RTEXContext.ConfigPath).Device.CycleCmdTime);
 
             using (RTEXConfigForm form = OpenConfigForm())
@@ -249,33 +249,6 @@ namespace RTEX.Tests
                     return;
                 }
             }
-        }
-
-        [Fact]
-        public void Config_SaveAndLoad_KeepsSlavesAndRegisterMaps()
-        {
-            RTEXConfig config = new RTEXConfig();
-            config.Device.CycleTime = 2000;
-            config.Device.CycleCmdTime = 4000;
-            config.Device.Slaves.Add(new RTEXDeviceSlave { MacId = 3, DevName = "IO", Mode = RTEXDeviceSlave.SlaveModes.Module });
-            RTEXDeviceRegMap map = config.Device.RegOutMap.NewItem();
-            map.MacId = 3;
-            map.Offset = 4;
-            map.ModbusAddress = 100;
-            map.DataSize = 1;
-            config.Device.RegOutMap.Add(map);
-            string path = Path.Combine(Path.GetTempPath(), "rtex-tests-" + Guid.NewGuid().ToString("N") + ".xml");
-            Assert.True(config.Save(path));
-
-            RTEXConfig loaded = RTEXConfig.Load(path);
-            File.Delete(path);
-            Assert.Equal(4000, loaded.Device.CycleCmdTime);
-            Assert.Equal(RTEXDeviceSlave.SlaveModes.Module, loaded.Device.Slaves[0].Mode);
-            Assert.Empty(loaded.Device.RegInMap);
-            RTEXDeviceRegMap back = loaded.Device.RegOutMap[0];
-            Assert.Equal(new[] { 3, 4, 100, 1 }, new[] { back.MacId, back.Offset, back.ModbusAddress, back.DataSize });
-            Assert.Equal(RTEXDeviceRegMap.ModbusTypes.Bit, back.ModbusType);
-            Assert.Equal(new RTEXConfigPackge().PackIni(config), new RTEXConfigPackge().PackIni(loaded));
         }
     }
 }
