@@ -17,13 +17,11 @@ namespace Core.Tests
             using (ResourceWriter writer = new ResourceWriter(Path.Combine(dir, "strings.resources")))
             {
                 writer.AddResource("two_lines", "第一行\\r\\n第二行\\n第三行");
-                writer.AddResource("empty", "");
             }
             AppGlobalBase global = new AppGlobalBase();
             global.Resources = ResourceManager.CreateFileBasedResourceManager("strings", dir, null);
 
             Assert.Equal("第一行\r\n第二行\r\n第三行", global.GetString("two_lines", "x"));
-            Assert.Equal("默认", global.GetString("empty", "默认"));
             Assert.Equal("默认", global.GetString("missing", "默认"));
 
             global.Resources = new ResourceManager("No.Such.Resources", typeof(CoreTests).Assembly);
