@@ -1,6 +1,5 @@
 // Stand-in for the DY.Core library's message boxes: plain Windows Forms message boxes, titled in the
-// chosen language (AppGlobalBase.AppCulture, else the thread's): Chinese for zh, English for any other.
-using System.Globalization;
+// chosen language (AppGlobalBase.AppCulture): Chinese for zh or none chosen, English for any other.
 using System.Windows.Forms;
 using DY.Core.Localization;
 
@@ -25,8 +24,7 @@ namespace DY.Core.Forms
 
         private static string Title(string zh, string en)
         {
-            CultureInfo culture = AppGlobalBase.AppCulture ?? CultureInfo.CurrentUICulture;
-            return culture.TwoLetterISOLanguageName == "zh" ? zh : en;
+            return AppGlobalBase.AppCulture == null || AppGlobalBase.AppCulture.TwoLetterISOLanguageName == "zh" ? zh : en;
         }
     }
 }
