@@ -250,12 +250,17 @@ namespace Evmenex.DMCMotion.EtherCAT
             etherCATTreeView1.DoEdit();
         }
 
-        private void treeView1_NodeMouseClick(object sender, TreeNodeMouseClickEventArgs e)
+        /// <summary>
+        /// The right button's press selects the node under it before the context menu opens
+        /// (the menu is built from the selection).
+        /// </summary>
+        private void treeView1_MouseDown(object sender, MouseEventArgs e)
         {
-            if (e.Button == MouseButtons.Right)
+            TreeNode node = treeView1.GetNodeAt(e.X, e.Y);
+            if (e.Button == MouseButtons.Right && node != null)
             {
-                treeView1.SelectedNode = e.Node;
-                etherCATTreeView1.OnMouseRightDown(e.Node);
+                treeView1.SelectedNode = node;
+                etherCATTreeView1.OnMouseRightDown(node);
             }
         }
 
@@ -393,7 +398,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             this.treeView1.ImageList = this.imageList1;
             this.treeView1.Name = "treeView1";
             this.treeView1.AfterSelect += new TreeViewEventHandler(this.treeView1_AfterSelect);
-            this.treeView1.NodeMouseClick += new TreeNodeMouseClickEventHandler(this.treeView1_NodeMouseClick);
+            this.treeView1.MouseDown += new MouseEventHandler(this.treeView1_MouseDown);
             this.treeView1.NodeMouseDoubleClick += new TreeNodeMouseClickEventHandler(this.treeView1_NodeMouseDoubleClick);
             // 
             // etherCATTreeView1: holds the bus menu and logic, it draws nothing itself

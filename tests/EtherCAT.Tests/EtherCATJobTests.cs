@@ -814,5 +814,24 @@ namespace EtherCAT.Tests
                 form.Close();
             }
         }
+
+        [Fact]
+        public void RightPress_OnASlaveWhileTheMasterIsSelected_OpensTheSlavesMenu()
+        {
+            using (EtherCATConfigForm form = OpenConfigForm())
+            {
+                EcDevice dev = ServoAndIOBus();
+                SelectNode(form, dev);
+                TreeView tv = Field<TreeView>(form, "treeView1");
+                TreeNode io = tv.Nodes[0].Nodes[0].Nodes[1];
+                Call(tv, "OnMouseDown", new MouseEventArgs(MouseButtons.Right, 1, io.Bounds.X + 2, io.Bounds.Y + 2, 0));
+                Assert.Same(io, tv.SelectedNode);
+
+                Call(form.TreeView, "contextMenuStrip1_Opening", tv.ContextMenuStrip, new System.ComponentModel.CancelEventArgs());
+                Assert.True(Field<ToolStripMenuItem>(form.TreeView, "toolStripMenuItem_slaveremove").Available);
+                Assert.False(Field<ToolStripMenuItem>(form.TreeView, "toolStripMenuItem_scan").Available);
+                form.Close();
+            }
+        }
     }
 }
