@@ -130,6 +130,8 @@ namespace Evmenex.DMCMotion.EtherCAT
         private void RefreshTree()
         {
             etherCATTreeView1.UpdateTreeView();
+            // Mono keeps a selected node whose master node was removed: the root takes its place.
+            if (treeView1.SelectedNode != null && treeView1.SelectedNode.TreeView == null) treeView1.SelectedNode = _RootNode;
             _RootNode.ExpandAll();
             etherCATTreeView1.DoEdit();
         }
@@ -272,7 +274,8 @@ namespace Evmenex.DMCMotion.EtherCAT
         private void toolStripMenuItem_project_open_Click(object sender, EventArgs e)
         {
             etherCATTreeView1.OpenProject();
-            _RootNode.ExpandAll();
+            // A failed open leaves the configuration reset: the tree shows what it holds now.
+            RefreshTree();
         }
 
         private void toolStripMenuItem_project_save_Click(object sender, EventArgs e)
