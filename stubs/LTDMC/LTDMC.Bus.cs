@@ -222,7 +222,7 @@ namespace DMC
                 var eni = new StringBuilder("<EtherCATConfig><Config>");
                 foreach (Slave slave in card.Slaves)
                 {
-                    eni.AppendFormat("<Slave><Info><VendorId>#x{0:X8}</VendorId><ProductCode>#x{1:X8}</ProductCode><RevisionNo>#x00000001</RevisionNo></Info></Slave>", slave.VendorId, slave.ProductCode);
+                    eni.AppendFormat("<Slave><Info><VendorId>#x{0:X8}</VendorId><ProductCode>#x{1:X8}</ProductCode><RevisionNo>#x{2:X8}</RevisionNo></Info></Slave>", slave.VendorId, slave.ProductCode, slave.RevisionNo);
                 }
                 card.Files[FileKey(202, null)] = Encoding.UTF8.GetBytes(eni.Append("</Config></EtherCATConfig>").ToString());
                 return OK;

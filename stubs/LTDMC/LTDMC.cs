@@ -2,9 +2,10 @@
 // It simulates the cards inside this process, so the programs run without the hardware:
 //   LTDMC_SIM_CARDS   card type codes, ids in order, e.g. "0x3800,0x3032,0x23032" (the default)
 //   LTDMC_SIM_SLAVES  bus slaves of each bus card: "drive" or "io:IN/OUT" items, default "drive,drive";
-//                     an item may end in "@VENDOR:PRODUCT", the slave's vendor id and product code
-//                     (decimal or 0x-hex; else vendor 0x1, product 0x1 for a drive, 0x2 for an IO
-//                     module), e.g. "drive@0x999:0x10001,io:8/8@0x999:0x20001"
+//                     an item may end in "@VENDOR:PRODUCT" or "@VENDOR:PRODUCT:REVISION", the slave's
+//                     vendor id, product code and revision (decimal or 0x-hex; else vendor 0x1, product
+//                     0x1 for a drive, 0x2 for an IO module; revision 1 when left out),
+//                     e.g. "drive@0x999:0x10001,io:8/8@0x999:0x20001,drive@0x5A7:0x30010:3"
 //   LTDMC_SIM_AD      volts at the analog inputs, one value a channel in order, e.g. "1.5,-2.25";
 //                     a channel not given reads 0 V
 //   LTDMC_SIM_BUS_ERRORS  bus error codes (port 0) set at dmc_board_init: "cardId:code" items, the code
@@ -94,6 +95,7 @@ namespace DMC
             public ushort Address;
             public uint VendorId;
             public uint ProductCode;
+            public uint RevisionNo;
         }
 
         private static List<Card> Cards
@@ -199,8 +201,9 @@ namespace DMC
                     string[] parts = item.Trim().ToLowerInvariant().Split('@');
                     string text = parts[0];
                     string[] ids = parts.Length == 2 ? parts[1].Split(':') : new string[0];
-                    uint vendor = 1, product = 0;
-                    bool identified = ids.Length == 2 && Number(ids[0], out vendor) && Number(ids[1], out product);
+                    uint vendor = 1, product = 0, revision = 1;
+                    bool identified = (ids.Length == 2 || ids.Length == 3) && Number(ids[0], out vendor) && Number(ids[1], out product)
+                        && (ids.Length == 2 || Number(ids[2], out revision));
                     if (text.StartsWith("io"))
                     {
                         slave.IsDrive = false;
@@ -213,6 +216,7 @@ namespace DMC
                     }
                     slave.VendorId = identified ? vendor : 1;
                     slave.ProductCode = identified ? product : slave.IsDrive ? 1u : 2u;
+                    slave.RevisionNo = identified ? revision : 1;
                     card.Slaves.Add(slave);
                 }
             }
