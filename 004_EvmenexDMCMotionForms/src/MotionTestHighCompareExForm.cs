@@ -137,7 +137,7 @@ namespace Evmenex.DMCMotion.Forms
         private System.Windows.Forms.TextBox textBox_currentpoint;
         private System.Windows.Forms.Label label11;
 
-        private System.Windows.Forms.DataGridView dataGridView1;
+        private Evmenex.DMCMotion.Forms.Controls.DataGridViewEx dataGridView1;
 
         private System.Windows.Forms.NumericUpDown numericUpDown_linernum;
         private System.Windows.Forms.NumericUpDown numericUpDown_linerinc;
@@ -197,7 +197,7 @@ namespace Evmenex.DMCMotion.Forms
             this.label12 = new System.Windows.Forms.Label();
             this.textBox_currentpoint = new System.Windows.Forms.TextBox();
             this.label11 = new System.Windows.Forms.Label();
-            this.dataGridView1 = new System.Windows.Forms.DataGridView();
+            this.dataGridView1 = new Evmenex.DMCMotion.Forms.Controls.DataGridViewEx();
             this.numericUpDown_linernum = new System.Windows.Forms.NumericUpDown();
             this.numericUpDown_linerinc = new System.Windows.Forms.NumericUpDown();
             this.numericUpDown_linerpos = new System.Windows.Forms.NumericUpDown();

@@ -22,7 +22,7 @@ namespace Evmenex.DMCMotion.Forms
             this.pvtCurveViewControl3 = new Evmenex.DMCMotion.Forms.Controls.PVTCurveViewControl();
             this.pvtCurveViewControl2 = new Evmenex.DMCMotion.Forms.Controls.PVTCurveViewControl();
             this.pvtCurveViewControl1 = new Evmenex.DMCMotion.Forms.Controls.PVTCurveViewControl();
-            this.dataGridView1 = new System.Windows.Forms.DataGridView();
+            this.dataGridView1 = new Evmenex.DMCMotion.Forms.Controls.DataGridViewEx();
             this.groupBox1 = new System.Windows.Forms.GroupBox();
             this.numericUpDownEx2 = new Evmenex.DMCMotion.Forms.Controls.NumericUpDownEx();
             this.label3 = new System.Windows.Forms.Label();
@@ -224,7 +224,7 @@ namespace Evmenex.DMCMotion.Forms
         private Evmenex.DMCMotion.Forms.Controls.PVTCurveViewControl pvtCurveViewControl2;
         private Evmenex.DMCMotion.Forms.Controls.PVTCurveViewControl pvtCurveViewControl1;
         private System.Windows.Forms.FlowLayoutPanel flowLayoutPanel1;
-        private System.Windows.Forms.DataGridView dataGridView1;
+        private Evmenex.DMCMotion.Forms.Controls.DataGridViewEx dataGridView1;
         private System.Windows.Forms.GroupBox groupBox1;
         private System.Windows.Forms.Label label1;
         private Evmenex.DMCMotion.Forms.Controls.ComboBoxEx comboBox_mode;

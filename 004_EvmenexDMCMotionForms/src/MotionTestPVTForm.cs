@@ -648,8 +648,6 @@ namespace Evmenex.DMCMotion.Forms
 
         private void dataGridView1_UserAddedRow(object sender, DataGridViewRowEventArgs e)
         {
-            // Mono raises DataBindingComplete only on binding; a row the user adds gets its defaults here.
-            DataDelayChanged();
 
         }
 
