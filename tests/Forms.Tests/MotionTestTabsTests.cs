@@ -664,27 +664,10 @@ namespace Forms.Tests
             foreach (System.Data.DataRow row in table.Rows)
                 Assert.DoesNotContain(DBNull.Value, row.ItemArray);
             Assert.Equal(0d, table.Rows[0]["Time"]);
-            Call(tab, "button_run_Click");
-            Assert.False(Find<Button>(tab, "button_run").Enabled);
-            Close(main);
-        }
-
-        [Fact]
-        public void PVTCurrentRowDeletedInTheGridLeavesTheCellOnARowAndRuns()
-        {
-            MainForm main;
-            MotionControllerBase motion;
-            MotionTestPVTForm tab = OpenTab<MotionTestPVTForm>(0x3800, out main, out motion);
-            FlowLayoutPanel axes = Find<FlowLayoutPanel>(tab, "flowLayoutPanel1");
-            for (int i = 0; i < axes.Controls.Count; i++)
-                ((CheckBox)axes.Controls[i]).Checked = i == 0;
-            Call(tab, "button_clear_Click");
-            System.Data.DataTable table = (System.Data.DataTable)Get(tab, "_Table");
-            DataGridView grid = Find<DataGridView>(tab, "dataGridView1");
-            for (int i = 0; i < 2; i++)
-                grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            // A second row, the current one, selected by its header and deleted by the Delete key:
+            // the current cell stays on a row that is left.
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
             WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
-            // The last row, the current one, selected by its header and deleted by the Delete key.
             grid.Rows[1].Selected = true;
             typeof(DataGridView).GetMethod("ProcessDeleteKey", All).Invoke(grid, new object[] { Keys.Delete });
             Assert.Single(table.Rows);
