@@ -174,7 +174,8 @@ namespace DMC
 
         private static void FinishPath(Card card, Path path, double at)
         {
-            double[] final = path.At(at);
+            // A path run to its end stands on its end point, not a rounding short of it.
+            double[] final = at >= path.End ? path.Shape(path.Length) : path.At(at);
             for (int j = 0; j < path.Axes.Length; j++)
             {
                 Axis a = card.Axes[path.Axes[j]];

@@ -170,12 +170,12 @@ Public Class Form1Tests
         Dim form = Open()
         Try
             Press(form, "button7")
-            Assert.True(WaitFor(Function() Shows(form, "textBox1", "0"), 5))
+            Assert.True(WaitFor(Function() Shows(form, "textBox1", "0"), 2))
             RunLine(form)
             ' The simulated latch input fires at every 10000 counts: 10000 and 20000.
-            Assert.True(WaitFor(Function() Shows(form, "textBox1", "2"), 5))
+            Assert.True(WaitFor(Function() Shows(form, "textBox1", "2"), 2))
             Press(form, "button3")
-            Assert.True(WaitFor(Function() Shows(form, "textBox1", "0"), 5))
+            Assert.True(WaitFor(Function() Shows(form, "textBox1", "0"), 2))
         Finally
             form.Close()
         End Try
