@@ -233,6 +233,8 @@ namespace EtherCAT.Tests
             Func<Form, FileDialog> owner = f => f.GetType().GetField("owner", flags)?.GetValue(f) as FileDialog;
             OnDialogWhere(f => owner(f) != null, f =>
             {
+                // Into the file's folder first: the one the dialog starts in may be gone (Mono keeps the last one used).
+                typeof(FileDialog).GetMethod("SetFileAndDirectory", flags).Invoke(owner(f), new object[] { file });
                 ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", flags).GetValue(owner(f))).Text = file;
                 ((Button)typeof(FileDialog).GetField("openSaveButton", flags).GetValue(owner(f))).PerformClick();
             });

@@ -244,6 +244,8 @@ namespace RTEX.Tests
                 {
                     timer.Stop();
                     BindingFlags flags = BindingFlags.NonPublic | BindingFlags.Instance;
+                    // Into the file's folder first: the one the dialog starts in may be gone (Mono keeps the last one used).
+                    typeof(FileDialog).GetMethod("SetFileAndDirectory", flags).Invoke(dialog, new object[] { file });
                     ((ComboBox)typeof(FileDialog).GetField("fileNameComboBox", flags).GetValue(dialog)).Text = file;
                     ((Button)typeof(FileDialog).GetField("openSaveButton", flags).GetValue(dialog)).PerformClick();
                     return;
