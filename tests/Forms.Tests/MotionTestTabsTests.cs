@@ -1,4 +1,4 @@
-using System;
+﻿using System;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
@@ -656,25 +656,42 @@ namespace Forms.Tests
             Call(tab, "button_clear_Click");
             System.Data.DataTable table = (System.Data.DataTable)Get(tab, "_Table");
             WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
-            // Going into the grid's new row, as a click does, adds a table row of empty cells.
+            // A value typed into the grid's new row, as a click and keys do, adds a table row
+            // that gets the defaults in its other cells.
             DataGridView grid = Find<DataGridView>(tab, "dataGridView1");
-            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
-            Assert.NotEqual(0, table.Rows.Count);
+            TypeIntoNewRow(grid, "500");
+            Assert.Single(table.Rows);
             WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
             foreach (System.Data.DataRow row in table.Rows)
                 Assert.DoesNotContain(DBNull.Value, row.ItemArray);
             Assert.Equal(0d, table.Rows[0]["Time"]);
-            // A second row, the current one, selected by its header and deleted by the Delete key:
-            // the current cell stays on a row that is left.
+            // A new row left untouched is dropped again.
             grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
-            WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
-            grid.Rows[1].Selected = true;
-            typeof(DataGridView).GetMethod("ProcessDeleteKey", All).Invoke(grid, new object[] { Keys.Delete });
+            grid.CurrentCell = grid.Rows[0].Cells["Axis0_Pos"];
             Assert.Single(table.Rows);
+            // Three rows selected by their headers, the current one among them, and the Delete
+            // key: all three go, and the current cell stays on the row that is left.
+            for (int i = 1; i <= 3; i++)
+                TypeIntoNewRow(grid, (i * 1000).ToString());
+            WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
+            grid.CurrentCell = grid.Rows[1].Cells["Axis0_Pos"];
+            for (int i = 1; i <= 3; i++)
+                grid.Rows[i].Selected = true;
+            typeof(Control).GetMethod("OnKeyDown", All).Invoke(grid, new object[] { new KeyEventArgs(Keys.Delete) });
+            Assert.Single(table.Rows);
+            Assert.Equal(500d, table.Rows[0]["Axis0_Pos"]);
             Assert.Equal(0, grid.CurrentCell.RowIndex);
             Call(tab, "button_run_Click");
             Assert.False(Find<Button>(tab, "button_run").Enabled);
             Close(main);
+        }
+
+        private static void TypeIntoNewRow(DataGridView grid, string text)
+        {
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = text;
+            grid.EndEdit();
         }
 
         private static bool HasCard(int modelid)

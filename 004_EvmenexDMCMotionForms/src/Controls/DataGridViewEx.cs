@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Windows.Forms;
@@ -9,9 +10,10 @@ namespace Evmenex.DMCMotion.Forms.Controls
     /// 绑定DataTable、可由用户增删行的表格
     /// </summary>
     /// <remarks>
-    /// Under Mono, a move into the new row first adds a real row to the table, and
-    /// DataBindingComplete follows each change of the table as under .NET. Mono's own new row
-    /// drops the typed values, and its DataBindingComplete comes only on binding.
+    /// Under Mono, a move into the new row first adds a real row to the table, which goes again
+    /// when the user leaves it untouched, and DataBindingComplete follows each change of the
+    /// table as under .NET. Mono's own new row drops the typed values, and its
+    /// DataBindingComplete comes only on binding.
     /// </remarks>
     public class DataGridViewEx : DataGridView
     {
@@ -19,13 +21,21 @@ namespace Evmenex.DMCMotion.Forms.Controls
 
         private DataView _View = null;
 
+        // 移入新行时加入的表行, 用户输入后为空
+        private DataRow _AddedRow = null;
+
         protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
         {
             DataTable table = this.DataSource as DataTable;
 
             if (!IsMono || table == null || rowIndex < 0 || rowIndex != this.NewRowIndex)
             {
-                return base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+                bool moved = base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+
+                // A row left untouched is dropped, as .NET drops its new row.
+                if (moved && _AddedRow != null && (rowIndex < 0 || BoundRow(rowIndex) != _AddedRow)) DropAddedRow();
+
+                return moved;
             }
 
             // While the grid follows a change of the table, Mono moves the current cell on its
@@ -50,10 +60,78 @@ namespace Evmenex.DMCMotion.Forms.Controls
 
             if (!EndEdit() || keyedafteredit) return false;
 
-            table.Rows.Add(table.NewRow());
+            // The row added before is still untouched: the new row stays where it is.
+            if (_AddedRow != null) return false;
+
+            _AddedRow = table.NewRow();
+            table.Rows.Add(_AddedRow);
 
             // The new table row stands where the new row was.
             return base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
+        }
+
+        protected override void OnCellValueChanged(DataGridViewCellEventArgs e)
+        {
+            // A value typed into the added row keeps it.
+            if (_AddedRow != null && e.RowIndex >= 0 && BoundRow(e.RowIndex) == _AddedRow) _AddedRow = null;
+
+            base.OnCellValueChanged(e);
+        }
+
+        protected override void OnLeave(EventArgs e)
+        {
+            base.OnLeave(e);
+
+            DropAddedRow();
+        }
+
+        protected override bool ProcessDataGridViewKey(KeyEventArgs e)
+        {
+            if (IsMono && e.KeyCode == Keys.Escape && !this.IsCurrentCellInEditMode && DropAddedRow()) return true;
+
+            // Mono's own delete reads its selection again after each row, and the selection
+            // shrinks when the current row goes: the rows are deleted from a copy of it.
+            if (IsMono && e.KeyCode == Keys.Delete && this.AllowUserToDeleteRows && this.DataSource is DataTable && this.SelectedRows.Count > 0 && !this.IsCurrentCellInEditMode)
+            {
+                List<DataRow> rows = new List<DataRow>();
+
+                foreach (DataGridViewRow row in this.SelectedRows)
+                {
+                    if (!row.IsNewRow) rows.Add(BoundRow(row.Index));
+                }
+
+                foreach (DataRow row in rows) row.Delete();
+
+                return true;
+            }
+
+            return base.ProcessDataGridViewKey(e);
+        }
+
+        private DataRow BoundRow(int rowIndex)
+        {
+            DataRowView view = rowIndex < this.Rows.Count ? this.Rows[rowIndex].DataBoundItem as DataRowView : null;
+
+            return view == null ? null : view.Row;
+        }
+
+        /// <summary>
+        /// 移除移入新行时加入、用户未输入的表行
+        /// </summary>
+        private bool DropAddedRow()
+        {
+            DataRow row = _AddedRow;
+
+            // A value being typed is committed first, and keeps the row.
+            if (row == null || this.IsCurrentCellDirty && (!EndEdit() || _AddedRow == null)) return false;
+
+            _AddedRow = null;
+
+            if (row.RowState == DataRowState.Detached) return false;
+
+            row.Table.Rows.Remove(row);
+
+            return true;
         }
 
         protected override void OnDataBindingComplete(DataGridViewBindingCompleteEventArgs e)
