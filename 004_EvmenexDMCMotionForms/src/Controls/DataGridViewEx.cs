@@ -11,9 +11,9 @@ namespace Evmenex.DMCMotion.Forms.Controls
     /// </summary>
     /// <remarks>
     /// Under Mono, a move into the new row first adds a real row to the table, which goes again
-    /// when the user leaves it untouched, and DataBindingComplete follows each change of the
-    /// table as under .NET. Mono's own new row drops the typed values, and its
-    /// DataBindingComplete comes only on binding.
+    /// when the user leaves it untouched (another row, Escape, focus or window leaving), and
+    /// DataBindingComplete follows each change of the table as under .NET. Mono's own new row
+    /// drops the typed values, and its DataBindingComplete comes only on binding.
     /// </remarks>
     public class DataGridViewEx : DataGridView
     {
@@ -33,7 +33,7 @@ namespace Evmenex.DMCMotion.Forms.Controls
                 bool moved = base.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick);
 
                 // A row left untouched is dropped, as .NET drops its new row.
-                if (moved && _AddedRow != null && (rowIndex < 0 || BoundRow(rowIndex) != _AddedRow)) DropAddedRow();
+                if (moved && _AddedRow != null && rowIndex >= 0 && BoundRow(rowIndex) != _AddedRow) DropAddedRow();
 
                 return moved;
             }
@@ -78,10 +78,11 @@ namespace Evmenex.DMCMotion.Forms.Controls
             base.OnCellValueChanged(e);
         }
 
-        protected override void OnLeave(EventArgs e)
+        protected override void OnValidating(CancelEventArgs e)
         {
-            base.OnLeave(e);
+            base.OnValidating(e);
 
+            // Focus leaving the grid, or its window closing, validates it.
             DropAddedRow();
         }
 
