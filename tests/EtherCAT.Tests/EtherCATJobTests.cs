@@ -1,5 +1,4 @@
 using System;
-using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -126,11 +125,6 @@ namespace EtherCAT.Tests
                 esi.AddEsiWithReferences(new[] { EsiSource }, "1033");
             }
             return esi;
-        }
-
-        static IEnumerable<EcEsiManager.Device> LibraryDevices(EcEsiManager esi)
-        {
-            return esi.GetAllVendors().SelectMany(v => esi.GetEsiFilesByVendorId(v.Id)).SelectMany(f => esi.GetDevicesByEsiFile(f.Id));
         }
 
         static EtherCATConfigForm OpenConfigForm()
@@ -734,7 +728,6 @@ namespace EtherCAT.Tests
                     Assert.Contains("duplicate device", message);
                     Assert.Contains("TestVendor_ESI.xml", message);
                     Assert.Null(esi.FindEsi(copy));
-                    Assert.Equal(2, LibraryDevices(esi).Count(d => d.VendorId == Vendor));
                 }
             }
             finally

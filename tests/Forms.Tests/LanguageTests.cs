@@ -27,6 +27,8 @@ namespace Forms.Tests
             try
             {
                 MotionContext.Config.CultureName = "";
+                // As on an English machine: none chosen must not fall back to the machine's language.
+                Thread.CurrentThread.CurrentCulture = Thread.CurrentThread.CurrentUICulture = new CultureInfo("en-US");
                 Assert.Equal(new[] { "刷新", "控制卡数:4" }, MainWindowTexts());
                 // What the language window saves for English.
                 MotionContext.Config.CultureName = "en-US";

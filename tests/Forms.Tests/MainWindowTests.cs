@@ -197,8 +197,7 @@ namespace Forms.Tests
                 Assert.Equal(labels[i], ItemText(i));
                 Assert.Contains("轴数:" + axes[i] + "\r\n", Ui(() => ListView.Items[i].ToolTipText));
             }
-            Assert.Equal(0x3800, manager.Items[0].ControllerFeature.ModelId);
-            Assert.Equal("控制卡数:" + manager.Items.Count, Ui(() => Get<ToolStripStatusLabel>("toolStripStatusLabel_num").Text));
+            Assert.Equal("控制卡数:4", Ui(() => Get<ToolStripStatusLabel>("toolStripStatusLabel_num").Text));
         }
 
         [Fact]

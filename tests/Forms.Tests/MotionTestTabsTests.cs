@@ -731,7 +731,8 @@ namespace Forms.Tests
             {
                 MotionTestADForm tab = OpenTab<MotionTestADForm>(0x5400, out main, out motion);
                 DataGridView grid = Find<DataGridView>(tab, "dataGridView_Vin");
-                Assert.Equal(motion.ADFeature.Num, grid.Rows.Count);
+                // The 0x5400 has eight analog inputs.
+                Assert.Equal(8, grid.Rows.Count);
                 WaitFor(() => Equals(grid.Rows[0].Cells[1].Value, 1.5) && Equals(grid.Rows[1].Cells[1].Value, -2.25));
             }
             finally

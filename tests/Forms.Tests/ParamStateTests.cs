@@ -279,7 +279,7 @@ namespace Forms.Tests
                 Assert.DoesNotContain("--", Find<Label>(form, "label_consume").Text);
 
                 DataGridView grid = Find<DataGridView>(form, "dataGridView_axis");
-                Assert.Equal(motion.AxisFeature.AxisNum, grid.Rows.Count);
+                Assert.Equal(2, grid.Rows.Count);
                 Label buserror = Find<Label>(form, "label_buserror");
                 Assert.Equal("总线错误码：0x001A", buserror.Text);
                 Find<Button>(form, "button_clearbuserror").PerformClick();

@@ -180,10 +180,9 @@ namespace RTEX.Tests
                 read.PerformClick();
                 Assert.Equal(-1234m, value.Value);
 
-                uint attr = 0;
-                Assert.Equal(MotionControllerResult.Success, motion.RTEXReadParamterAttr(1, 0x1000, 2, ref attr));
+                // The simulated drive's parameters are readable and writable: attributes 3.
                 Field<Button>(form, "button_read_attr").PerformClick();
-                Assert.Equal((decimal)attr, value.Value);
+                Assert.Equal(3m, value.Value);
             }
         }
 
