@@ -126,7 +126,8 @@ namespace DMC
                     tdec *= k;
                     ramp = length;
                 }
-                path.Cruise = (length - ramp) / vel;
+                // A move of length 0 has no ramp and no cruise: it ends as it starts.
+                path.Cruise = length > ramp ? (length - ramp) / vel : 0;
             }
             path.Vel = vel;
             path.Tacc = tacc;
