@@ -390,6 +390,11 @@ namespace Forms.Tests
             bool[] selected = (bool[])Row(tab, "_AxisProfiles", "SelectedAxis").Value;
             Assert.Equal(new[] { false, false, false, false, false, false, true, true }, selected);
 
+            // The right-clicked value cell (axis 7's target) is in edit mode, untouched, when the batch values come.
+            DataGridView grid = Find<MotionControllerPropertySetPanel>(tab, "motionControllerPropertySetPanel1").DataGridView;
+            foreach (DataGridViewRow row in grid.Rows)
+                if (row.Tag == Row(tab, "_AxisProfiles", "TargetPos")) grid.CurrentCell = row.Cells[8];
+            Assert.True(grid.IsCurrentCellInEditMode);
             OnDialog<MotionTestSingleAxisMutiSetForm>(f =>
             {
                 Find<NumericUpDown>(f, "numericUpDown_pos").Value = 123;

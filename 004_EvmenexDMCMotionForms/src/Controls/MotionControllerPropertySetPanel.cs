@@ -142,7 +142,8 @@ namespace Evmenex.DMCMotion.Forms.Controls
         /// </summary>
         public void RefreshUI()
         {
-            if (dataGridView1.IsCurrentCellInEditMode)
+            // 只提交输入过的编辑；Mono右击单元格即打开编辑，未改动的旧文本不能盖过刚写入的值(如批量设置)
+            if (dataGridView1.IsCurrentCellInEditMode && dataGridView1.IsCurrentCellDirty)
             {
                 dataGridView1.EndEdit();
             }
