@@ -84,7 +84,7 @@ namespace Evmenex.DMCMotion.Forms
         {
             ComboBox c = new ComboBox();
             c.DropDownStyle = ComboBoxStyle.DropDownList;
-            c.Width = 150;
+            c.Width = 175;
             return c;
         }
 
@@ -182,11 +182,11 @@ namespace Evmenex.DMCMotion.Forms
             this.dataGridView_axis.AllowUserToAddRows = false;
             this.dataGridView_axis.AllowUserToDeleteRows = false;
             this.dataGridView_axis.RowHeadersVisible = false;
-            this.dataGridView_axis.Size = new Size(360, 140);
+            this.dataGridView_axis.Size = new Size(395, 140);
             this.dataGridView_axis.Columns.Add(new DataGridViewCheckBoxColumn() { HeaderText = S(12, "选择"), Width = 50 });
             this.dataGridView_axis.Columns.Add(new DataGridViewTextBoxColumn() { HeaderText = S(13, "轴"), ReadOnly = true, Width = 80 });
             this.dataGridView_axis.Columns.Add(new DataGridViewTextBoxColumn() { HeaderText = S(14, "终点(unit)"), Width = 110 });
-            this.dataGridView_axis.Columns.Add(new DataGridViewTextBoxColumn() { HeaderText = S(15, "圆心/中间点(unit)"), Width = 110 });
+            this.dataGridView_axis.Columns.Add(new DataGridViewTextBoxColumn() { HeaderText = S(15, "圆心/中间点(unit)"), Width = 135 });
             for (int i = 0; i < _AxisNum; i++)
             {
                 this.dataGridView_axis.Rows.Add(false, MotionContext.GetAxisName(i), 0d, 0d);
@@ -244,7 +244,7 @@ namespace Evmenex.DMCMotion.Forms
             this.AcceptButton = this.button_ok;
             this.CancelButton = this.button_cancel;
             this.AutoScroll = true;
-            this.ClientSize = new Size(520, 700);
+            this.ClientSize = new Size(590, 700);
             this.Controls.Add(this.table);
             this.MaximizeBox = false;
             this.MinimizeBox = false;

@@ -57,7 +57,7 @@ namespace Evmenex.DMCMotion.Forms
             DataGridViewTextBoxColumn col = new DataGridViewTextBoxColumn();
             col.HeaderText = text;
             col.ValueType = typeof(double);
-            col.Width = 90;
+            col.Width = Math.Max(90, TextRenderer.MeasureText(text, this.Font).Width + 4);
             return col;
         }
 
@@ -84,7 +84,7 @@ namespace Evmenex.DMCMotion.Forms
             DataGridViewComboBoxColumn mode = new DataGridViewComboBoxColumn();
             mode.HeaderText = S(7, "跟随模式");
             mode.ValueType = typeof(PWMFollowModes);
-            mode.Width = 110;
+            mode.Width = 160;
             System.Collections.Generic.List<ModeItem> modes = new System.Collections.Generic.List<ModeItem>();
             foreach (PWMFollowModes m in new PWMFollowModes[] { PWMFollowModes.NoFollow, PWMFollowModes.NoFollowLow, PWMFollowModes.NoFollowHigh, PWMFollowModes.FollowDuty, PWMFollowModes.FollowFre })
             {
@@ -105,23 +105,23 @@ namespace Evmenex.DMCMotion.Forms
             this.dataGridView1.AllowUserToDeleteRows = false;
             this.dataGridView1.RowHeadersVisible = false;
             this.dataGridView1.Location = new Point(12, 40);
-            this.dataGridView1.Size = new Size(760, 200);
+            this.dataGridView1.Size = new Size(860, 200);
             this.dataGridView1.Anchor = AnchorStyles.Top | AnchorStyles.Bottom | AnchorStyles.Left | AnchorStyles.Right;
             this.dataGridView1.DataError += new DataGridViewDataErrorEventHandler(this.dataGridView1_DataError);
             this.dataGridView1.CellFormatting += new DataGridViewCellFormattingEventHandler(this.dataGridView1_CellFormatting);
 
-            this.button_ok.Location = new Point(616, 250);
+            this.button_ok.Location = new Point(716, 250);
             this.button_ok.Anchor = AnchorStyles.Bottom | AnchorStyles.Right;
             this.button_ok.Text = S(11, "确定");
             this.button_ok.Click += new EventHandler(this.button_ok_Click);
-            this.button_cancel.Location = new Point(697, 250);
+            this.button_cancel.Location = new Point(797, 250);
             this.button_cancel.Anchor = AnchorStyles.Bottom | AnchorStyles.Right;
             this.button_cancel.Text = S(12, "取消");
             this.button_cancel.DialogResult = DialogResult.Cancel;
 
             this.AcceptButton = this.button_ok;
             this.CancelButton = this.button_cancel;
-            this.ClientSize = new Size(784, 286);
+            this.ClientSize = new Size(884, 286);
             this.Controls.Add(this.checkBox_enable);
             this.Controls.Add(this.dataGridView1);
             this.Controls.Add(this.button_ok);
