@@ -670,25 +670,34 @@ namespace Forms.Tests
             foreach (System.Data.DataRow row in table.Rows)
                 Assert.DoesNotContain(DBNull.Value, row.ItemArray);
             Assert.Equal(0d, table.Rows[0]["Time"]);
-            // A new row left untouched is dropped again.
+            // A new row left untouched is dropped again; entered twice, it adds one row.
             grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            Assert.Equal(2, table.Rows.Count);
             grid.CurrentCell = grid.Rows[0].Cells["Axis0_Pos"];
             Assert.Single(table.Rows);
-            // Three rows selected by their headers, the current one among them, and the Delete
-            // key: all three go, and the current cell stays on the row that is left.
+            // Three rows and an untouched added one selected by their headers, the current one
+            // among them, and the Delete key: all four go, and the current cell stays on the row
+            // that is left. The next value typed into the new row adds a row again.
             for (int i = 1; i <= 3; i++)
                 TypeIntoNewRow(grid, (i * 1000).ToString());
             WaitFor(() => !(bool)Get(tab, "_IsDataDelayChanged"));
-            grid.CurrentCell = grid.Rows[1].Cells["Axis0_Pos"];
-            for (int i = 1; i <= 3; i++)
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
+            for (int i = 1; i <= 4; i++)
                 grid.Rows[i].Selected = true;
             typeof(Control).GetMethod("OnKeyDown", All).Invoke(grid, new object[] { new KeyEventArgs(Keys.Delete) });
             Assert.Single(table.Rows);
-            Assert.Equal(500d, table.Rows[0]["Axis0_Pos"]);
             Assert.Equal(0, grid.CurrentCell.RowIndex);
+            TypeIntoNewRow(grid, "4000");
+            Assert.Equal(2, table.Rows.Count);
+            Assert.Equal(500d, table.Rows[0]["Axis0_Pos"]);
+            Assert.Equal(4000d, table.Rows[1]["Axis0_Pos"]);
             Call(tab, "button_run_Click");
             Assert.False(Find<Button>(tab, "button_run").Enabled);
+            // Closing the window with an untouched added row saves only the typed rows.
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["Axis0_Pos"];
             Close(main);
+            Assert.Equal(2, ((MotionTestPVTForm.PVTConfig)Get(tab, "_Config")).Datas.Count);
         }
 
         private static void TypeIntoNewRow(DataGridView grid, string text)

@@ -101,6 +101,9 @@ namespace Evmenex.DMCMotion.Forms.Controls
                     if (!row.IsNewRow) rows.Add(BoundRow(row.Index));
                 }
 
+                // The added row deleted here is gone: the new row adds one again.
+                if (rows.Contains(_AddedRow)) _AddedRow = null;
+
                 foreach (DataRow row in rows) row.Delete();
 
                 return true;
