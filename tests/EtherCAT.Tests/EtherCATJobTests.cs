@@ -169,7 +169,8 @@ namespace EtherCAT.Tests
             using (EtherCATConfigForm form = OpenConfigForm())
             {
                 TreeView tv = Field<TreeView>(form, "treeView1");
-                Assert.Equal(EtherCATContext.AppInstance.Configuration.Devices.Count, tv.Nodes[0].Nodes.Count);
+                // The one EtherCAT card's master.
+                Assert.Single(tv.Nodes[0].Nodes);
 
                 SelectNode(form, EtherCATContext.Device);
                 Assert.True(form.DeviceEditor.MasterTab.Visible);

@@ -187,9 +187,8 @@ namespace Forms.Tests
         [Fact]
         public void StartupScanListsTheSimulatedCards()
         {
-            MotionControllerManager manager = MotionControllerContext.Manager;
-            Assert.Equal(manager.Items.Count, Ui(() => ListView.Items.Count));
             // The simulated cards (test.runsettings): 0x3800, 0x3032 and 0x23032 with two drives each, 0x5400.
+            Assert.Equal(4, Ui(() => ListView.Items.Count));
             string[] labels = { "DMC3800-0", "DMC-E3032-1", "DMC-R3032-2", "DMC5400-3" };
             int[] axes = { 8, 2, 2, 4 };
             for (int i = 0; i < labels.Length; i++)
@@ -207,7 +206,7 @@ namespace Forms.Tests
             Ui(() => ListView.Items.Clear());
             Click("button_refresh_Click");
             WaitFor(() => Get<Button>("button_refresh").Enabled, 20);
-            Assert.Equal(MotionControllerContext.Manager.Items.Count, Ui(() => ListView.Items.Count));
+            Assert.Equal(4, Ui(() => ListView.Items.Count));
             Assert.True(MotionControllerContext.Manager.Items[2].IsConnected);
         }
 
@@ -394,7 +393,6 @@ namespace Forms.Tests
             motion.GetPosition(0, ref pos);
             Assert.Equal(0, pos);
             Assert.True(motion.IsConnected);
-            Assert.Equal(MotionControllerContext.Manager.Items.Count, Ui(() => ListView.Items.Count));
         }
 
         [Fact]
@@ -501,7 +499,8 @@ namespace Forms.Tests
             Click("toolStripMenuItem_driver_Click");
             Assert.False(Ui(() => Get<FlowLayoutPanel>("flowLayoutPanel1").Enabled));
             WaitFor(() => Get<FlowLayoutPanel>("flowLayoutPanel1").Enabled && Get<Button>("button_refresh").Enabled, 20);
-            Assert.Equal(MotionControllerContext.Manager.Items.Count, Ui(() => ListView.Items.Count));
+            // The setup closed the cards: only the rescan connects them again.
+            Assert.True(MotionControllerContext.Manager.Items[0].IsConnected);
         }
     }
 }

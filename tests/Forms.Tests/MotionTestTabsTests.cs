@@ -258,6 +258,10 @@ namespace Forms.Tests
             Call(tab, "button_Run_Click");
             WaitStopped(motion, 1);
             Assert.Equal(100, Pos(motion, 1), 3);
+            // The same absolute move again has no length, and ends where the axis stands.
+            Call(tab, "button_Run_Click");
+            WaitStopped(motion, 1);
+            Assert.Equal(100, Pos(motion, 1), 3);
             Close(main);
         }
 

@@ -171,7 +171,7 @@ namespace Forms.Tests
 
                 // out of range: clamped to the item's limit
                 cell.Value = "5e12";
-                Assert.Equal(softel.Max, (double)softel.GetValue(axis));
+                Assert.Equal(1000000000, (double)softel.GetValue(axis));
 
                 ClickAndConfirm(Find<Button>(form, "button_upload"));
                 cell = RowOf(Find<MotionControllerPropertySetPanel>(form, "motionControllerPropertySetPanel_axis"), softel).Cells[axis + 1];

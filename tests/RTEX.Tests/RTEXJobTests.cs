@@ -73,11 +73,12 @@ namespace RTEX.Tests
 
             using (RTEXConfigForm form = OpenConfigForm())
             {
-                Assert.Equal(info.Length, RTEXContext.Config.Device.Slaves.Count);
+                // The simulated bus has two drives.
+                Assert.Equal(2, RTEXContext.Config.Device.Slaves.Count);
                 MasterConfigControl master = Field<MasterConfigControl>(form, "masterConfigControl1");
                 TopFigureControl top = Field<TopFigureControl>(master, "topFigureControl1");
                 Assert.Equal(motion.Name, top.NodeRoot.Text);
-                Assert.Equal(info.Length, top.NodeRoot.Nodes.Count);
+                Assert.Equal(2, top.NodeRoot.Nodes.Count);
                 RTEXDeviceSlave slave = (RTEXDeviceSlave)top.NodeRoot.Nodes[1].Tag;
                 Assert.Equal(info[1], slave.MacId);
                 Assert.Equal(RTEXDeviceSlave.SlaveModes.Module, slave.Mode);
