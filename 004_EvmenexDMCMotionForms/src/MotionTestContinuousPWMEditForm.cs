@@ -13,6 +13,7 @@ namespace Evmenex.DMCMotion.Forms
         private MotionControllerBase _Motion = null;
         private MotionControllerBase.LinerProfile _Profile = null;
         private int _PWMNum = 0;
+        private static readonly PWMFollowModes[] _Modes = new PWMFollowModes[] { PWMFollowModes.NoFollow, PWMFollowModes.NoFollowLow, PWMFollowModes.NoFollowHigh, PWMFollowModes.FollowDuty, PWMFollowModes.FollowFre };
 
         private CheckBox checkBox_enable;
         private DataGridView dataGridView1;
@@ -36,7 +37,7 @@ namespace Evmenex.DMCMotion.Forms
                 {
                     dataGridView1.Rows.Add(string.Format("PWM{0}", i),
                         Get(_Profile.PWMOnDuty, i), Get(_Profile.PWMOffDuty, i), Get(_Profile.PWMFre, i),
-                        (_Profile.PWMFollowMode != null && i < _Profile.PWMFollowMode.Length) ? _Profile.PWMFollowMode[i] : PWMFollowModes.NoFollow,
+                        MotionControllerBase.PWMFollowModeToString((_Profile.PWMFollowMode != null && i < _Profile.PWMFollowMode.Length) ? _Profile.PWMFollowMode[i] : PWMFollowModes.NoFollow),
                         Get(_Profile.PWMFollowMaxVel, i), Get(_Profile.PWMFollowDuty, i), Get(_Profile.PWMFollowFre, i));
                 }
             }
@@ -83,16 +84,12 @@ namespace Evmenex.DMCMotion.Forms
             name.Width = 60;
             DataGridViewComboBoxColumn mode = new DataGridViewComboBoxColumn();
             mode.HeaderText = S(7, "跟随模式");
-            mode.ValueType = typeof(PWMFollowModes);
             mode.Width = 160;
-            System.Collections.Generic.List<ModeItem> modes = new System.Collections.Generic.List<ModeItem>();
-            foreach (PWMFollowModes m in new PWMFollowModes[] { PWMFollowModes.NoFollow, PWMFollowModes.NoFollowLow, PWMFollowModes.NoFollowHigh, PWMFollowModes.FollowDuty, PWMFollowModes.FollowFre })
+            // Plain texts, mapped back to the mode on OK (Mono's combo cell does not map a shown text to a bound value).
+            foreach (PWMFollowModes m in _Modes)
             {
-                modes.Add(new ModeItem(m));
+                mode.Items.Add(MotionControllerBase.PWMFollowModeToString(m));
             }
-            mode.DataSource = modes;
-            mode.ValueMember = "Mode";
-            mode.DisplayMember = "Text";
             this.dataGridView1.Columns.Add(name);
             this.dataGridView1.Columns.Add(NumberColumn(S(4, "开启占空比")));
             this.dataGridView1.Columns.Add(NumberColumn(S(5, "关闭占空比")));
@@ -108,7 +105,8 @@ namespace Evmenex.DMCMotion.Forms
             this.dataGridView1.Size = new Size(860, 200);
             this.dataGridView1.Anchor = AnchorStyles.Top | AnchorStyles.Bottom | AnchorStyles.Left | AnchorStyles.Right;
             this.dataGridView1.DataError += new DataGridViewDataErrorEventHandler(this.dataGridView1_DataError);
-            this.dataGridView1.CellFormatting += new DataGridViewCellFormattingEventHandler(this.dataGridView1_CellFormatting);
+            // Mono makes the binding context at the first edit of a combo cell and then drops that edit: make it here.
+            this.BindingContext = new BindingContext();
 
             this.button_ok.Location = new Point(716, 250);
             this.button_ok.Anchor = AnchorStyles.Bottom | AnchorStyles.Right;
@@ -132,39 +130,6 @@ namespace Evmenex.DMCMotion.Forms
             this.Text = S(1, "PWM跟随设置");
             this.ResumeLayout(false);
             this.PerformLayout();
-        }
-
-        /// <summary>
-        /// 跟随模式下拉项
-        /// </summary>
-        private class ModeItem
-        {
-            private PWMFollowModes _Mode;
-
-            public ModeItem(PWMFollowModes mode)
-            {
-                _Mode = mode;
-            }
-
-            public PWMFollowModes Mode
-            {
-                get { return _Mode; }
-            }
-
-            public string Text
-            {
-                get { return MotionControllerBase.PWMFollowModeToString(_Mode); }
-            }
-        }
-
-        private void dataGridView1_CellFormatting(object sender, DataGridViewCellFormattingEventArgs e)
-        {
-            // The follow mode is shown by its text, not by the enum name.
-            if (e.Value is PWMFollowModes)
-            {
-                e.Value = MotionControllerBase.PWMFollowModeToString((PWMFollowModes)e.Value);
-                e.FormattingApplied = true;
-            }
         }
 
         private void dataGridView1_DataError(object sender, DataGridViewDataErrorEventArgs e)
@@ -198,8 +163,8 @@ namespace Evmenex.DMCMotion.Forms
                     _Profile.PWMOnDuty[i] = Cell(i, 1);
                     _Profile.PWMOffDuty[i] = Cell(i, 2);
                     _Profile.PWMFre[i] = Cell(i, 3);
-                    object mode = dataGridView1.Rows[i].Cells[4].Value;
-                    _Profile.PWMFollowMode[i] = mode is PWMFollowModes ? (PWMFollowModes)mode : PWMFollowModes.NoFollow;
+                    int mode = ((DataGridViewComboBoxColumn)dataGridView1.Columns[4]).Items.IndexOf(dataGridView1.Rows[i].Cells[4].Value);
+                    _Profile.PWMFollowMode[i] = mode >= 0 ? _Modes[mode] : PWMFollowModes.NoFollow;
                     _Profile.PWMFollowMaxVel[i] = Cell(i, 5);
                     _Profile.PWMFollowDuty[i] = Cell(i, 6);
                     _Profile.PWMFollowFre[i] = Cell(i, 7);
