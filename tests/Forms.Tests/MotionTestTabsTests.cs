@@ -951,7 +951,14 @@ namespace Forms.Tests
             {
                 DataGridView grid = Find<DataGridView>(f, "dataGridView1");
                 grid.Rows[0].Cells[3].Value = 1500d;
-                grid.Rows[0].Cells[4].Value = PWMFollowModes.FollowDuty;
+                // Each follow mode is picked in the cell's open list; the pick lets the grid move on.
+                grid.CurrentCell = grid.Rows[0].Cells[4];
+                grid.BeginEdit(true);
+                ((ComboBox)grid.EditingControl).SelectedIndex = 3;
+                grid.CurrentCell = grid.Rows[1].Cells[4];
+                Assert.Equal(1, grid.CurrentCell.RowIndex);
+                grid.BeginEdit(true);
+                ((ComboBox)grid.EditingControl).SelectedIndex = 2;
                 grid.Rows[0].Cells[5].Value = 800d;
                 Find<CheckBox>(f, "checkBox_enable").Checked = true;
                 Call(f, "button_ok_Click");
@@ -966,6 +973,7 @@ namespace Forms.Tests
             MotionControllerBase.LinerProfile read = new MotionControllerBase.LinerProfile();
             Assert.Equal(MotionControllerResult.Success, motion.GetLinerProfile(0, read));
             Assert.Equal(PWMFollowModes.FollowDuty, read.PWMFollowMode[0]);
+            Assert.Equal(PWMFollowModes.NoFollowHigh, read.PWMFollowMode[1]);
             Assert.Equal(800, read.PWMFollowMaxVel[0]);
             Close(main);
         }
