@@ -410,22 +410,34 @@ namespace Evmenex.DMCMotion.EtherCAT.Controls
         private void ShowChild(bool show)
         {
             CurrencyManager cm = (CurrencyManager)this.DataGridView.BindingContext[this.DataGridView.DataSource];
-            cm.SuspendBinding();
-
-            List<GroupListViewCell> children = this.GetChildren();
-            for (int ix = 0; ix < children.Count; ix++)
+            bool alreadySuspended = cm.IsBindingSuspended;
+            if (!alreadySuspended)
             {
-                GroupListViewCell child = children[ix];
-                // Visible is set on direct children, and the call recurses into children that are
-                // expanded; hiding applies to the same rows.
-                child.OwningRow.Visible = show;
-                if (!child.IsCollapsed)
-                {
-                    child.ShowChild(show);
-                }
+                cm.SuspendBinding();
             }
 
-            cm.ResumeBinding();
+            try
+            {
+                List<GroupListViewCell> children = this.GetChildren();
+                for (int ix = 0; ix < children.Count; ix++)
+                {
+                    GroupListViewCell child = children[ix];
+                    // Visible is set on direct children, and the call recurses into children that are
+                    // expanded; hiding applies to the same rows.
+                    child.OwningRow.Visible = show;
+                    if (!child.IsCollapsed)
+                    {
+                        child.ShowChild(show);
+                    }
+                }
+            }
+            finally
+            {
+                if (!alreadySuspended)
+                {
+                    cm.ResumeBinding();
+                }
+            }
         }
 
         public void Collapse()
