@@ -81,6 +81,7 @@ namespace Evmenex.DMCMotion.EtherCAT.Controls
 			if (_Slave == null)
 			{
 				this.DataSource = null;
+				_DataTable = null;
 				return;
 			}
 
