@@ -398,7 +398,7 @@ namespace Evmenex.DMCMotion.EtherCAT.Controls
         {
             // Only the checkbox column toggles an assignment. The grid is read-only, so clicking
             // the cell only selects the row.
-            if (e.ColumnIndex != 0) return;
+            if (e.ColumnIndex != 0 || e.RowIndex < 0) return;
 
             // This uses the selected row, not e.RowIndex. It relies on full-row selection having
             // already moved to the clicked row.
