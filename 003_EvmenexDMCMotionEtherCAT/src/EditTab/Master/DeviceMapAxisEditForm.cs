@@ -260,14 +260,16 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             }
             else
             {
-                // When editing, any other entry on the same slave blocks the save, whatever its
-                // axis type or sub-address.
+                // When editing, another entry on the same slave blocks the save unless it is a
+                // Locate axis with a different sub-address.
                 if (maptype == DeviceMapTypes.EtherCAT)
                 {
+                    int subaddress = decimal.ToInt32(numericUpDown_SubAddress.Value);
                     for (int i = 0; i < _AxisMap.Count; i++)
                     {
                         EtherCATDeviceAxisMap item = _AxisMap[i] as EtherCATDeviceAxisMap;
-                        if (item != _AxisMapItem && item.Slave == _MapSlave)
+                        if (item != _AxisMapItem && item.Slave == _MapSlave
+                            && (item.AxisType != DeviceAxisTypes.Locate || item.SubAddress == subaddress))
                         {
                             MessageBoxEx.ShowErrorMessage(AppGlobal.Instance.GetString("Evmenex.DMCMotion.EtherCAT.EditTab.Master.DeviceMapAxisEditForm_1", "从站已添加!请选择其他从站."));
                             return;
