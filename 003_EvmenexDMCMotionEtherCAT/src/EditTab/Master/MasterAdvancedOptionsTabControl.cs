@@ -642,6 +642,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             this.comboBox_VersionCheckTypes.Name = "comboBox_VersionCheckTypes";
             this.comboBox_VersionCheckTypes.Size = new System.Drawing.Size(121, 20);
             this.comboBox_VersionCheckTypes.TabIndex = 1;
+            this.comboBox_VersionCheckTypes.SelectedIndexChanged += new System.EventHandler(this.comboBox_VersionCheckTypes_SelectedIndexChanged);
             // 
             // panel1
             // 
@@ -1237,8 +1238,8 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             if (checkBox_CheckRevNo.Checked)
             {
                 // Takes the comparison from the combo, which the constructor and SetDevice leave
-                // with an item selected. Changing the combo alone does not update the setting;
-                // only this check box does.
+                // with an item selected. Changing the combo while this box is ticked also
+                // updates the setting.
                 _Settings.Settings.CheckRevisionNo = (comboBox_VersionCheckTypes.SelectedItem as ComboBoxCheckRevNoItem).Type;
             }
             else
@@ -1247,6 +1248,16 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             }
             UpdateSlaveSettings();
 
+        }
+
+        private void comboBox_VersionCheckTypes_SelectedIndexChanged(object sender, EventArgs e)
+        {
+            if (_IsInit) return;
+            if (!checkBox_CheckRevNo.Checked) return;
+            ComboBoxCheckRevNoItem item = comboBox_VersionCheckTypes.SelectedItem as ComboBoxCheckRevNoItem;
+            if (item == null) return;
+            _Settings.Settings.CheckRevisionNo = item.Type;
+            UpdateSlaveSettings();
         }
 
         private void checkBox_CheckSerialNo_CheckedChanged(object sender, EventArgs e)
