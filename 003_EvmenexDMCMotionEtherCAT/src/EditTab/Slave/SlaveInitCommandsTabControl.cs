@@ -493,8 +493,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
         }
 
         /// <summary>
-        /// New stays enabled even with no selection. This overrides the feature check done in
-        /// SetSlave once the selection changes.
+        /// New follows the same feature check as SetSlave, whatever the selection.
         /// </summary>
         private void dataGridView1_SelectionChanged(object sender, EventArgs e)
         {
@@ -503,7 +502,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             {
                 button_move_up.Enabled = false;
                 button_move_down.Enabled = false;
-                button_new.Enabled = true;
+                button_new.Enabled = Slave != null && Slave.IsSupportedByEniSlave(EcEniSlave.EFeature.InitCmd);
                 button_edit.Enabled = false;
                 button_del.Enabled = false;
             }
@@ -511,7 +510,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             {
                 button_move_up.Enabled = CanMove(init, true);
                 button_move_down.Enabled = CanMove(init, false);
-                button_new.Enabled = true;
+                button_new.Enabled = Slave != null && Slave.IsSupportedByEniSlave(EcEniSlave.EFeature.InitCmd);
                 button_edit.Enabled = !init.Fixed ;
                 button_del.Enabled = !init.Fixed;
             }
