@@ -23,7 +23,7 @@ namespace EcCore
             public bool? Mandatory { get; internal set; }
             public bool Fixed { get; internal set; }
             public bool? Virtual { get; internal set; }
-            public bool IsOutput { get; internal set; }
+            public bool IsOutput { get; set; }
             public List<uint> Excluded { get; set; } = new List<uint>();
             public List<PdoEntry> PdoEntries { get; set; } = new List<PdoEntry>();
         }
@@ -154,8 +154,6 @@ namespace EcCore
         /// </summary>
         public void Add(Pdo pdo, List<uint> excluded, List<PdoEntry> entries, bool assign)
         {
-            if (pdo.Index >= 0x1600 && pdo.Index <= 0x17FF) pdo.IsOutput = true;
-            else if (pdo.Index >= 0x1A00 && pdo.Index <= 0x1BFF) pdo.IsOutput = false;
             if (_Pdos.Any(p => p.Index == pdo.Index)) throw new ArgumentException(string.Format("PDO 0x{0:X4} exists", pdo.Index));
             pdo.Excluded = new List<uint>(excluded);
             pdo.PdoEntries = new List<PdoEntry>(entries);

@@ -388,6 +388,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
                     lstpdoentries.Add(entry);
                 }
                 _Pdo.Name = name;
+                _Pdo.IsOutput = radioButton_rx.Checked;
                 // The index is written only for a new mapping. In edit mode it stays as loaded.
                 _Pdo.Index = (uint)hexEditTextBox_index.Value;
                 _Pdo.Excluded = excluded;
