@@ -140,6 +140,9 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
           if(pdo == null)
                 return false;
 
+          if(!this.CanEdit(pdo))
+                return false;
+
           return this.Slave.PdosData.MovePdo(pdo,1,true);
 
         }
