@@ -133,8 +133,8 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
         /// </summary>
         private void RefreshOpMode()
         {
-            // Precondition: Slave and its current OpMode are not null. _opentry is dereferenced in
-            // the loop without a check.
+            // Precondition: Slave is not null. With no current OpMode, user-defined entries are
+            // hidden and nothing is selected.
             _IsInit = true;
             EcSlave slave = Slave;
             EcSlaveCfgDc.OpModeEntry _opentry = slave.DcData.Settings.OpMode;
@@ -145,7 +145,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             {
                 // User-defined entries are hidden unless the current mode is itself user-defined.
                 // Built-in entries are always listed.
-                if (!_opentry.IsUserDefined && entry.IsUserDefined)
+                if ((_opentry == null || !_opentry.IsUserDefined) && entry.IsUserDefined)
                 { }
                 else
                     comboBox_OPMode.Items.Add(new ComboBoxOpMode(entry));
@@ -157,7 +157,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
                 // Matching is by Name, not by reference, because the current mode may be a
                 // separate instance from the entry in OpModes. If no name matches, the previous
                 // selection is not restored because the list was cleared.
-                if (cb.Entry.Name == _opentry.Name)
+                if (_opentry != null && cb.Entry.Name == _opentry.Name)
                 {
                     this.comboBox_OPMode.SelectedItem = cb;
                     break;
@@ -243,6 +243,7 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
                     }
                 }
             }
+            this.radioButton_Overwrite_Sync1_User.Checked = _opentry.SyncUnit1.Mode == EcSlaveCfgDc.ECylceTime.own_cycle_time;
             this.numericUpDown_Overwrite_Sync1_User.Value = (decimal)(_opentry.SyncUnit1.CycleTime);
             this.numericUpDown_Overwrite_Sync1_Shift.Value = (decimal)_opentry.SyncUnit1.ShiftTime;
 
