@@ -59,6 +59,7 @@ namespace Evmenex.DMCMotion.EtherCAT
             node.AppendChild(node2);
             _SlaveInfos.ToXml(node2);
 
+            Directory.CreateDirectory(Path.GetDirectoryName(fileName));
             xDoc.Save(fileName);
             return true;
         }
