@@ -297,7 +297,7 @@ namespace Evmenex.DMCMotion.EtherCAT
                 if (slave != null && slave.EniSlave != null && slave.EniSlave.IconAsBytes != null)
                 {
                     byte[] iconbytes = slave.EniSlave.IconAsBytes;
-                    bmp = Utility.ArrayToImage(iconbytes);
+                    bmp = Utility.ArrayToImage(iconbytes) ?? Properties.Resources.ecat;
                 }
 
                 // The key combines the device node's index and the slave's position, e.g.
