@@ -200,12 +200,12 @@ namespace Evmenex.DMCMotion.EtherCAT
                 }
 
                 // The built-in icon is used unless the slave has icon bytes. If those bytes cannot
-                // be converted, icon becomes null and a null image is added under the key.
+                // be converted, the built-in icon is kept.
                 Bitmap icon = Evmenex.DMCMotion.EtherCAT.Properties.Resources.ecat;
                 if (slave != null && slave.EniSlave!=null && slave.EniSlave.IconAsBytes!=null)
                 {
                     byte[] bytes = slave.EniSlave.IconAsBytes;
-                    icon = Utility.ArrayToImage(bytes);
+                    icon = Utility.ArrayToImage(bytes) ?? Evmenex.DMCMotion.EtherCAT.Properties.Resources.ecat;
                 }
                 // The key uses pnode.Index, so it is only unique while device nodes keep their
                 // positions; UpdateTreeView rebuilds all keys after the image list is cleared.
