@@ -226,6 +226,9 @@ namespace Evmenex.DMCMotion.EtherCAT
             button_cancel.Enabled = false;
             List<EcEniSlave> slaves = GetSelectedEsiSlaves();
             List<EcSlaveCfgMdp.ModuleEntry> modules = GetSelectedModules();
+            // The combined mode becomes plain slave append unless a module is chosen, so DoOK
+            // takes the append path for slaves and the module path stays reachable.
+            if (_Mode == EMode.EMdpOrSlaveSelectAppend && (slaves.Count > 0 || modules.Count == 0)) _Mode = EMode.ESlaveSelectAppend;
             if (_Mode == EMode.ESlaveSelectAppend || _Mode == EMode.ESlaveSelectInsert)
             {
                 if (!(slaves.Count > 0))
@@ -343,9 +346,8 @@ namespace Evmenex.DMCMotion.EtherCAT
                     }
                     catch (Exception)
                     {
-                        // Unlike the slave path, an Invoke failure here is rethrown on the pool
-                        // thread.
-                        throw;
+                        // As in the slave path, an Invoke failure here (form closed meanwhile) is
+                        // swallowed.
                     }
                 });
             }
@@ -368,10 +370,6 @@ namespace Evmenex.DMCMotion.EtherCAT
 
         private void ReloadDevices()
         {
-            // ReloadDevices turns the combined mode into plain slave append, so once the form has
-            // loaded _Mode is ESlaveSelectAppend and DoOK takes the append path for slaves.
-            if (_Mode == EMode.EMdpOrSlaveSelectAppend) _Mode = EMode.ESlaveSelectAppend;
-
             ComboBoxItemVendor selVendor = comboBox_vendors.SelectedItem as ComboBoxItemVendor;
             uint vendorId = 0;
             // The "all vendors" item carries a null Vendor and is sent as UInt32.MaxValue.
