@@ -112,8 +112,8 @@ namespace Evmenex.DMCMotion.Forms.Controls
                     _ADData.Value.SetValue(i, ad);
                 }
             }
-            // Only the input panel is redrawn here; DA values are stored in _DAData without a
-            // refresh call on the output panel.
+            // The input panel is redrawn here; the output panel is redrawn after the DA values
+            // are read.
             motionControllerPropertySetPanel1.RefreshValue();
 
             for (int i = 0; i < _OutNum; i++)
@@ -124,6 +124,7 @@ namespace Evmenex.DMCMotion.Forms.Controls
                     _DAData.Value.SetValue(i, ad);
                 }
             }
+            motionControllerPropertySetPanel2.RefreshValue();
         }
 
         private void motionControllerPropertySetPanel1_EditValueChanged(object sender, EventArgs e)
