@@ -311,7 +311,8 @@ namespace Evmenex.DMCMotion.Forms.Controls
             _RunThread = new Thread(() =>
                 {
                     RunHandler();
-                    _IsRunning = false;
+                    if (_RunThread == Thread.CurrentThread)
+                        _IsRunning = false;
                 });
             _RunThread.IsBackground = true;
             _RunThread.Start();
@@ -326,9 +327,9 @@ namespace Evmenex.DMCMotion.Forms.Controls
             MotionControllerResult ret = MotionControllerResult.Failed_Others;
             while (true)
             {
-                // Stop, disconnection or disposal of the control ends the loop; all three are
-                // checked again for each axis so a stop request takes effect mid-scan.
-                if (_IsRunning == false || motion.IsConnected == false || this.IsDisposed)
+                // Stop, a newer poll thread, disconnection or disposal of the control ends the loop;
+                // all are checked again for each axis so a stop request takes effect mid-scan.
+                if (_IsRunning == false || _RunThread != Thread.CurrentThread || motion.IsConnected == false || this.IsDisposed)
                 {
                     return;
                 }
@@ -341,7 +342,7 @@ namespace Evmenex.DMCMotion.Forms.Controls
                 int nextScan = 100;
                 for (int i = 0; i < num; i++)
                 {
-                    if (_IsRunning == false || motion.IsConnected == false || this.IsDisposed)
+                    if (_IsRunning == false || _RunThread != Thread.CurrentThread || motion.IsConnected == false || this.IsDisposed)
                     {
                         break;
                     }
@@ -357,14 +358,10 @@ namespace Evmenex.DMCMotion.Forms.Controls
                             ret = motion.LatchGetAxisValue(_LTC, i, ref value);
                             if (ret == MotionControllerResult.Success)
                             {
-                                // In ExitedLatch mode only the newest captured value is kept per
-                                // axis, so the list is cleared before each add.
                                 if (_Mode == Motions.LatchModes.ExitedLatch)
                                 {
-                                    _PosData[i].Clear();
                                     nextScan = 100;
                                 }
-                                _PosData[i].Pos.Add(value);
                             }
 
                             try
@@ -374,6 +371,16 @@ namespace Evmenex.DMCMotion.Forms.Controls
                                 // and that failure is swallowed.
                                 this.Invoke(new MethodInvoker(() =>
                                     {
+                                        if (ret == MotionControllerResult.Success)
+                                        {
+                                            // In ExitedLatch mode only the newest captured value is kept per
+                                            // axis, so the list is cleared before each add.
+                                            if (_Mode == Motions.LatchModes.ExitedLatch)
+                                            {
+                                                _PosData[i].Clear();
+                                            }
+                                            _PosData[i].Pos.Add(value);
+                                        }
                                         RefreshDataTable();
                                     }));
                             }
@@ -398,6 +405,7 @@ namespace Evmenex.DMCMotion.Forms.Controls
                             {
                                 _PosData[i].Clear();
                             }
+                            RefreshDataTable();
                         }));
                     }
                     catch (Exception ex)
