@@ -386,6 +386,8 @@ namespace Evmenex.DMCMotion.Forms
             motionSelect = GetSelectedMotion();
             if (motionSelect == null)
             {
+                RunAutoRefresh();
+                MotionControllerContext.Manager.IsFreeze = false;
                 return;
             }
 
@@ -473,7 +475,7 @@ namespace Evmenex.DMCMotion.Forms
                     // An EtherCAT card gets a cold reset of the selected card only. Every other
                     // case resets through the manager, which matches the "all hardware"
                     // confirmation text.
-                    if (motionSelect.EtherCATFeature.Enabled)
+                    if (motionSelect != null && motionSelect.EtherCATFeature.Enabled)
                     {
                         motionSelect.ColdReset();
                         MotionControllerContext.Manager.Close();
@@ -741,8 +743,15 @@ namespace Evmenex.DMCMotion.Forms
                 MotionControllerManager manager = MotionControllerContext.Manager;
                 // Close and Init run on a pool thread, so the UI stays responsive while the cards
                 // are rescanned.
-                manager.Close();
-                manager.Init();
+                try
+                {
+                    manager.Close();
+                    manager.Init();
+                }
+                catch (Exception e2)
+                {
+                    OutputError(e2.Message);
+                }
 
                 try
                 {
