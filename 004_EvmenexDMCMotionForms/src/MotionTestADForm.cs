@@ -182,21 +182,24 @@ namespace Evmenex.DMCMotion.Forms
                         item.DT = dt;
                         item.Value = vin[i];
 
-                        _SampleCurves[i].Add(item);
-
-                        while (_SampleCurves[i].Count > 0)
+                        lock (_SampleCurves[i])
                         {
-                            // Samples arrive in time order, so trimming stops at the first sample
-                            // no older than 10 seconds. At about 10 samples per second this keeps
-                            // roughly 100 points per channel.
-                            TimeSpan ts = dt - _SampleCurves[i][0].DT;
-                            if (ts.TotalSeconds > 10)
+                            _SampleCurves[i].Add(item);
+
+                            while (_SampleCurves[i].Count > 0)
                             {
-                                _SampleCurves[i].RemoveAt(0);
-                            }
-                            else
-                            {
-                                break;
+                                // Samples arrive in time order, so trimming stops at the first sample
+                                // no older than 10 seconds. At about 10 samples per second this keeps
+                                // roughly 100 points per channel.
+                                TimeSpan ts = dt - _SampleCurves[i][0].DT;
+                                if (ts.TotalSeconds > 10)
+                                {
+                                    _SampleCurves[i].RemoveAt(0);
+                                }
+                                else
+                                {
+                                    break;
+                                }
                             }
                         }
                     }
@@ -245,12 +248,18 @@ namespace Evmenex.DMCMotion.Forms
                                     if (ps.Count > 2)
                                     {
                                         Color color = MotionContext.Config.GetCurveColor(i);
-                                        g.DrawLines(new Pen(color, 1), ps.ToArray());
+                                        using (Pen pen = new Pen(color, 1))
+                                        {
+                                            g.DrawLines(pen, ps.ToArray());
+                                        }
                                     }
                                 }
                             }
 
+                            g.Dispose();
+                            Image oldImage = pictureBox_AD.Image;
                             pictureBox_AD.Image = image;
+                            if (oldImage != null && oldImage != _BackImage) oldImage.Dispose();
                         });
                         // Invoke blocks this thread until the UI thread has drawn the frame. Any
                         // exception, including one thrown after the form is disposed, is swallowed
@@ -282,9 +291,12 @@ namespace Evmenex.DMCMotion.Forms
             // Clearing the curves means that when the tab is resumed, the plot restarts with no
             // gap spanning the hidden period.
             _IsThreadPausing = true;
-            for (int i = 0; i < Motion.ADFeature.Num; i++)
+            for (int i = 0; i < _SampleCurves.Count; i++)
             {
-                _SampleCurves[i].Clear();
+                lock (_SampleCurves[i])
+                {
+                    _SampleCurves[i].Clear();
+                }
             }
             pictureBox_AD.Image = _BackImage;
         }
