@@ -622,6 +622,7 @@ namespace Evmenex.DMCMotion.Forms
                 _Config.Checked.Clear();
                 _Config.MoveDir.Clear();
                 int axisNum = Motion.AxisFeature.AxisNum;
+                int n = 0;
                 for (int i = 0; i < axisNum; i++)
                 {
                     if (!Motion.AxisHasLTC(i))
@@ -629,9 +630,10 @@ namespace Evmenex.DMCMotion.Forms
                         continue;
                     }
                     bool[] array = (bool[])_AxisProfiles.SelectedAxis.Value;
-                    _Config.Checked.Add(array[i]);
+                    _Config.Checked.Add(array[n]);
                     array = (bool[])_AxisProfiles.MoveDir.Value;
-                    _Config.MoveDir.Add(array[i]);
+                    _Config.MoveDir.Add(array[n]);
+                    n++;
                 }
                 _Config.Save();
             }
@@ -650,6 +652,7 @@ namespace Evmenex.DMCMotion.Forms
                 double[] array4 = (double[])_AxisProfiles.AccTime.Value;
                 double[] array5 = (double[])_AxisProfiles.DecTime.Value;
                 double[] array6 = (double[])_AxisProfiles.STime.Value;
+                int n = 0;
                 for (int i = 0; i < axisNum; i++)
                 {
                     if (!Motion.AxisHasLTC(i))
@@ -658,12 +661,13 @@ namespace Evmenex.DMCMotion.Forms
                     }
                     MotionControllerBase.AxisMoveProfile profile = new MotionControllerBase.AxisMoveProfile();
                     Motion.GetMoveProfile(i, profile);
-                    array[i] = profile.StartSpeed;
-                    array2[i] = profile.Speed;
-                    array3[i] = profile.EndSpeed;
-                    array4[i] = profile.Acc;
-                    array5[i] = profile.Dec;
-                    array6[i] = profile.SCurve;
+                    array[n] = profile.StartSpeed;
+                    array2[n] = profile.Speed;
+                    array3[n] = profile.EndSpeed;
+                    array4[n] = profile.Acc;
+                    array5[n] = profile.Dec;
+                    array6[n] = profile.SCurve;
+                    n++;
                 }
             }
         }
@@ -811,6 +815,8 @@ namespace Evmenex.DMCMotion.Forms
                     int value2 = 0;
                     Motion.LatchGetFlag(i, ref value);
                     Motion.LatchGetNum(i, ref value2);
+                    int ltcNo = -1;
+                    Motion.LatchGetLTC(i, ref ltcNo);
                     int rowNum = dt.Rows.Count;
                     if (value2 != ltcNums[i])
                     {
@@ -841,7 +847,7 @@ namespace Evmenex.DMCMotion.Forms
                         {
                             MethodInvoker methodInvoker2 = null;
                             double ltcValue = 0.0;
-                            switch ((i / 4 != 0) ? array2[1] : array2[0])
+                            switch ((ltcNo >= 0 && ltcNo < array2.Length) ? array2[ltcNo] : LatchModes.None)
                             {
                                 case LatchModes.None:
                                     break;
@@ -978,27 +984,29 @@ namespace Evmenex.DMCMotion.Forms
             double[] array6 = (double[])_AxisProfiles.STime.Value;
             double[] array7 = (double[])_AxisProfiles.TargetVel.Value;
             bool[] array8 = (bool[])_AxisProfiles.MoveDir.Value;
+            int n = 0;
             for (int i = 0; i < axisNum; i++)
             {
-                if (!array[i])
+                if (!Motion.AxisHasLTC(i))
                 {
                     continue;
                 }
-                if (!Motion.AxisHasLTC(i))
+                int idx = n++;
+                if (!array[idx])
                 {
                     continue;
                 }
                 MotionControllerBase.AxisMoveProfile lparam = new MotionControllerBase.AxisMoveProfile
                 {
-                    StartSpeed = array2[i],
-                    EndSpeed = array3[i],
-                    Acc = array4[i],
-                    Dec = array5[i],
-                    SCurve = array6[i],
-                    Speed = array7[i]
+                    StartSpeed = array2[idx],
+                    EndSpeed = array3[idx],
+                    Acc = array4[idx],
+                    Dec = array5[idx],
+                    SCurve = array6[idx],
+                    Speed = array7[idx]
                 };
                 Motion.SetMoveProfile(i, lparam);
-                Motion.VMove(i, array8[i]);
+                Motion.VMove(i, array8[idx]);
             }
         }
 
