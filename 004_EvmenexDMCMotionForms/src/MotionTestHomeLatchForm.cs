@@ -721,20 +721,10 @@ namespace Evmenex.DMCMotion.Forms
         /// </summary>
         private void InitUi()
         {
-            // PropertyData is sized by the count of latch-capable axes, not by AxisNum. For
-            // example, 8 axes with 3 latch-capable ones give arrays of length 3.
+            // PropertyData is sized by AxisNum, so every handler can index it by axis number. The
+            // saved lists hold one entry per latch-capable axis and are read back in that order.
             int axisNum = this.Motion.AxisFeature.AxisNum;
 
-            int num = 0;
-            for (int i = 0; i < this.Motion.AxisFeature.AxisNum; i++)
-            {
-                if (this.Motion.AxisHasHomeLatch(i))
-                {
-                    num++;
-                }
-            }
-
-            axisNum = num;
             string[] _colNames = new string[axisNum];
             for(int i=0; i<axisNum; i++)
             {
@@ -742,21 +732,28 @@ namespace Evmenex.DMCMotion.Forms
             }
 
             this._AxisProfiles = new PropertyData(axisNum);
+            int k = -1;
             for(int i=0; i<axisNum; i++)
             {
+                if (!this.Motion.AxisHasHomeLatch(i))
+                {
+                    continue;
+                }
+                k++;
+
                 var array = (bool[])this._AxisProfiles.SelectedAxis.Value;
                 // The saved list may be shorter than the axis count, for example when the file is
                 // missing or has fewer entries. Entries that are not there leave the default
                 // false, and extra saved entries are ignored.
-                if (i >= 0 && i < this._Config.Checked.Count)
+                if (k >= 0 && k < this._Config.Checked.Count)
                 {
-                    array[i] = this._Config.Checked[i];
+                    array[i] = this._Config.Checked[k];
                 }
 
                 array = (bool[])this._AxisProfiles.MoveDir.Value;
-                if(i >=0 && i< this._Config.MoveDir.Count)
+                if(k >=0 && k< this._Config.MoveDir.Count)
                 {
-                    array[i] = this._Config.MoveDir[i];
+                    array[i] = this._Config.MoveDir[k];
                 }
             }
 
