@@ -504,6 +504,11 @@ namespace Evmenex.DMCMotion.Forms
             }
 
             //插补类型
+            if (motion == null)
+            {
+                this._IsInitUI = false;
+                return;
+            }
             if (motion.LinerFeature.LinerSingleTypesHas(LinerTypes.Line))
             {
                 this.comboBox_linermode.Items.Add(new ComboBoxLinerTypeItem(LinerTypes.Line));
