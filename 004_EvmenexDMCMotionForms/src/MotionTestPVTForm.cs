@@ -229,14 +229,14 @@ namespace Evmenex.DMCMotion.Forms
                 }
             }
 
-            // The checkbox at index i stands for axis i, and the table columns Axis{i}_* use the
-            // same index. LayoutTable, PVTView and the Run and Stop buttons all rely on this
-            // mapping.
+            // The checkbox at index i stands for the i-th axis with PVT support, given by
+            // CheckBoxAxis, and the table columns Axis{n}_* use that axis number. LayoutTable,
+            // PVTView and the Run and Stop buttons all rely on this mapping.
             for (int i = 0; i < flowLayoutPanel1.Controls.Count; i++)
             {
                 var checkbox = flowLayoutPanel1.Controls[i] as CheckBox;
 
-                checkbox.Text = MotionContext.GetAxisName(i);
+                checkbox.Text = MotionContext.GetAxisName(CheckBoxAxis(i));
             }
 
             if (flowLayoutPanel1.Controls.Count > 0)
@@ -477,9 +477,9 @@ namespace Evmenex.DMCMotion.Forms
             {
                 var check = flowLayoutPanel1.Controls[i] as CheckBox;
 
-                DataGridViewColumn col_pos = datagridview.Columns[string.Format("Axis{0}_Pos", i)];
-                DataGridViewColumn col_speed = datagridview.Columns[string.Format("Axis{0}_Speed", i)];
-                DataGridViewColumn col_percent = datagridview.Columns[string.Format("Axis{0}_Percent", i)];
+                DataGridViewColumn col_pos = datagridview.Columns[string.Format("Axis{0}_Pos", CheckBoxAxis(i))];
+                DataGridViewColumn col_speed = datagridview.Columns[string.Format("Axis{0}_Speed", CheckBoxAxis(i))];
+                DataGridViewColumn col_percent = datagridview.Columns[string.Format("Axis{0}_Percent", CheckBoxAxis(i))];
                 col_pos.Visible = check.Checked;
                 col_speed.Visible = check.Checked;
                 col_percent.Visible = check.Checked;
@@ -761,7 +761,7 @@ namespace Evmenex.DMCMotion.Forms
 
                 if (check.Checked)
                 {
-                    indexes.Add(i);
+                    indexes.Add(CheckBoxAxis(i));
                 }
             }
 
@@ -1016,7 +1016,7 @@ namespace Evmenex.DMCMotion.Forms
 
                 if (check.Checked)
                 {
-                    axises.Add(i);
+                    axises.Add(CheckBoxAxis(i));
                 }
             }
 
@@ -1049,8 +1049,8 @@ namespace Evmenex.DMCMotion.Forms
             double fristac = decimal.ToDouble(numericUpDownEx1.Value);
             double fristdc = decimal.ToDouble(numericUpDownEx2.Value);
 
-            // Each checked axis gets its own table, loaded in the selected mode. Only the result
-            // of the last load is kept in result, and it is overwritten by PvtMove below.
+            // Each checked axis gets its own table, loaded in the selected mode. A failed load is
+            // reported and stops the run before PvtMove below.
             for (int i = 0; i < axises.Count; i++)
             {
                 double[] times = new double[num];
@@ -1093,6 +1093,12 @@ namespace Evmenex.DMCMotion.Forms
 
                         break;
 
+                }
+
+                if (result != MotionControllerResult.OK)
+                {
+                    MotionFormUtil.ShowResultDialog(result);
+                    return;
                 }
             }
 
@@ -1166,7 +1172,7 @@ namespace Evmenex.DMCMotion.Forms
 
                 if (check.Checked)
                 {
-                    axises.Add(i);
+                    axises.Add(CheckBoxAxis(i));
                 }
             }
 
@@ -1325,5 +1331,19 @@ namespace Evmenex.DMCMotion.Forms
         private PVTConfig _Config = null;
 
         private bool _IsInitUI = false;
+
+        private int CheckBoxAxis(int index)
+        {
+            int n = 0;
+            for (int i = 0; i < Motion.AxisFeature.AxisNum; i++)
+            {
+                if (Motion.AxisHasPVT(i))
+                {
+                    if (n == index) return i;
+                    n++;
+                }
+            }
+            return index;
+        }
     }
 }
