@@ -73,10 +73,10 @@ namespace Evmenex.DMCMotion.Forms
             // The item list and the combo boxes are filled only when a controller is present.
             if (Motion != null)
             {
-                _Items = _Config.Items;
-
                 InitUi();
             }
+
+            _Items = _Config.Items;
         }
 
         /// <summary>
@@ -448,7 +448,7 @@ namespace Evmenex.DMCMotion.Forms
                 row["CmpPos"] = string.Format("{0:0.000}", item.CmpPos[0]);
                 // Bus cards (RTEX or EtherCAT) describe a point as a digital output with state and
                 // cycle count. The other branch uses the action and parameter fields instead.
-                if (motion.RTEXFeature.Enabled || motion.EtherCATFeature.Enabled) // 总线卡
+                if (motion != null && (motion.RTEXFeature.Enabled || motion.EtherCATFeature.Enabled)) // 总线卡
                 {
                     row["CmpAct"] = string.Format("DO {0} {1}", item.IO, item.State ? AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisCompareForm_10", "断开") : AppGlobal.Instance.GetString("Evmenex.DMCMotion.Forms.MotionTestSingleAxisCompareForm_11", "导通"));
                     // A cycle count of zero or less shows "--".
@@ -509,10 +509,19 @@ namespace Evmenex.DMCMotion.Forms
 
             ComboBox comboBox = sender as ComboBox;
 
-            // The selected list index is used directly as the axis number.
-            _CmpAxisNo = comboBox.SelectedIndex;
+            // The selected list index is mapped to the axis number among axes with compare support.
+            _CmpAxisNo = GetCmpAxisNo(comboBox.SelectedIndex);
 
             UpdateAxisProfile();
+        }
+
+        private int GetCmpAxisNo(int index)
+        {
+            for (int i = 0, count = Motion.AxisFeature.AxisNum; i < count; i++)
+            {
+                if (Motion.AxisHasCMP(i) && index-- == 0) return i;
+            }
+            return -1;
         }
 
         /// <summary>
