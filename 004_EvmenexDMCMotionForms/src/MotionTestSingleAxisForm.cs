@@ -913,14 +913,15 @@ namespace Evmenex.DMCMotion.Forms
                 bool isMoving;
                 while (true)
                 {
-                    // isMoving is reset every pass. The inner loop breaks on the first selected
-                    // axis still moving. With no axis selected it stays true, so the poll never
-                    // ends.
-                    isMoving = true;
+                    // isMoving is reset every pass and set true before each selected axis is read.
+                    // The inner loop breaks on the first selected axis still moving. With no axis
+                    // selected it stays false, so the poll ends.
+                    isMoving = false;
                     for (int i = 0; i < axisNum; i++)
                     {
                         if (!selectedAxes[i])
                             continue;
+                        isMoving = true;
                         Motion.IsMoving(i, ref isMoving);
                         if (isMoving)
                             break;
@@ -1283,6 +1284,11 @@ namespace Evmenex.DMCMotion.Forms
                 get { return _StopTime; }
                 set { _StopTime = value; }
             }
+            public bool PStart
+            {
+                get { return _PStart; }
+                set { _PStart = value; }
+            }
 
             private int _AxisIndex = 0;
             private double _StartPos = 0;
@@ -1293,6 +1299,7 @@ namespace Evmenex.DMCMotion.Forms
             private bool _IsBack = false;
             private bool _IsMoving = false;
             private DateTime _StopTime = DateTime.Now;
+            private bool _PStart = false;
         }
 
         private MoveRepeatCollection _MoveRepeats = new MoveRepeatCollection();
@@ -1338,10 +1345,10 @@ namespace Evmenex.DMCMotion.Forms
             item.IsBack = false;
             item.IsRun = true;
 
-            // pStart is captured by the thread delegate, so it outlives this call. It marks that
-            // the last PMove issued by the loop was accepted. The next pass that finds the axis
-            // idle then treats the move as finished and flips the leg direction.
-            bool pStart = false;
+            // PStart marks that the last PMove issued by the loop for this axis was accepted. The
+            // next pass that finds the axis idle then treats the move as finished and flips the
+            // leg direction.
+            item.PStart = false;
             // The worker thread is shared by every axis doing back-and-forth moves. A new one is
             // started only when none exists or the previous one has exited. A later call for
             // another axis only adds or refreshes its entry in _MoveRepeats, and the running loop
@@ -1393,21 +1400,21 @@ namespace Evmenex.DMCMotion.Forms
                                 {
                                     it.StopTime = DateTime.Now;
                                     it.IsBack = !it.IsBack;
-                                    pStart = false;
+                                    it.PStart = false;
                                 }
                                 it.IsMoving = m_bIsMoving;
                             }
                             // This also catches a leg so short that it started and finished
-                            // between two polls, so no moving state was ever seen. pStart alone
+                            // between two polls, so no moving state was ever seen. PStart alone
                             // then stands for the finished leg.
                             if (!m_bIsMoving)
                             {
-                                if (pStart)
+                                if (it.PStart)
                                 {
                                     it.StopTime = DateTime.Now;
                                     it.IsBack = !it.IsBack;
                                 }
-                                pStart = false;
+                                it.PStart = false;
                             }
                             if(!m_bIsMoving)
                             {
@@ -1444,11 +1451,11 @@ namespace Evmenex.DMCMotion.Forms
                                             }
                                             if (res == MotionControllerResult.Success)
                                             {
-                                                pStart = true;
+                                                it.PStart = true;
                                             }
                                             else
                                             {
-                                                pStart = false;
+                                                it.PStart = false;
                                             }
                                         }
                                     }
@@ -1474,11 +1481,11 @@ namespace Evmenex.DMCMotion.Forms
                                             }
                                             if (res == MotionControllerResult.Success)
                                             {
-                                                pStart = true;
+                                                it.PStart = true;
                                             }
                                             else
                                             {
-                                                pStart = false;
+                                                it.PStart = false;
                                             }
                                         }
                                     }
@@ -1526,10 +1533,12 @@ namespace Evmenex.DMCMotion.Forms
             // clears it.
             if (_TestRun)
                 return;
-            _TestRun = true;
             // The as-cast yields null if the client is of another type, and the SetEquiv calls
-            // below assume an LTDMC client.
-            MotionClientLTDMC client = Motion.Client as MotionClientLTDMC;
+            // below need an LTDMC client.
+            MotionClientLTDMC client = Motion == null ? null : Motion.Client as MotionClientLTDMC;
+            if (client == null)
+                return;
+            _TestRun = true;
             // Equivalents for axes 0 to 2 are forced to 1.0 before the test and read back. z_eqv
             // feeds the safe-parameter value computed later.
             client.SetEquiv(0, 1.0);
