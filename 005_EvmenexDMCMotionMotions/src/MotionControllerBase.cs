@@ -494,13 +494,14 @@ namespace Evmenex.DMCMotion.Motions
             int axisnux = 0, innum = 0, outnum = 0, adcinnum = 0, adcoutnum = 0,axisnuxlocal = 0;
 
             // Local hardware counts come first. On Success the queried value becomes the base. On
-            // any other result the count already stored in AxisFeature is used as the base, so a
-            // card that does not override GetAxisNum keeps its configured axis count.
+            // any other result the local part of the count stored in AxisFeature (AxisNumLocal) is
+            // used as the base, so a card that does not override GetAxisNum keeps its configured
+            // axis count.
             res = GetAxisNum(ref axisnuxlocal);
             if (res == MotionControllerResult.Success)
                 axisnux += axisnuxlocal;
             else
-                axisnux = AxisFeature.AxisNum;
+                axisnux = AxisFeature.AxisNumLocal;
 
             // Bus axes are added on top of the local base and also stored separately as AxisNumEx,
             // which AxisNumLocal subtracts back out. With 4 local and 8 bus axes, AxisNum becomes
