@@ -988,7 +988,7 @@ namespace Evmenex.DMCMotion.Motions
 			// The profile is cached before any card call, so the stored copy changes even if the
 			// calls fail.
 			_LinerProfile = profile;
-			bool result=false;
+			bool result=true;
 			if (LinerMode == LinerModes.Single)
 			{
 				if (AxisFeature.SupportPositionModeHas(MotionControllerPositionModes.Unit))
@@ -999,7 +999,10 @@ namespace Evmenex.DMCMotion.Motions
 				{
 					result = Client.SetVectorProfileMulticoor((ushort)liner, profile.StartSpeed, profile.Speed, profile.Acc, profile.Dec, profile.EndSpeed);
 				}
-				result = Client.SetVectorSProfile((ushort)liner,profile.SCurve);
+				if (result)
+				{
+					result = Client.SetVectorSProfile((ushort)liner,profile.SCurve);
+				}
 
 				
 			}
@@ -1010,7 +1013,7 @@ namespace Evmenex.DMCMotion.Motions
 				result = Client.SetVectorProfileUnit((ushort)liner, profile.StartSpeed, profile.Speed, profile.Acc, profile.Dec, profile.EndSpeed);
 			}
 			
-			return MotionControllerResult.Success;
+			return result ? MotionControllerResult.Success : MotionControllerResult.Error;
 		}
 
 		/// <summary>
