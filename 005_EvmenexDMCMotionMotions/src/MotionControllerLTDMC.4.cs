@@ -248,8 +248,8 @@ namespace Evmenex.DMCMotion.Motions
             else if (this.LinerMode == LinerModes.Buffer)
             {
                 // Closing the list marks the end of the buffered data. The loop then exits on the
-                // first successful state read that is neither Stopped nor Pause, and retries at
-                // once when the read fails.
+                // first successful state read that is neither Running nor Pause, and retries after
+                // 10 ms when the read fails.
                 this.Client.ContiCloseList((ushort)liner);
                 LinerBufferStates stat = LinerBufferStates.Running;
                 MotionControllerResult result = MotionControllerResult.Error;
@@ -258,8 +258,8 @@ namespace Evmenex.DMCMotion.Motions
                     result = this.LinerGetBufferState(liner, ref stat);
                     if (result == MotionControllerResult.Success)
                     {
-                        if (stat == LinerBufferStates.Stopped ||
-                                stat == LinerBufferStates.Pause)//停止，暂停
+                        if (stat == LinerBufferStates.Running ||
+                                stat == LinerBufferStates.Pause)//运行，暂停
                         {
                             Thread.Sleep(10);
                         }
@@ -267,6 +267,10 @@ namespace Evmenex.DMCMotion.Motions
                         {
                             break;
                         }
+                    }
+                    else
+                    {
+                        Thread.Sleep(10);
                     }
                 }
             }
@@ -293,7 +297,11 @@ namespace Evmenex.DMCMotion.Motions
                 // Otherwise the thread polls every 100 ms for further items instead of exiting.
                 if (this.Liners.IsEnd)
                 {
-                    if (this.IsLinerEnd || this.IsLinerStop) return;
+                    if (this.IsLinerEnd || this.IsLinerStop)
+                    {
+                        this._LastDataSend = true;
+                        return;
+                    }
                     Thread.Sleep(100);
                     continue;
                 }
