@@ -407,12 +407,12 @@ namespace Evmenex.DMCMotion.Motions
         #region latch
         /// <summary>
         /// This is computed locally with no card call, so it succeeds even while disconnected. The
-        /// latch number is axis % 4: axis 5 gives 1 and axis 8 gives 0. A negative axis yields zero
-        /// or a negative number, because C# % keeps the sign of the dividend.
+        /// latch number is axis / 4: axis 5 gives 1 and axis 8 gives 2. A negative axis yields zero
+        /// or a negative number, because C# / truncates toward zero.
         /// </summary>
         public override MotionControllerResult LatchGetLTC(int axis, ref int ltc)
         {
-            int l = (axis % 4);
+            int l = (axis / 4);
             ltc = l;
             return MotionControllerResult.Success;
         }
