@@ -442,13 +442,14 @@ namespace Evmenex.DMCMotion.Motions
             MotionClientLTDMC client = this.Client;
 
             bool success = false;
+            bool failed = false;
             int i;
             if (pset.SetINP.Enabled)
             {
                 for (i = 0; i < axisnum; i++)
                 {
                     success = client.SetInpMode(this.ToAxisIndex(i), false, (bool)pset.SetINP.GetValue(i));
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -457,7 +458,7 @@ namespace Evmenex.DMCMotion.Motions
                 for (i = 0; i < axisnum; i++)
                 {
                     success = client.SetEquiv(this.ToAxisIndex(i), (double)pset.SetEquiv.GetValue(i));
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -468,7 +469,7 @@ namespace Evmenex.DMCMotion.Motions
                     // Gated only on SetALM.Enabled, yet SetALMInvert is read too, so both arrays
                     // need axisnum entries.
                     success = client.SetAlmMode(this.ToAxisIndex(i), ((bool[])pset.SetALM.Value)[i], ((bool[])pset.SetALMInvert.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             // The constructor sets EmgType to Axis, so the per-axis branch is the one normally
@@ -480,6 +481,7 @@ namespace Evmenex.DMCMotion.Motions
                     // OnlyOne sends one scalar pair through the index of axis 0. In this branch
                     // SetEMGEnabled.Value and SetEMGInvert.Value must be bool, not arrays.
                     success = client.SetEMGMode(this.ToAxisIndex(0), (bool)pset.SetEMGEnabled.Value, (bool)pset.SetEMGInvert.Value);
+                    if (!success) failed = true;
                 }
             }
             else if (this.SystemFeature.EmgType == MotionControllerEmgTypes.Axis)
@@ -489,7 +491,7 @@ namespace Evmenex.DMCMotion.Motions
                     for (i = 0; i < axisnum; i++)
                     {
                         success = client.SetEMGMode(this.ToAxisIndex(i), ((bool[])pset.SetAxisEMG.Value)[i], ((bool[])pset.SetAxisEMGInvert.Value)[i]);
-                        if (!success) break;
+                        if (!success) { failed = true; break; }
                     }
                 }
             }
@@ -505,7 +507,7 @@ namespace Evmenex.DMCMotion.Motions
                     success = client.SetELMode(this.ToAxisIndex(i), (ushort)this.ELEnableTypeToInt(((MotionControllerELEnableTypes[])pset.SetELEnabled.Value)[i])
                         , (ushort)this.ELLogicTypeToInt(((MotionControllerELLogicTypes[])pset.SetELLogic.Value)[i])
                         , (ushort)this.ELStopTypeToInt(((MotionControllerELStopTypes[])pset.SetELStop.Value)[i]));
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -521,6 +523,7 @@ namespace Evmenex.DMCMotion.Motions
                         , ((bool[])pset.SetSoftELDec.Value)[i]
                         , (int)((double[])pset.SetSoftELREV.Value)[i]
                         , (int)((double[])pset.SetSoftELFWD.Value)[i]);
+                    if (!success) failed = true;
                 }
             }
 
@@ -531,7 +534,7 @@ namespace Evmenex.DMCMotion.Motions
                 {
                     // Each encoder mode is converted through EncodeModeToInt before being sent.
                     success = client.SetCounterInmode(this.ToAxisIndex(i), (ushort)this.EncodeModeToInt(((EncodeModes[])pset.SetEncodeMode.Value)[i]));
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -544,7 +547,7 @@ namespace Evmenex.DMCMotion.Motions
                 for (i = 0; i < axisnum; i++)
                 {
                     success = client.SetEzMode(this.ToAxisIndex(i), ((bool[])pset.SetEncodeZInvert.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -562,6 +565,7 @@ namespace Evmenex.DMCMotion.Motions
                                                      , ((double[])pset.SetHomeAcc.Value)[i]
                                                      , ((double[])pset.SetHomeDec.Value)[i]
                                                      , 0);
+                    if (!success) failed = true;
                 }
                 else
                 {
@@ -575,13 +579,13 @@ namespace Evmenex.DMCMotion.Motions
                                                         , speedmode
                                                         , (ushort)this.HomeModeToInt(((HomeModes[])pset.SetHomeMode.Value)[i])
                                                         , dir);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
 
                     if (pset.SetHomeInvert.Enabled)
                     {
                         success = client.SetHomePinLogic(this.ToAxisIndex(i)
                                                    , ((bool[])pset.SetHomeInvert.Value)[i]);
-                        if (!success) break;
+                        if (!success) { failed = true; break; }
                     }
 
                     // Any of the four flags sends low speed, high speed and acc together. The last
@@ -593,7 +597,7 @@ namespace Evmenex.DMCMotion.Motions
                                                      , ((double[])pset.SetHomeHighSpeed.Value)[i]
                                                      , ((double[])pset.SetHomeAcc.Value)[i]
                                                      , 0);
-                        if (!success) break;
+                        if (!success) { failed = true; break; }
                     }
                 }
             }
@@ -604,7 +608,7 @@ namespace Evmenex.DMCMotion.Motions
                 {
                     success = client.SetBacklashUnit(this.ToAxisIndex(i)
                                                 , ((double[])pset.SetBacklash.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -613,7 +617,7 @@ namespace Evmenex.DMCMotion.Motions
                 for (i = 0; i < axisnum; i++)
                 {
                     success = client.SetSProfile(this.ToAxisIndex(i), ((double[])pset.SetSCurve.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -631,7 +635,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     , ((double[])pset.SetAcc.Value)[i]
                                                     , ((double[])pset.SetDec.Value)[i]
                                                     , ((double[])pset.SetEndSpeed.Value)[i]);
-                        if (!success) break;
+                        if (!success) { failed = true; break; }
                     }
                 }
                 else if (this.AxisFeature.SupportPositionModeHas(MotionControllerPositionModes.Unit))
@@ -644,7 +648,7 @@ namespace Evmenex.DMCMotion.Motions
                                                             , ((double[])pset.SetAcc.Value)[i]
                                                             , ((double[])pset.SetDec.Value)[i]
                                                             , ((double[])pset.SetEndSpeed.Value)[i]);
-                        if (!success) break;
+                        if (!success) { failed = true; break; }
                     }
                 }
             }
@@ -656,7 +660,7 @@ namespace Evmenex.DMCMotion.Motions
                     // Pulse modes are converted through PulseModeToInt; results above 65535 wrap
                     // on the ushort cast.
                     success = client.SetPulseOutMode(this.ToAxisIndex(i), (ushort)this.PulseModeToInt(((PulseModes[])pset.SetPulseMode.Value)[i]));
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -665,7 +669,7 @@ namespace Evmenex.DMCMotion.Motions
                 for (i = 0; i < axisnum; i++)
                 {
                     success = client.SetDecStopTime(this.ToAxisIndex(i), ((double[])pset.SetDecStopTime.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -684,7 +688,7 @@ namespace Evmenex.DMCMotion.Motions
                                                         , ((double[])pset.SetVAcc.Value)[i]
                                                         , ((double[])pset.SetVDec.Value)[i]
                                                         , ((double[])pset.SetVEndSpeed.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -693,7 +697,7 @@ namespace Evmenex.DMCMotion.Motions
                 for (i = 0; i < linercoordnum; i++)
                 {
                     success = client.SetVectorSProfile((ushort)i, ((double[])pset.SetVSCurve.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -716,7 +720,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             if (pset.SetAxisELNIOMap.Enabled)
@@ -733,7 +737,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             if (pset.SetAxisORGIOMap.Enabled)
@@ -750,7 +754,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             if (pset.SetAxisEMGIOMap.Enabled)
@@ -767,7 +771,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             if (pset.SetAxisDSTPIOMap.Enabled)
@@ -784,7 +788,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             if (pset.SetAxisALMIOMap.Enabled)
@@ -801,7 +805,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
             if (pset.SetAxisINPIOMap.Enabled)
@@ -818,7 +822,7 @@ namespace Evmenex.DMCMotion.Motions
                                                     iotype,
                                                     ioindex,
                                                     iofiltertime);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -831,7 +835,7 @@ namespace Evmenex.DMCMotion.Motions
                     bool dstpenable = ((bool[])pset.SetAxisDSTPEnabled.Value)[i];
                     bool dstplogic = ((bool[])pset.SetAxisDSTPLogic.Value)[i];
                     success = client.SetIODstpMode(this.ToAxisIndex(i), dstpenable, dstplogic);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
@@ -843,10 +847,11 @@ namespace Evmenex.DMCMotion.Motions
                 for (i = 0; i < axisnum; i++)
                 {
                     success = client.SetInpMode(this.ToAxisIndex(i), ((bool[])pset.SetINP.Value)[i], ((bool[])pset.SetINPInvert.Value)[i]);
-                    if (!success) break;
+                    if (!success) { failed = true; break; }
                 }
             }
 
+            if (failed) return MotionControllerResult.Error;
             return MotionControllerResult.Success;
         }
     }
