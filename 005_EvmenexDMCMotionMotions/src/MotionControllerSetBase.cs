@@ -58,6 +58,7 @@ namespace Evmenex.DMCMotion.Motions
         /// <summary>
         /// 单个项目信息
         /// </summary>
+        [Serializable]
         public class SetItem
         {
             /// <summary>
