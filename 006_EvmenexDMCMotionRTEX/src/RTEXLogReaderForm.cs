@@ -62,9 +62,16 @@ namespace Evmenex.DMCMotion.RTEX
             if (!_IsStart)
             {
                 // The ushort cast keeps only the low 16 bits, so "70000" becomes 4464.
-                ushort maskdata = (ushort)ToInt(textBox_maskdata.Text);
-                ushort conditiondata = (ushort)ToInt(textBox_conditiondata.Text);
-                ushort stopcount = (ushort)ToInt(textBox_stopcount.Text);
+                ushort maskdata, conditiondata, stopcount;
+                try
+                {
+                    maskdata = (ushort)ToInt(textBox_maskdata.Text);
+                    conditiondata = (ushort)ToInt(textBox_conditiondata.Text);
+                    stopcount = (ushort)ToInt(textBox_stopcount.Text);
+                }
+                catch (FormatException) { return; }
+                catch (OverflowException) { return; }
+                catch (ArgumentException) { return; }
 
                 // The byte list holds 0..31 in order, so SelectedIndex equals the chosen byte
                 // number. If neither Send nor Recv is checked, false is passed.
