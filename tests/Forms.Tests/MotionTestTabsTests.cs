@@ -284,6 +284,21 @@ namespace Forms.Tests
             WaitStopped(motion, 2);
             Pump(300);
             Assert.False(Moving(motion, 2));
+
+            // Relative legs on two axes: axis 3 turns back on its own, though axis 2 starts legs meanwhile.
+            Find<ComboBox>(tab, "comboBox_PosMode").SelectedIndex = 0;
+            Row(tab, "_AxisProfiles", "SelectedAxis").SetValue(3, true);
+            Row(tab, "_AxisProfiles", "TargetPos").SetValue(3, 2000d);
+            Row(tab, "_AxisProfiles", "TargetVel").SetValue(3, 10000d);
+            Row(tab, "_AxisProfiles", "MoveRepeat").SetValue(3, true);
+            motion.SetPosition(3, 0);
+            Call(tab, "button_Run_Click");
+            WaitFor(() => Pos(motion, 3) > 1999.9);
+            WaitFor(() => Pos(motion, 3) < 0.1);
+            WaitFor(() => Pos(motion, 3) > 1999.9);
+            WaitFor(() => Pos(motion, 3) < 0.1);
+            Call(tab, "button_Stop_Click");
+            WaitStopped(motion, 3);
             Close(main);
         }
 
