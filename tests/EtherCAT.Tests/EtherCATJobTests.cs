@@ -500,6 +500,16 @@ namespace EtherCAT.Tests
                 Assert.Equal(EcSlaveCfgDc.ECylceTime.multiple_of_cycle, user.SyncUnit0.Mode);
                 Field<NumericUpDown>(dcTab, "numericUpDown_Overwrite_Sync0_Shift").Value = 250;
                 Assert.Equal(250d, user.SyncUnit0.ShiftTime);
+                // Sync1 on its own cycle is shown again in a window opened anew.
+                Field<CheckBox>(dcTab, "checkBox_Overwrite_Sync1").Checked = true;
+                Field<RadioButton>(dcTab, "radioButton_Overwrite_Sync1_User").Checked = true;
+                Assert.Equal(EcSlaveCfgDc.ECylceTime.own_cycle_time, user.SyncUnit1.Mode);
+                using (EtherCATConfigForm again = OpenConfigForm())
+                {
+                    SelectNode(again, servo);
+                    Assert.True(Field<RadioButton>(Field<Control>(again.DeviceEditor.SlaveTab, "slaveDCTabControl1"), "radioButton_Overwrite_Sync1_User").Checked);
+                    again.Close();
+                }
 
                 Control advTab = Field<Control>(form.DeviceEditor.SlaveTab, "slaveAdvancedOptionsTabControl1");
                 Field<CheckBox>(advTab, "checkBox_CheckSerialNo").Checked = true;
