@@ -446,6 +446,16 @@ namespace EtherCAT.Tests
                 EcSlaveCfgPdo.Pdo rx2 = servo.PdosData.Pdos.First(p => p.Index == 0x1601);
                 Assert.Equal(new uint[] { 0x6040, 0x60FF, 0x6081 }, rx2.PdoEntries.Select(e => e.Index));
                 Assert.Equal(32u, rx2.PdoEntries[2].BitLen);
+
+                // A mapping added while an output PDO is selected is an output one.
+                SelectPdo(outputs, 0x1601);
+                OnDialog<SlavePDOEditForm>(dlg =>
+                {
+                    Field<TextBox>(dlg, "textBox_name").Text = "RxPDO 3";
+                    Press(dlg, "button_ok");
+                });
+                Click(pdoTab, "button_add_Click");
+                Assert.True(servo.PdosData.Pdos.Single(p => p.Name == "RxPDO 3").IsOutput);
                 form.Close();
             }
         }
