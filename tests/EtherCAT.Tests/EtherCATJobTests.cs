@@ -570,8 +570,12 @@ namespace EtherCAT.Tests
                 Control advTab = Field<Control>(master, "masterAdvancedOptionsTabControl1");
                 Field<CheckBox>(advTab, "checkBox_StartupChecking").Checked = true;
                 Field<CheckBox>(advTab, "checkBox_CheckSerialNo").Checked = true;
+                // The revision comparison picked after the check is ticked is the one applied.
+                Field<CheckBox>(advTab, "checkBox_CheckRevNo").Checked = true;
+                Field<ComboBox>(advTab, "comboBox_VersionCheckTypes").SelectedIndex = 2;
                 Click(advTab, "button_applyall_Click");
                 Assert.All(dev.Slaves, s => Assert.True(s.SettingsData.Settings.CheckSerialNo));
+                Assert.All(dev.Slaves, s => Assert.Equal(EcSlaveCfgSettings.CheckType.Older, s.SettingsData.Settings.CheckRevisionNo));
                 form.Close();
             }
         }
