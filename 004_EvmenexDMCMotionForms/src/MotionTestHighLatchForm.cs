@@ -532,56 +532,56 @@ namespace Evmenex.DMCMotion.Forms
         private void InitUi()
         {
             int axisNum = Motion.AxisFeature.AxisNum;
-            int num = 0;
+            int latchAxisNum = 0;
             for (int i = 0; i < Motion.AxisFeature.AxisNum; i++)
             {
                 if (!Motion.AxisHasLTC(i))
                 {
                     continue;
                 }
-                num++;
+                latchAxisNum++;
             }
-            axisNum = num;
-            string[] array = new string[axisNum];
+            axisNum = latchAxisNum;
+            string[] axisNames = new string[axisNum];
             for (int i = 0; i < axisNum; i++)
             {
                 if (!Motion.AxisHasLTC(i))
                 {
                     continue;
                 }
-                array[i] = MotionContext.GetAxisName(i);
+                axisNames[i] = MotionContext.GetAxisName(i);
             }
             _AxisProfiles = new PropertyData(axisNum);
             for (int i = 0; i < axisNum; i++)
             {
-                bool[] array2 = (bool[])_AxisProfiles.SelectedAxis.Value;
+                bool[] axisFlags = (bool[])_AxisProfiles.SelectedAxis.Value;
                 if (i >= 0 && i < _Config.Checked.Count)
                 {
-                    array2[i] = _Config.Checked[i];
+                    axisFlags[i] = _Config.Checked[i];
                 }
-                array2 = (bool[])_AxisProfiles.MoveDir.Value;
+                axisFlags = (bool[])_AxisProfiles.MoveDir.Value;
                 if (i >= 0 && i < _Config.MoveDir.Count)
                 {
-                    array2[i] = _Config.MoveDir[i];
+                    axisFlags[i] = _Config.MoveDir[i];
                 }
             }
             motionControllerPropertySetPanel1.Motion = Motion;
-            motionControllerPropertySetPanel1.ColumnNames = array;
+            motionControllerPropertySetPanel1.ColumnNames = axisNames;
             motionControllerPropertySetPanel1.EditObject = _AxisProfiles;
-            int num2 = Motion.LTCFeature.LTCNum;
-            string[] array3 = new string[num2];
-            for (int i = 0; i < num2; i++)
+            int ltcNum = Motion.LTCFeature.LTCNum;
+            string[] ltcNames = new string[ltcNum];
+            for (int i = 0; i < ltcNum; i++)
             {
-                array3[i] = $"LTC{i}";
+                ltcNames[i] = $"LTC{i}";
             }
-            _LatchProfiles = new LatchData(num2);
-            for (int i = 0; i < num2; i++)
+            _LatchProfiles = new LatchData(ltcNum);
+            for (int i = 0; i < ltcNum; i++)
             {
                 _LatchProfiles.LatchOutEnable.Visible = Motion.LTCFeature.LTCOutModeEnabled;
                 _LatchProfiles.LatchOutNo.Visible = Motion.LTCFeature.LTCOutModeEnabled;
             }
             motionControllerPropertySetPanel2.Motion = Motion;
-            motionControllerPropertySetPanel2.ColumnNames = array3;
+            motionControllerPropertySetPanel2.ColumnNames = ltcNames;
             motionControllerPropertySetPanel2.EditObject = _LatchProfiles;
         }
 
@@ -629,10 +629,10 @@ namespace Evmenex.DMCMotion.Forms
                     {
                         continue;
                     }
-                    bool[] array = (bool[])_AxisProfiles.SelectedAxis.Value;
-                    _Config.Checked.Add(array[n]);
-                    array = (bool[])_AxisProfiles.MoveDir.Value;
-                    _Config.MoveDir.Add(array[n]);
+                    bool[] axisFlags = (bool[])_AxisProfiles.SelectedAxis.Value;
+                    _Config.Checked.Add(axisFlags[n]);
+                    axisFlags = (bool[])_AxisProfiles.MoveDir.Value;
+                    _Config.MoveDir.Add(axisFlags[n]);
                     n++;
                 }
                 _Config.Save();
@@ -646,12 +646,12 @@ namespace Evmenex.DMCMotion.Forms
             if (Motion != null && Motion.AxisFeature.AxisNum > 0)
             {
                 int axisNum = Motion.AxisFeature.AxisNum;
-                double[] array = (double[])_AxisProfiles.StartVel.Value;
-                double[] array2 = (double[])_AxisProfiles.TargetVel.Value;
-                double[] array3 = (double[])_AxisProfiles.StopVel.Value;
-                double[] array4 = (double[])_AxisProfiles.AccTime.Value;
-                double[] array5 = (double[])_AxisProfiles.DecTime.Value;
-                double[] array6 = (double[])_AxisProfiles.STime.Value;
+                double[] startVel = (double[])_AxisProfiles.StartVel.Value;
+                double[] targetVel = (double[])_AxisProfiles.TargetVel.Value;
+                double[] stopVel = (double[])_AxisProfiles.StopVel.Value;
+                double[] accTime = (double[])_AxisProfiles.AccTime.Value;
+                double[] decTime = (double[])_AxisProfiles.DecTime.Value;
+                double[] sTime = (double[])_AxisProfiles.STime.Value;
                 int n = 0;
                 for (int i = 0; i < axisNum; i++)
                 {
@@ -661,12 +661,12 @@ namespace Evmenex.DMCMotion.Forms
                     }
                     MotionControllerBase.AxisMoveProfile profile = new MotionControllerBase.AxisMoveProfile();
                     Motion.GetMoveProfile(i, profile);
-                    array[n] = profile.StartSpeed;
-                    array2[n] = profile.Speed;
-                    array3[n] = profile.EndSpeed;
-                    array4[n] = profile.Acc;
-                    array5[n] = profile.Dec;
-                    array6[n] = profile.SCurve;
+                    startVel[n] = profile.StartSpeed;
+                    targetVel[n] = profile.Speed;
+                    stopVel[n] = profile.EndSpeed;
+                    accTime[n] = profile.Acc;
+                    decTime[n] = profile.Dec;
+                    sTime[n] = profile.SCurve;
                     n++;
                 }
             }
@@ -676,20 +676,20 @@ namespace Evmenex.DMCMotion.Forms
         {
             if (Motion != null && Motion.LTCFeature.LTCNum > 0)
             {
-                int lTCNum = Motion.LTCFeature.LTCNum;
-                LatchModes[] array = (LatchModes[])_LatchProfiles.LatchMode.Value;
-                PositionSources[] array2 = (PositionSources[])_LatchProfiles.LatchSource.Value;
-                bool[] array3 = (bool[])_LatchProfiles.LatchLogic.Value;
-                bool[] array4 = (bool[])_LatchProfiles.LatchOutEnable.Value;
-                int[] array5 = (int[])_LatchProfiles.LatchOutNo.Value;
-                for (int i = 0; i < lTCNum; i++)
+                int ltcNum = Motion.LTCFeature.LTCNum;
+                LatchModes[] latchModes = (LatchModes[])_LatchProfiles.LatchMode.Value;
+                PositionSources[] latchSources = (PositionSources[])_LatchProfiles.LatchSource.Value;
+                bool[] latchLogics = (bool[])_LatchProfiles.LatchLogic.Value;
+                bool[] latchOutEnables = (bool[])_LatchProfiles.LatchOutEnable.Value;
+                int[] latchOutNos = (int[])_LatchProfiles.LatchOutNo.Value;
+                for (int i = 0; i < ltcNum; i++)
                 {
-                    int num = i * 4;
-                    Motion.LatchGetMode(num, ref array[i], ref array2[i]);
-                    Motion.LatchGetLTCMode(num, ref array3[i]);
+                    int firstAxis = i * 4;
+                    Motion.LatchGetMode(firstAxis, ref latchModes[i], ref latchSources[i]);
+                    Motion.LatchGetLTCMode(firstAxis, ref latchLogics[i]);
                     if (Motion.LTCFeature.LTCOutModeEnabled)
                     {
-                        Motion.LatchGetOutMode(num, ref array4[i], ref array5[i]);
+                        Motion.LatchGetOutMode(firstAxis, ref latchOutEnables[i], ref latchOutNos[i]);
                     }
                 }
             }
@@ -803,31 +803,31 @@ namespace Evmenex.DMCMotion.Forms
                     Thread.Sleep(1000);
                     continue;
                 }
-                LatchModes[] array2 = (LatchModes[])_LatchProfiles.LatchMode.Value;
+                LatchModes[] latchModes = (LatchModes[])_LatchProfiles.LatchMode.Value;
                 for (int i = 0; i < axisNum; i++)
                 {
-                    MethodInvoker methodInvoker = null;
+                    MethodInvoker addRows = null;
                     if (!Motion.AxisHasLTC(i))
                     {
                         continue;
                     }
-                    int value = 0;
-                    int value2 = 0;
-                    Motion.LatchGetFlag(i, ref value);
-                    Motion.LatchGetNum(i, ref value2);
+                    int flag = 0;
+                    int latchNum = 0;
+                    Motion.LatchGetFlag(i, ref flag);
+                    Motion.LatchGetNum(i, ref latchNum);
                     int ltcNo = -1;
                     Motion.LatchGetLTC(i, ref ltcNo);
                     int rowNum = dt.Rows.Count;
-                    if (value2 != ltcNums[i])
+                    if (latchNum != ltcNums[i])
                     {
-                        ltcNums[i] = value2;
+                        ltcNums[i] = latchNum;
                         if (ltcNums[i] > rowNum)
                         {
                             try
                             {
-                                if (methodInvoker == null)
+                                if (addRows == null)
                                 {
-                                    methodInvoker = delegate
+                                    addRows = delegate
                                     {
                                         for (int j = 0; j < ltcNums[i] - rowNum; j++)
                                         {
@@ -837,7 +837,7 @@ namespace Evmenex.DMCMotion.Forms
                                         }
                                     };
                                 }
-                                Invoke(methodInvoker);
+                                Invoke(addRows);
                             }
                             catch (Exception)
                             {
@@ -845,9 +845,9 @@ namespace Evmenex.DMCMotion.Forms
                         }
                         for (int k = 0; k < ltcNums[i]; k++)
                         {
-                            MethodInvoker methodInvoker2 = null;
+                            MethodInvoker showValue = null;
                             double ltcValue = 0.0;
-                            switch ((ltcNo >= 0 && ltcNo < array2.Length) ? array2[ltcNo] : LatchModes.None)
+                            switch ((ltcNo >= 0 && ltcNo < latchModes.Length) ? latchModes[ltcNo] : LatchModes.None)
                             {
                                 case LatchModes.None:
                                     break;
@@ -862,9 +862,9 @@ namespace Evmenex.DMCMotion.Forms
                             }
                             try
                             {
-                                if (methodInvoker2 == null)
+                                if (showValue == null)
                                 {
-                                    methodInvoker2 = delegate
+                                    showValue = delegate
                                     {
                                         if (k >= 0 && k < dt.Rows.Count)
                                         {
@@ -872,7 +872,7 @@ namespace Evmenex.DMCMotion.Forms
                                         }
                                     };
                                 }
-                                Invoke(methodInvoker2);
+                                Invoke(showValue);
                             }
                             catch (Exception)
                             {
@@ -920,27 +920,27 @@ namespace Evmenex.DMCMotion.Forms
                 return;
             }
             int axisNum = Motion.AxisFeature.AxisNum;
-            int lTCNum = Motion.LTCFeature.LTCNum;
-            LatchModes[] array = (LatchModes[])_LatchProfiles.LatchMode.Value;
-            PositionSources[] array2 = (PositionSources[])_LatchProfiles.LatchSource.Value;
-            bool[] array3 = (bool[])_LatchProfiles.LatchLogic.Value;
-            bool[] array4 = (bool[])_LatchProfiles.LatchOutEnable.Value;
-            int[] array5 = (int[])_LatchProfiles.LatchOutNo.Value;
+            int ltcNum = Motion.LTCFeature.LTCNum;
+            LatchModes[] latchModes = (LatchModes[])_LatchProfiles.LatchMode.Value;
+            PositionSources[] latchSources = (PositionSources[])_LatchProfiles.LatchSource.Value;
+            bool[] latchLogics = (bool[])_LatchProfiles.LatchLogic.Value;
+            bool[] latchOutEnables = (bool[])_LatchProfiles.LatchOutEnable.Value;
+            int[] latchOutNos = (int[])_LatchProfiles.LatchOutNo.Value;
             for (int i = 0; i < axisNum; i++)
             {
                 if (!Motion.AxisHasLTC(i))
                 {
                     continue;
                 }
-                int value = 0;
-                Motion.LatchGetLTC(i, ref value);
-                if (value >= 0 && value < lTCNum)
+                int ltc = 0;
+                Motion.LatchGetLTC(i, ref ltc);
+                if (ltc >= 0 && ltc < ltcNum)
                 {
-                    Motion.LatchSetMode(i, array[value], array2[value]);
-                    Motion.LatchSetLTCMode(i, array3[value]);
+                    Motion.LatchSetMode(i, latchModes[ltc], latchSources[ltc]);
+                    Motion.LatchSetLTCMode(i, latchLogics[ltc]);
                     if (Motion.LTCFeature.LTCOutModeEnabled)
                     {
-                        Motion.LatchSetOutMode(i, array4[value], array5[value]);
+                        Motion.LatchSetOutMode(i, latchOutEnables[ltc], latchOutNos[ltc]);
                     }
                 }
             }
@@ -976,14 +976,14 @@ namespace Evmenex.DMCMotion.Forms
                 return;
             }
             int axisNum = Motion.AxisFeature.AxisNum;
-            bool[] array = (bool[])_AxisProfiles.SelectedAxis.Value;
-            double[] array2 = (double[])_AxisProfiles.StartVel.Value;
-            double[] array3 = (double[])_AxisProfiles.StopVel.Value;
-            double[] array4 = (double[])_AxisProfiles.AccTime.Value;
-            double[] array5 = (double[])_AxisProfiles.DecTime.Value;
-            double[] array6 = (double[])_AxisProfiles.STime.Value;
-            double[] array7 = (double[])_AxisProfiles.TargetVel.Value;
-            bool[] array8 = (bool[])_AxisProfiles.MoveDir.Value;
+            bool[] selectedAxis = (bool[])_AxisProfiles.SelectedAxis.Value;
+            double[] startVel = (double[])_AxisProfiles.StartVel.Value;
+            double[] stopVel = (double[])_AxisProfiles.StopVel.Value;
+            double[] accTime = (double[])_AxisProfiles.AccTime.Value;
+            double[] decTime = (double[])_AxisProfiles.DecTime.Value;
+            double[] sTime = (double[])_AxisProfiles.STime.Value;
+            double[] targetVel = (double[])_AxisProfiles.TargetVel.Value;
+            bool[] moveDir = (bool[])_AxisProfiles.MoveDir.Value;
             int n = 0;
             for (int i = 0; i < axisNum; i++)
             {
@@ -992,21 +992,21 @@ namespace Evmenex.DMCMotion.Forms
                     continue;
                 }
                 int idx = n++;
-                if (!array[idx])
+                if (!selectedAxis[idx])
                 {
                     continue;
                 }
                 MotionControllerBase.AxisMoveProfile lparam = new MotionControllerBase.AxisMoveProfile
                 {
-                    StartSpeed = array2[idx],
-                    EndSpeed = array3[idx],
-                    Acc = array4[idx],
-                    Dec = array5[idx],
-                    SCurve = array6[idx],
-                    Speed = array7[idx]
+                    StartSpeed = startVel[idx],
+                    EndSpeed = stopVel[idx],
+                    Acc = accTime[idx],
+                    Dec = decTime[idx],
+                    SCurve = sTime[idx],
+                    Speed = targetVel[idx]
                 };
                 Motion.SetMoveProfile(i, lparam);
-                Motion.VMove(i, array8[idx]);
+                Motion.VMove(i, moveDir[idx]);
             }
         }
 
