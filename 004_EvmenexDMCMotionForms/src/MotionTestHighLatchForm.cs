@@ -729,16 +729,16 @@ namespace Evmenex.DMCMotion.Forms
                     }
                     DataColumn column = new DataColumn($"Axis{i}_Text", typeof(string));
                     dataTable.Columns.Add(column);
-                    DataGridViewColumn dataGridViewColumn2 = new DataGridViewTextBoxColumn();
-                    dataGridViewColumn2.HeaderText = MotionContext.GetAxisName(i);
-                    dataGridViewColumn2.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter;
-                    dataGridViewColumn2.DataPropertyName = column.ColumnName;
-                    dataGridViewColumn2.SortMode = DataGridViewColumnSortMode.NotSortable;
-                    dataGridViewColumn2.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-                    dataGridViewColumn2.FillWeight = 100f;
-                    dataGridViewColumn2.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
-                    dataGridViewColumn2.DefaultCellStyle.BackColor = Color.LightGray;
-                    dataGridView.Columns.Add(dataGridViewColumn2);
+                    DataGridViewColumn axisGridColumn = new DataGridViewTextBoxColumn();
+                    axisGridColumn.HeaderText = MotionContext.GetAxisName(i);
+                    axisGridColumn.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter;
+                    axisGridColumn.DataPropertyName = column.ColumnName;
+                    axisGridColumn.SortMode = DataGridViewColumnSortMode.NotSortable;
+                    axisGridColumn.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+                    axisGridColumn.FillWeight = 100f;
+                    axisGridColumn.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft;
+                    axisGridColumn.DefaultCellStyle.BackColor = Color.LightGray;
+                    dataGridView.Columns.Add(axisGridColumn);
                 }
                 dataGridView.DataSource = dataTable;
             }
