@@ -826,6 +826,16 @@ namespace Forms.Tests
             for (int i = 0; i < values.Rows.Count; i++)
                 Assert.Equal((i + 1).ToString(), Convert.ToString(values.Rows[i]["Id"]));
             Close(main);
+
+            // On the EtherCAT card latch 0 serves axes 0-3, so axis 1 is set up from latch 0.
+            tab = OpenTab<MotionTestHighLatchForm>(0x3032, out main, out motion);
+            bool[] logics = (bool[])Row(tab, "_LatchProfiles", "LatchLogic").Value;
+            logics[1] = !logics[0];
+            Call(tab, "button_Config_Click");
+            bool logic = logics[1];
+            Assert.Equal(MotionControllerResult.Success, motion.LatchGetLTCMode(1, ref logic));
+            Assert.Equal(logics[0], logic);
+            Close(main);
         }
 
         [Fact]
