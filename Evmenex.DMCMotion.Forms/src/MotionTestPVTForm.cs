@@ -671,11 +671,12 @@ namespace Evmenex.DMCMotion.Forms
 
 
                 // Time must be strictly increasing. A typed value must be greater than the
-                // previous row's time and less than the next row's time. Text that does not parse
-                // as a number is passed through without any check here.
+                // previous row's time and less than the next row's time. A neighbour whose time is
+                // still empty sets no bound. Text that does not parse as a number is passed through
+                // without any check here.
                 if (e.RowIndex > 0)
                 {
-                    double lastvalue = (double)_Table.Rows[e.RowIndex - 1]["Time"];
+                    double? lastvalue = _Table.Rows[e.RowIndex - 1]["Time"] as double?;
 
                     if (value <= lastvalue)
                     {
@@ -690,7 +691,7 @@ namespace Evmenex.DMCMotion.Forms
 
                 if (e.RowIndex < _Table.Rows.Count - 1)
                 {
-                    double nextvalue = (double)_Table.Rows[e.RowIndex + 1]["Time"];
+                    double? nextvalue = _Table.Rows[e.RowIndex + 1]["Time"] as double?;
 
                     if (value >= nextvalue)
                     {

@@ -709,6 +709,11 @@ namespace Forms.Tests
             Assert.Equal(0, grid.CurrentCell.RowIndex);
             TypeIntoNewRow(grid, "4000");
             Assert.Equal(2, table.Rows.Count);
+            // A time typed at once in the row before it, whose time is not filled in yet, is taken.
+            grid.CurrentCell = grid.Rows[0].Cells["Time"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = "0";
+            Assert.True(grid.EndEdit());
             Assert.Equal(500d, table.Rows[0]["Axis0_Pos"]);
             Assert.Equal(4000d, table.Rows[1]["Axis0_Pos"]);
             Call(tab, "button_run_Click");
