@@ -526,6 +526,15 @@ namespace EtherCAT.Tests
                 Field<NumericUpDown>(advTab, "numericUpDown_SDOAccess").Value = 3000;
                 Assert.True(servo.SettingsData.Settings.CheckSerialNo);
                 Assert.Equal(3000u, servo.SettingsData.Settings.MailboxAccessTimout);
+                // A mailbox size override unticked after a size was set is gone, not 0 bytes.
+                foreach (string box in new[] { "Output", "Input" })
+                {
+                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = true;
+                    Field<NumericUpDown>(advTab, "numericUpDown_" + box + "MailBoxSize").Value = 128;
+                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = false;
+                }
+                Assert.Null(servo.SettingsData.Settings.MailBoxOutputSize);
+                Assert.Null(servo.SettingsData.Settings.MailBoxInputSize);
                 form.Close();
             }
         }

@@ -497,11 +497,10 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             }
             else
             {
-                // When unticking, null is stored first. Resetting the spinner then raises
-                // ValueChanged, which stores 0 and writes it. The stored value can therefore end
-                // as 0, not null, whenever the spinner held a nonzero value.
-                this._Settings.Settings.MailBoxOutputSize = null;
+                // When unticking, the spinner is reset first. Its ValueChanged stores 0, which the
+                // null after it replaces, so no override is left.
                 this.numericUpDown_OutputMailBoxSize.Value = 0;
+                this._Settings.Settings.MailBoxOutputSize = null;
             }
             this.UpdateSlaveSettings();
         }
@@ -521,10 +520,9 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Slave
             }
             else
             {
-                // Same order as the output size. A nonzero spinner reset raises ValueChanged,
-                // which replaces this null with 0.
-                this._Settings.Settings.MailBoxInputSize = null;
+                // Same order as the output size: the null comes after the spinner reset.
                 this.numericUpDown_InputMailBoxSize.Value = 0;
+                this._Settings.Settings.MailBoxInputSize = null;
             }
             this.UpdateSlaveSettings();
         }
