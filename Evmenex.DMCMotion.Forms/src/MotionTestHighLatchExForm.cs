@@ -577,11 +577,12 @@ namespace Evmenex.DMCMotion.Forms
         }
 
         /// <summary>
-        /// Writes the edited encoder modes and latch settings to the controller. The caller must
-        /// ensure Motion is set, because this method does not check.
+        /// Writes the edited encoder modes and latch settings to the controller. Without a
+        /// controller it does nothing, like Reset and ZeroPos.
         /// </summary>
         private void Config()
         {
+            if (Motion == null) return;
             int encNum = Motion.EncoderFeature.EncExNum;
             for (int i = 0; i < encNum; i++)
             {
