@@ -758,12 +758,12 @@ namespace Evmenex.DMCMotion.Motions
 			switch(mode)
 			{
 				// The pairs are chosen so that GetEncoderModeEx decodes each A/B mode back to
-				// itself.
+				// itself. CW/CCW has no pair, so it is not sent.
 				case EncodeModes.PulseDir: v0 = 0;v1 = 1;break;
 				case EncodeModes.ABx1: v0 = 1;v1 = 1;break;
 				case EncodeModes.ABx2: v0 = 1;v1 = 2;break;
 				case EncodeModes.ABx4: v0 = 1;v1 = 4;break;
-				case EncodeModes.CWCCW: break;
+				case EncodeModes.CWCCW: return MotionControllerResult.NoSupport;
 			}
 
 			result = Client.SetExtraEncoderMode(enc,v0,v1);

@@ -857,6 +857,10 @@ namespace Forms.Tests
             EncodeModes mode = EncodeModes.Null;
             Assert.Equal(MotionControllerResult.Success, motion.GetEncoderModeEx(0, ref mode));
             Assert.Equal(chosen, mode);
+            // CW/CCW, which has no code for these encoders, is refused and leaves the mode as it was.
+            Assert.Equal(MotionControllerResult.NoSupport, motion.SetEncoderModeEx(0, EncodeModes.CWCCW));
+            motion.GetEncoderModeEx(0, ref mode);
+            Assert.Equal(chosen, mode);
 
             motion.SetEncoderPositionEx(0, 1234);
             Call(tab, "button_zero_pos_Click");
