@@ -78,15 +78,15 @@ namespace Evmenex.DMCMotion.Motions
 
         public override MotionControllerResult HandwheelSetEncoder(int ch, int pos)
         {
-            // Handwheel channels follow the eight axis encoders: channel 0 is encoder 8, channel 1
-            // is encoder 9.
-            return SetEncoderPosition(8 + ch, pos);
+            // Handwheel channels follow the model's axis encoders: on an eight-axis card channel 0
+            // is encoder 8, on a four-axis card encoder 4.
+            return SetEncoderPosition(AxisFeature.AxisNum + ch, pos);
         }
 
         public override MotionControllerResult HandwheelGetEncoder(int ch, ref int pos)
         {
             double @out = 0;
-            MotionControllerResult r = GetEncoderPosition(8 + ch, ref @out);
+            MotionControllerResult r = GetEncoderPosition(AxisFeature.AxisNum + ch, ref @out);
             // The encoder value is truncated toward zero, so 12.9 gives 12 and -12.9 gives -12.
             // pos is written even when the read fails.
             pos = (int) (@out);
