@@ -1192,7 +1192,7 @@ namespace Evmenex.DMCMotion.Forms
                 // the first pin read.
                 MethodInvoker myInvoker = delegate()
                 {
-                    this.pictureBox1.Image = state ? GetImageLEDGreen() : GetImageLEDGreen();
+                    this.pictureBox1.Image = state ? GetImageLEDGreen() : GetImageLEDGray();
                 };
                 this.Invoke(myInvoker);
             }
@@ -1346,7 +1346,7 @@ namespace Evmenex.DMCMotion.Forms
                         {
                             MethodInvoker myInvoker = delegate()
                             {
-                                this.pictureBox1.Image = state ? GetImageLEDGreen() : GetImageLEDGreen();
+                                this.pictureBox1.Image = state ? GetImageLEDGreen() : GetImageLEDGray();
                             };
                             this.Invoke(myInvoker);
                         }
