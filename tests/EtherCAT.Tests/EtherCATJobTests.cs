@@ -582,6 +582,15 @@ namespace EtherCAT.Tests
                 // The revision comparison picked after the check is ticked is the one applied.
                 Field<CheckBox>(advTab, "checkBox_CheckRevNo").Checked = true;
                 Field<ComboBox>(advTab, "comboBox_VersionCheckTypes").SelectedIndex = 2;
+                // A mailbox size override unticked after a size was set is gone, not 0 bytes.
+                foreach (string box in new[] { "Output", "Input" })
+                {
+                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = true;
+                    Field<NumericUpDown>(advTab, "numericUpDown_" + box + "MailBoxSize").Value = 128;
+                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = false;
+                }
+                Assert.Null(dev.RootSlave.SettingsData.Settings.MailBoxOutputSize);
+                Assert.Null(dev.RootSlave.SettingsData.Settings.MailBoxInputSize);
                 Click(advTab, "button_applyall_Click");
                 Assert.All(dev.Slaves, s => Assert.True(s.SettingsData.Settings.CheckSerialNo));
                 Assert.All(dev.Slaves, s => Assert.Equal(EcSlaveCfgSettings.CheckType.Older, s.SettingsData.Settings.CheckRevisionNo));

@@ -1412,8 +1412,9 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             }
             else
             {
-                _Settings.Settings.MailBoxOutputSize = null;
+                // The spinner is reset first, so the 0 its ValueChanged stores is replaced by none.
                 numericUpDown_OutputMailBoxSize.Value = 0;
+                _Settings.Settings.MailBoxOutputSize = null;
             }
             UpdateSlaveSettings();
         }
@@ -1428,8 +1429,8 @@ namespace Evmenex.DMCMotion.EtherCAT.EditTab.Master
             }
             else
             {
-                _Settings.Settings.MailBoxInputSize = null;
                 numericUpDown_InputMailBoxSize.Value = 0;
+                _Settings.Settings.MailBoxInputSize = null;
             }
             UpdateSlaveSettings();
         }
