@@ -527,15 +527,20 @@ namespace EtherCAT.Tests
                 Assert.True(servo.SettingsData.Settings.CheckSerialNo);
                 Assert.Equal(3000u, servo.SettingsData.Settings.MailboxAccessTimout);
                 // A mailbox size override unticked after a size was set is gone, not 0 bytes.
-                foreach (string box in new[] { "Output", "Input" })
-                {
-                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = true;
-                    Field<NumericUpDown>(advTab, "numericUpDown_" + box + "MailBoxSize").Value = 128;
-                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = false;
-                }
+                UntickMailBoxSizesAfterSetting(advTab);
                 Assert.Null(servo.SettingsData.Settings.MailBoxOutputSize);
                 Assert.Null(servo.SettingsData.Settings.MailBoxInputSize);
                 form.Close();
+            }
+        }
+
+        private static void UntickMailBoxSizesAfterSetting(Control advTab)
+        {
+            foreach (string box in new[] { "Output", "Input" })
+            {
+                Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = true;
+                Field<NumericUpDown>(advTab, "numericUpDown_" + box + "MailBoxSize").Value = 128;
+                Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = false;
             }
         }
 
@@ -583,12 +588,7 @@ namespace EtherCAT.Tests
                 Field<CheckBox>(advTab, "checkBox_CheckRevNo").Checked = true;
                 Field<ComboBox>(advTab, "comboBox_VersionCheckTypes").SelectedIndex = 2;
                 // A mailbox size override unticked after a size was set is gone, not 0 bytes.
-                foreach (string box in new[] { "Output", "Input" })
-                {
-                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = true;
-                    Field<NumericUpDown>(advTab, "numericUpDown_" + box + "MailBoxSize").Value = 128;
-                    Field<CheckBox>(advTab, "checkBox_Use" + box + "MailBoxSize").Checked = false;
-                }
+                UntickMailBoxSizesAfterSetting(advTab);
                 Assert.Null(dev.RootSlave.SettingsData.Settings.MailBoxOutputSize);
                 Assert.Null(dev.RootSlave.SettingsData.Settings.MailBoxInputSize);
                 Click(advTab, "button_applyall_Click");
